@@ -35,7 +35,7 @@ Partial Module Module1
                             x_j_2 = COLUMNS(i_sd).CurveArray(1).x(k_td)
                             y_j_2 = COLUMNS(i_sd).CurveArray(1).y(k_td)
 
-                            dist_td = distance_two_points(x_i, y_i, x_j_2, y_j_2)
+                            dist_td = get_distance_two_points(x_i, y_i, x_j_2, y_j_2)
                             ' Only the later index k_td is recorded, so the earlier corner j_sd
                             ' stays. The scan of the list stops the same index being recorded
                             ' twice when it matches more than one earlier corner.
@@ -113,7 +113,7 @@ Partial Module Module1
                             x_j_2 = GeometryLineGroups(i_sd).x(k_td)
                             y_j_2 = GeometryLineGroups(i_sd).y(k_td)
 
-                            dist_td = distance_two_points(x_i, y_i, x_j_2, y_j_2)
+                            dist_td = get_distance_two_points(x_i, y_i, x_j_2, y_j_2)
                             If dist_td < ZERO Then
                                 flg_sd = 0
                                 For l_td = 1 To k_sd
