@@ -30,6 +30,7 @@ Namespace C1.Win.C1SplitContainer
         Private ReadOnly mPanels As C1SplitterPanelCollection
         Private ReadOnly mSplitters As New List(Of Rectangle)
         Private mInitCount As Integer
+        Private mInLayout As Boolean
         Private mBorderWidth As Integer = 1
         Private mCollapsingCueColor As Color = SystemColors.ControlDark
         Private mSplitterColor As Color = SystemColors.ControlDark
@@ -113,6 +114,16 @@ Namespace C1.Win.C1SplitContainer
             LayoutPanels()
         End Sub
 
+        ''' <summary>Lays the panels out again after a layout pass (e.g. the form's scaling).</summary>
+        Protected Overrides Sub OnLayout(e As LayoutEventArgs)
+            MyBase.OnLayout(e)
+            If Not mInLayout Then
+                mInLayout = True
+                LayoutPanels()
+                mInLayout = False
+            End If
+        End Sub
+
         ''' <summary>Gives each panel its share of the width (see the class remarks).</summary>
         Friend Sub LayoutPanels()
             If mInitCount > 0 OrElse IsDisposed Then Return
@@ -128,12 +139,24 @@ Namespace C1.Win.C1SplitContainer
                 Dim area As Rectangle = ClientRectangle
                 area.Inflate(-mBorderWidth, -mBorderWidth)
                 Dim usable As Integer = Math.Max(0, area.Width - mSplitterWidth * (ordered.Count - 1))
+                ' A panel that is not Resizable keeps its own width; the last resizable panel
+                ' takes what the others leave.
+                Dim lastResizable As Integer = -1
+                For i As Integer = 0 To ordered.Count - 1
+                    If ordered(i).Resizable Then lastResizable = i
+                Next
+                Dim fixedWidth As Integer = 0
+                For i As Integer = 0 To ordered.Count - 1
+                    If Not ordered(i).Resizable AndAlso lastResizable >= 0 Then fixedWidth += ordered(i).Width
+                Next
                 Dim x As Integer = area.Left
                 For i As Integer = 0 To ordered.Count - 1
                     Dim p As C1SplitterPanel = ordered(i)
                     Dim w As Integer
-                    If i = ordered.Count - 1 Then
-                        w = area.Right - x
+                    If Not p.Resizable AndAlso lastResizable >= 0 Then
+                        w = p.Width
+                    ElseIf i = lastResizable OrElse (lastResizable < 0 AndAlso i = ordered.Count - 1) Then
+                        w = area.Right - x - (If(i = lastResizable, fixedWidth, 0)) - mSplitterWidth * (ordered.Count - 1 - i)
                     ElseIf p.SizeRatio > 0 Then
                         w = CInt(usable * Math.Min(100.0, p.SizeRatio) / 100.0)
                     Else

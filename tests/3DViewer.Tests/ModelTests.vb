@@ -1,0 +1,92 @@
+Imports devDept.Eyeshot.Entities
+
+Public Class ModelTests
+
+    <Fact>
+    Public Sub ModelReaderReadsEverySectionOfTheSample()
+        General.PathBRANORIOapp = Sample.Folder
+        FileIO.ReadModel(Path.Combine(Sample.Folder, "temporarybackup.$"))
+
+        Assert.Equal(2, General.NSTOREY)
+        Assert.Equal("Roof", General.LEVELS(3).Name)
+        Assert.Equal(3.0!, General.LEVELS(2).Elevation)
+        Assert.True(General.Mesh2009)
+        Assert.Equal(2, General.LCASE_MAX)
+        Assert.Equal("Live load", General.BuildingModelSettings.LoadCaseLabels(2))
+        Assert.Equal("ULS 1.2G+1.5Q", General.BuildingModelSettings.LoadCombLabels(1))
+        Assert.Equal(1.5!, General.BuildingModelSettings.LoadCombFactors(1, 2))
+
+        Assert.Equal(5, General.NSlabMeshGroup)
+        Assert.Equal(2, General.SlabMeshGroups(3).nProfile)
+        Assert.Equal(10.5!, General.SlabMeshGroups(3).Profile(2).x(2))
+        Assert.Equal(4, General.NBEAM)
+        Assert.Equal(0.6!, General.BEAMS(3).depth)
+        Assert.Equal(3, General.NWALL)
+        Assert.Equal(1, General.WALLS(2).nDoorWindows)
+        Assert.Equal(0.9!, General.WALLS(2).DoorWindows(1).y0)
+        Assert.Equal(General.EndFixity.PinTop_PinBottom, General.WALLS(3).EndFixity)
+        Assert.Equal(8, General.NCOL)
+        Assert.Equal(General.Shape.Circular, General.COLUMNS(3).Shape)
+        Assert.Equal(30.0!, General.COLUMNS(2).Angle)
+        Assert.Equal(6, General.COLUMNS(4).CurveArray(1).ncorner)
+        ' A section the file lacks leaves its count 0.
+        Assert.Equal(0, General.NSLAB)
+    End Sub
+
+    <Fact>
+    Public Sub LoadBuildsOneBlockPerElementAtItsLevel()
+        Dim form = Sample.OpenForm()
+
+        For i = 1 To General.NSlabMeshGroup
+            Assert.Equal(General.SlabMeshGroups(i).LevelINDEX, CType(form.Viewport1.Blocks("SlabMeshGroup " & i), myBlock).levelIndex)
+        Next
+        For i = 1 To General.NBEAM
+            Assert.Equal(General.BEAMS(i).LevelINDEX, CType(form.Viewport1.Blocks("Beam " & i), myBlock).levelIndex)
+        Next
+        For i = 1 To General.NWALL
+            Assert.Equal(General.WALLS(i).LevelINDEX, CType(form.Viewport1.Blocks("Wall" & i), myBlock).levelIndex)
+        Next
+        For i = 1 To General.NCOL
+            Assert.Equal(General.COLUMNS(i).LevelINDEX, CType(form.Viewport1.Blocks("Column " & i), myBlock).levelIndex)
+        Next
+        ' The void group, the ribbed roof, the pin-pin wall and its door as a void.
+        Assert.Equal("void", CType(form.Viewport1.Blocks("SlabMeshGroup 2"), myBlock).Description)
+        Assert.Equal("ribbed", CType(form.Viewport1.Blocks("SlabMeshGroup 3"), myBlock).Description)
+        Assert.Equal("pin-pin", CType(form.Viewport1.Blocks("Wall3"), myBlock).Description)
+        Assert.Equal(999, form.Viewport1.Blocks("Wall1").Entities(1).GroupIndex)
+
+        ' A ground-storey column stands from level "Ground" (0) to level 1 (3).
+        Dim column = CType(form.Viewport1.Blocks("Column 1").Entities(0), Mesh)
+        Assert.Equal(0.0, column.Vertices.Min(Function(p) p.Z), 3)
+        Assert.Equal(3.0, column.Vertices.Max(Function(p) p.Z), 3)
+        form.Close()
+    End Sub
+
+    <Fact>
+    Public Sub LevelRangeShowsOnlyThoseLevels()
+        Dim form = Sample.OpenForm()
+        form.Combo2.SelectedIndex = 1
+        form.Combo3.SelectedIndex = 1
+        Sample.CallForm(form, "update_visibility", 999)
+
+        Assert.True(Sample.BlockShown(form, "Column 5"))      ' level 1
+        Assert.False(Sample.BlockShown(form, "Column 1"))     ' level 2
+        Assert.False(Sample.BlockShown(form, "Beam 3"))       ' level 0
+        Assert.True(Sample.BlockShown(form, "Wall2"))
+
+        ' Check10: the unselected levels stay shown.
+        form.Check10.Checked = True
+        Sample.CallForm(form, "update_visibility", 999)
+        Assert.True(Sample.BlockShown(form, "Column 1"))
+        form.Close()
+    End Sub
+
+    <Fact>
+    Public Sub FindSettingsColourTheFoundElement()
+        Dim form = Sample.OpenForm()
+        ' 3dViewParam.$ asks for column 2 (iFindtypeEyeshot 3).
+        Assert.Equal(Color.Red.ToArgb(), form.Viewport1.Blocks("Column 2").Entities(0).Color.ToArgb())
+        Assert.NotEqual(Color.Red.ToArgb(), form.Viewport1.Blocks("Column 1").Entities(0).Color.ToArgb())
+        form.Close()
+    End Sub
+End Class
