@@ -56,6 +56,14 @@ Partial Class Form_EyeShot3D
         plot_beams()
         plot_walls()
         plot_columns()
+        plot_inclined_columns()
+        plot_piles()
+        plot_springs()
+        If Mesh2009 Then
+            plot_soil()
+            plot_geometrylinegroups()
+        End If
+        plot_level_lines()
 
         update_color(999)
         update_visibility(999)
@@ -180,10 +188,10 @@ Partial Class Form_EyeShot3D
     End Sub
 
     ''' <summary>
-    ''' A closed solid: the plan outline (any orientation, not closed) extruded from z1 to z2, as
-    ''' one mesh of bottom, top and side faces.
+    ''' A closed solid: the plan outline (any orientation, not closed) extruded from z1 to z2, its
+    ''' top moved by (dx, dy), as one mesh of bottom, top and side faces.
     ''' </summary>
-    Private Function Prism(ByVal outline As IList(Of PointF), ByVal z1 As Single, ByVal z2 As Single) As Mesh
+    Private Function Prism(ByVal outline As IList(Of PointF), ByVal z1 As Single, ByVal z2 As Single, Optional ByVal dx As Single = 0, Optional ByVal dy As Single = 0) As Mesh
         Dim n As Integer = outline.Count
         Dim flat(n - 1) As Point3D
         For j As Integer = 0 To n - 1
@@ -194,7 +202,7 @@ Partial Class Form_EyeShot3D
         ReDim solid.Vertices(2 * n - 1)
         For j As Integer = 0 To n - 1
             solid.Vertices(j) = New Point3D(outline(j).X, outline(j).Y, z1)
-            solid.Vertices(n + j) = New Point3D(outline(j).X, outline(j).Y, z2)
+            solid.Vertices(n + j) = New Point3D(outline(j).X + dx, outline(j).Y + dy, z2)
         Next
         Dim triangles As New List(Of IndexTriangle)
         For Each t As IndexTriangle In face.Triangles

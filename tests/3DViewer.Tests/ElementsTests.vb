@@ -1,0 +1,59 @@
+Imports devDept.Eyeshot.Entities
+
+Public Class ElementsTests
+
+    <Fact>
+    Public Sub EachElementKindIsBuiltAtItsLevel()
+        Dim form = Sample.OpenForm()
+        Dim level = Function(name As String) CType(form.Viewport1.Blocks(name), myBlock).levelIndex
+
+        Assert.Equal(1, level("InclinedColumn 1"))
+        Assert.Equal(2, level("Pile 1"))
+        Assert.Equal(2, level("Spring 1"))
+        Assert.Equal(2, level("Soil 4"))               ' the slab group in contact with the soil
+        Assert.Null(form.Viewport1.Blocks("Soil 1"))   ' not in contact
+        Assert.Equal(0, level("GeometryLineGroup 2"))
+        Assert.Equal(0, level("LevelLine 3"))          ' LEVELS(3), the roof
+
+        ' The inclined column leans from (7, 8) at 3 m to (8.5, 8) at 6 m; the pile hangs 8 m.
+        Dim inclined = CType(form.Viewport1.Blocks("InclinedColumn 1").Entities(0), Mesh)
+        Assert.Equal(8.65, inclined.Vertices.Where(Function(p) p.Z > 5.9).Max(Function(p) p.X), 3)
+        Assert.Equal(6.85, inclined.Vertices.Where(Function(p) p.Z < 3.1).Min(Function(p) p.X), 3)
+        Assert.Equal(-8.0, form.Viewport1.Blocks("Pile 2").Entities(0).GetPoints().Min(Function(p) p.Z), 3)
+        form.Close()
+    End Sub
+
+    <Fact>
+    Public Sub LevelLinesFollowHeightLabels()
+        Dim form = Sample.OpenForm()
+        Assert.True(Sample.BlockShown(form, "LevelLine 2"))
+        form.Check52.Checked = False
+        Sample.CallForm(form, "update_visibility", 15)
+        Assert.False(Sample.BlockShown(form, "LevelLine 2"))
+        form.Close()
+    End Sub
+
+    <Fact>
+    Public Sub GroundFollowsShowGround()
+        Dim form = Sample.OpenForm()
+        Dim ground = CType(Sample.FormField(form, "m_ground"), Quad)
+        Assert.True(ground.Visible)
+        form.CheckBox2.Checked = False
+        Sample.CallForm(form, "update_visibility", 16)
+        Assert.False(ground.Visible)
+        form.Close()
+    End Sub
+
+    <Fact>
+    Public Sub CoreWallsTakeTheCoreColour()
+        Dim form = Sample.OpenForm()
+        Dim core = Color.FromArgb(255, CType(Sample.FormField(form, "wall_core_color"), Color))
+        form.Check33.Checked = True
+        Sample.CallForm(form, "update_color", 2, "")
+        ' Walls 1 and 2 are in the core's wall groups; wall 3 is not.
+        Assert.Equal(core, form.Viewport1.Blocks("Wall1").Entities(0).Color)
+        Assert.Equal(core, form.Viewport1.Blocks("Wall2").Entities(0).Color)
+        Assert.NotEqual(core, form.Viewport1.Blocks("Wall3").Entities(0).Color)
+        form.Close()
+    End Sub
+End Class
