@@ -5,6 +5,7 @@ Imports devDept.Geometry
 Partial Class Form_EyeShot3D
 
     Private Sub Form_EyeShot3D_Load(sender As Object, e As EventArgs) Handles Me.Load
+        BrandLocality.InitializeValue()
         LoadModelView()
     End Sub
 

@@ -405,6 +405,7 @@ Partial Module Module1
     Sub GetModelSlabMeshGroupThicknesses()
         Dim a As Single = 0
         Dim found As Integer = 0
+        If tdif_UDL Is Nothing Then tdif_UDL = New List(Of Single)
         For inx As Integer = 1 To NSlabMeshGroup
             found = 0
             a = SlabMeshGroups(inx).thickness
@@ -661,6 +662,7 @@ Partial Module Module1
     ''' it.
     ''' </summary>
     Public Sub GetColorList()
+        ReDim colorCode(20)
         colorCode(1) = 16766037
         colorCode(2) = 13553401
         colorCode(3) = 16510417
