@@ -66,6 +66,7 @@ Partial Class Form_EyeShot3D
         End If
         plot_level_lines()
 
+        FillAnimationCombos()
         update_color(999)
         update_visibility(999)
         DisplayMode()

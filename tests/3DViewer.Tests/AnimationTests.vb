@@ -1,0 +1,113 @@
+Imports devDept.Eyeshot.Entities
+
+Public Class AnimationTests
+
+    Private Shared Sub Tick(ByVal form As Form_EyeShot3D, ByVal timer As String)
+        Sample.CallForm(form, timer & "_Tick", Nothing, EventArgs.Empty)
+    End Sub
+
+    <Fact>
+    Public Sub ModeVectorMovesSlabCornerByVectorOverMaxXYZTimesAmplitude()
+        Dim form = Sample.OpenForm()
+        Assert.Equal(2, form.Combo1.Items.Count)
+        form.Combo1.SelectedIndex = 1
+        form.Check5.Checked = True
+        Tick(form, "Timer1")
+
+        ' Mode 2, node 5 (-0.5, -0.5, 3), the first corner of GL1: x 0.5, y 0.15, z -0.025;
+        ' maxXYZ 1 (the roof's x).
+        Dim a As Single = FormField(form, "maxAplitude")
+        Assert.NotEqual(0.0!, a)
+        Assert.Equal(1.0!, FormField(form, "maxXYZ"))
+        Dim corner = CType(form.Viewport1.Blocks("Slab_ModeShape1").Entities(0), Mesh).Vertices(0)
+        Assert.Equal(-0.5 + 0.5 * a, corner.X, 4)
+        Assert.Equal(-0.5 + 0.15 * a, corner.Y, 4)
+        Assert.Equal(3 - 0.025 * a, corner.Z, 4)
+        Assert.True(form.Timer1.Enabled)
+        form.Check5.Checked = False
+        form.Close()
+    End Sub
+
+    <Fact>
+    Public Sub TwoTimer1TicksGiveDifferentAmplitudesAndReplaceTheFrame()
+        Dim form = Sample.OpenForm()
+        form.Check5.Checked = True
+        Tick(form, "Timer1")
+        Dim a1 As Single = FormField(form, "maxAplitude")
+        Tick(form, "Timer1")
+        Assert.NotEqual(a1, CSng(FormField(form, "maxAplitude")))
+
+        ' One reference per mode-shape block, the building hidden, the mode shape shown.
+        Dim refs = form.Viewport1.Entities.OfType(Of BlockReference)().Select(Function(r) r.BlockName).ToList()
+        Assert.Equal(1, refs.Where(Function(n) n = "Slab_ModeShape1").Count())
+        Assert.Equal(1, refs.Where(Function(n) n = "Col_Mode_Shape 8").Count())
+        Assert.False(Sample.BlockShown(form, "Column 1"))
+        Assert.True(Sample.BlockShown(form, "Col_Mode_Shape 8"))
+        form.Check5.Checked = False
+        form.Close()
+    End Sub
+
+    <Fact>
+    Public Sub UntickingAnimateRemovesTheModeShapeAndShowsTheBuilding()
+        Dim form = Sample.OpenForm()
+        form.Check5.Checked = True
+        Tick(form, "Timer1")
+        form.Check5.Checked = False
+
+        Assert.False(form.Timer1.Enabled)
+        Assert.Null(form.Viewport1.Blocks("Slab_ModeShape1"))
+        Assert.Empty(form.Viewport1.Entities.OfType(Of BlockReference)().Where(Function(r) r.BlockName.StartsWith("Col_Mode_Shape")))
+        Assert.True(Sample.BlockShown(form, "Column 1"))
+        form.Close()
+    End Sub
+
+    <Fact>
+    Public Sub WithoutModeFilesAnimateDoesNotStart()
+        Dim folder = Path.Combine(Path.GetTempPath(), "issue10_nomodes")
+        Directory.CreateDirectory(folder)
+        For Each name In {"temporarybackup.$", "3dViewParam.$", "geometry_nodes.$"}
+            File.Copy(Path.Combine(Sample.Folder, name), Path.Combine(folder, name), True)
+        Next
+        Dim form = Sample.OpenForm(folder)
+        Assert.Equal(0, form.Combo1.Items.Count)
+        form.Check5.Checked = True
+        Assert.False(form.Timer1.Enabled)
+        form.Close()
+    End Sub
+
+    <Fact>
+    Public Sub BuildShowsOnlyTheLowestLevelAfterItsFirstTickThenGrowsToCombo4()
+        Dim form = Sample.OpenForm()
+        form.Combo4.SelectedIndex = 1
+        form.Check9.Checked = True
+        Tick(form, "Timer2")
+        Assert.True(Sample.BlockShown(form, "Column 1"))      ' level 2 (Ground)
+        Assert.False(Sample.BlockShown(form, "Column 5"))     ' level 1
+        Assert.False(Sample.BlockShown(form, "Beam 3"))       ' level 0
+
+        Tick(form, "Timer2")
+        Assert.True(Sample.BlockShown(form, "Column 5"))
+        Assert.False(Sample.BlockShown(form, "Beam 3"))
+        ' Past Combo4's level it starts again from the lowest.
+        Tick(form, "Timer2")
+        Assert.False(Sample.BlockShown(form, "Column 5"))
+        form.Check9.Checked = False
+        form.Close()
+    End Sub
+
+    <Fact>
+    Public Sub UntickingBuildRestoresTheChosenRange()
+        Dim form = Sample.OpenForm()
+        form.Combo2.SelectedIndex = 1
+        form.Check9.Checked = True
+        Tick(form, "Timer2")
+        form.Check9.Checked = False
+
+        Assert.False(form.Timer2.Enabled)
+        Assert.Equal(1, form.Combo2.SelectedIndex)
+        Assert.Equal(2, form.Combo3.SelectedIndex)
+        Assert.True(Sample.BlockShown(form, "Column 5"))
+        Assert.False(Sample.BlockShown(form, "Beam 3"))
+        form.Close()
+    End Sub
+End Class
