@@ -244,10 +244,10 @@ Partial Friend Class Form_EyeShot3D
     End Sub
 
     ''' <summary>
-    ''' Draws a force diagram between the member axis (v_btm to v_top) and the value line (p_btm to
-    ''' p_top). If the two lines cross within the value segment, the values change sign, and two
+    ''' Draws a force diagram between the value line (v_btm to v_top) and the member axis (p_btm to
+    ''' p_top). If the two lines cross within the axis segment, the values change sign, and two
     ''' triangles meeting at the crossing are drawn instead of one quad. The shape is then turned by
-    ''' angle about the value line.
+    ''' angle (radians) about the member axis.
     ''' </summary>
     Public Sub PlotColumnWallInteralForceDiagram(ByVal v_btm As Point3D, ByVal v_top As Point3D, _
                                                   ByVal p_btm As Point3D, ByVal p_top As Point3D, _

@@ -1394,14 +1394,15 @@ Module ResultShow
     End Sub
 
     ''' <summary>
-    ''' LineIndex must lie between 1 and NCTRange.
+    ''' LineIndex must lie between 1 and NCTRange. The end bands 1 and NCTRange give the colours of
+    ''' MaxV and MinV, the top and bottom bounds.
     ''' </summary>
     Public Function GetRegionColor(LineIndex As Int32) As Color
         Dim ShadeColor As Color = New Color()
         If LineIndex = NCTRange Then
-            ShadeColor = GetColor_Color((CTRange(LineIndex, 1) + MaxV) / 2)
-        ElseIf LineIndex = 1 Then
             ShadeColor = GetColor_Color((CTRange(LineIndex, 1) + MinV) / 2)
+        ElseIf LineIndex = 1 Then
+            ShadeColor = GetColor_Color((CTRange(LineIndex, 1) + MaxV) / 2)
         Else
             ' Inner bands use the colour halfway between their bound and the next lower one:
             ' bounds 4 and 3 give the colour at 3.5.

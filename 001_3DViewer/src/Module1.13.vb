@@ -10,7 +10,7 @@ Imports Plan
 
 Partial Module Module1
     ''' <summary>
-    ''' Appends to the selection every column among indices 1 to 999 whose plan x and y lie within
+    ''' Appends to the selection every column (1 to NCOL) whose plan x and y lie within
     ''' tol of a selected column. The list is 1-based, and slot 0 is never read.
     ''' </summary>
     Public Sub find_columns_aligned(ByRef Ncol_to_plot As Integer, ByRef columns_to_plot() As Integer)
@@ -43,7 +43,7 @@ Partial Module Module1
                 actual_x = COLUMNS(columns_to_plot(actual_col)).x
                 actual_y = COLUMNS(columns_to_plot(actual_col)).y
                 counter_col_NEW = 0
-                For col = 1 To 999
+                For col = 1 To NCOL
                     ' Only the column being tested against itself is skipped.
                     If col <> columns_to_plot(actual_col) Then
                         test = (Abs(actual_x - COLUMNS(col).x) <= tol And Abs(actual_y - COLUMNS(col).y) <= tol)
@@ -110,7 +110,7 @@ Partial Module Module1
                 actual_x2 = WALLS(walls_to_plot(actual_col)).x2
                 actual_y2 = WALLS(walls_to_plot(actual_col)).y2
                 counter_col_NEW = 0
-                For col = 1 To 999
+                For col = 1 To NWALL
                     If col <> walls_to_plot(actual_col) Then
                         Dim distance As Single
                         distance = get_distance_two_points(actual_x1, actual_y1, actual_x2, actual_y2)
@@ -196,7 +196,7 @@ Partial Module Module1
                 actual_x2 = COLUMNS_INCLINED(columnsInc_to_plot(actual_col)).x2
                 actual_y2 = COLUMNS_INCLINED(columnsInc_to_plot(actual_col)).y2
                 counter_col_NEW = 0
-                For col = 1 To 999
+                For col = 1 To NCOL_INCLINED
                     If col <> columnsInc_to_plot(actual_col) Then
                         test = (Abs(actual_x1 - COLUMNS_INCLINED(col).x2) <= tol And Abs(actual_y1 - COLUMNS_INCLINED(col).y2) <= tol) OrElse (Abs(actual_x2 - COLUMNS_INCLINED(col).x1) <= tol And Abs(actual_y2 - COLUMNS_INCLINED(col).y1) <= tol)
                         If test = True Then

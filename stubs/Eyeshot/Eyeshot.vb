@@ -122,6 +122,21 @@ Namespace devDept.Eyeshot
             MyBase.Add(entity)
         End Sub
 
+        ''' <summary>Adds the entity on the layer of that index.</summary>
+        Public Overloads Sub Add(entity As Entity, layerIndex As Integer)
+            If entity IsNot Nothing Then entity.LayerIndex = layerIndex
+            MyBase.Add(entity)
+        End Sub
+
+        ''' <summary>Adds the entity on the layer of that index with its own colour (ColorMethod becomes byEntity).</summary>
+        Public Overloads Sub Add(entity As Entity, layerIndex As Integer, color As Color)
+            Add(entity, layerIndex)
+            If entity IsNot Nothing Then
+                entity.Color = color
+                entity.ColorMethod = colorMethodType.byEntity
+            End If
+        End Sub
+
         Public Sub ClearSelection()
             For Each e In Me
                 If e IsNot Nothing Then e.Selected = False

@@ -1,0 +1,102 @@
+Imports devDept.Eyeshot.Entities
+Imports devDept.Geometry
+
+Public Class DiagramsTests
+
+    ''' <summary>The entities on the diagrams' layer.</summary>
+    Private Shared Function Diagrams(ByVal form As Form_EyeShot3D) As List(Of Entity)
+        Return form.Viewport1.Entities.Where(Function(e) e.LayerIndex = General.Layer_InternalForceDiagram).ToList()
+    End Function
+
+    ''' <summary>The sample's found column 2 and column 6 above it, with Mx alone ticked (load case 1).</summary>
+    Private Shared Function OpenWithMxOnly() As Form_EyeShot3D
+        Dim form = Sample.OpenForm()
+        form.InputCheckBox3.Checked = False
+        Return form
+    End Function
+
+    <Fact>
+    Public Sub ViewParameter3OpensTheGroupWithTheDetailCaseDiagrams()
+        Dim form = Sample.OpenForm()
+        Assert.True(form.InputGroupHeader3.Collapsed)
+        Assert.Empty(Diagrams(form))
+        form.Close()
+
+        General.ShowInternalForcesDiagram = True
+        Try
+            form = Sample.OpenForm()
+            Application.DoEvents()
+            Assert.False(form.InputGroupHeader3.Collapsed)
+            Assert.NotEmpty(Diagrams(form))
+            form.Close()
+        Finally
+            General.ShowInternalForcesDiagram = False
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub MomentChangingSignGivesTwoTrianglesMeetingAtMidHeight()
+        ' column1.$: column 2 (level Ground, 0 to 3 m) has Mx 10 at the bottom and -10 at the top.
+        Dim form = OpenWithMxOnly()
+        Dim triangles = Diagrams(form).OfType(Of Triangle)().ToList()
+        Assert.Equal(2, triangles.Count)
+        For Each t In triangles
+            Assert.Equal(10.0, t.Vertices(2).X, 3)
+            Assert.Equal(0.0, t.Vertices(2).Y, 3)
+            Assert.Equal(1.5, t.Vertices(2).Z, 3)
+        Next
+        form.Close()
+    End Sub
+
+    <Fact>
+    Public Sub SingleSignMomentGivesOneQuad()
+        ' Column 6 (Level_1, 3 to 6 m), found through column 2 at the same plan position: Mx 8 and 4.
+        Dim form = OpenWithMxOnly()
+        Dim quad = Assert.Single(Diagrams(form).OfType(Of Quad)())
+        Assert.Equal(3.0, quad.Vertices.Min(Function(p) p.Z), 3)
+        Assert.Equal(6.0, quad.Vertices.Max(Function(p) p.Z), 3)
+        ' The value line is 8/10 of the widest diagram (InputTrackBar2 5 x 0.2 m) off the axis at the bottom.
+        Assert.Equal(0.8, Point3D.Distance(quad.Vertices(0), quad.Vertices(1)), 3)
+        form.Close()
+    End Sub
+
+    <Fact>
+    Public Sub UntickedVxDrawsNothingForVx()
+        Dim form = OpenWithMxOnly()
+        form.InputCheckBox1.Checked = False
+        form.InputCheckBox4.Checked = True
+        Assert.NotEmpty(Diagrams(form))
+        form.InputCheckBox4.Checked = False
+        Assert.Empty(Diagrams(form))
+        form.Close()
+    End Sub
+
+    <Fact>
+    Public Sub WallStressMeshTakesTheTopColourAtItsLargestSigmaY()
+        Dim form = Sample.OpenForm()
+        form.InputCheckBox9.Checked = True
+        form.ResultTypeCombo.SelectedIndex = 1
+        Assert.True(form.SigmaYYRadioButton.Checked)
+        ' Wall 1 holds the largest sigma-y of load case 1 (0.4 MPa, w08f.$).
+        Dim mesh = Diagrams(form).OfType(Of Mesh)().Single(Function(m) CStr(m.EntityData) = "w1")
+        Dim sigmaY = General.WALLS(1).Vertices.Skip(1).Select(Function(v) v.sigmay(1)).ToList()
+        Assert.Equal(0.4!, sigmaY.Max())
+        Dim vertex = CType(mesh.Vertices(sigmaY.IndexOf(sigmaY.Max())), PointRGB)
+        Dim top = ResultShow.GetRegionColor(1)
+        Assert.Equal(top.ToArgb(), Color.FromArgb(vertex.R, vertex.G, vertex.B).ToArgb())
+        Assert.Equal(255, CInt(vertex.R))
+        form.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ValuesAboveAUsersNarrowerMaxTakeTheTopColour()
+        ColorRange.SetColorPalet()
+        ' The data reach 5; the user's range is 0 to 2, so 5 lies above the top bound.
+        ResultShow.MinV = 0
+        ResultShow.MaxV = 2
+        ResultShow.getColorRange(ResultShow.MinV, ResultShow.MaxV)
+        Assert.True(5 > ResultShow.CTRange(1, 1))
+        Assert.Equal(ColorRange.GetColor_Color(2).ToArgb(), ResultShow.GetRegionColor(1).ToArgb())
+        Assert.Equal(ColorRange.GetColor_Color(0).ToArgb(), ResultShow.GetRegionColor(ResultShow.NCTRange).ToArgb())
+    End Sub
+End Class
