@@ -67,6 +67,7 @@ Partial Class Form_EyeShot3D
         plot_level_lines()
 
         FillAnimationCombos()
+        LoadInternalForcesDiagrams()
         update_color(999)
         update_visibility(999)
         DisplayMode()
