@@ -73,7 +73,7 @@ Partial Class Form_EyeShot3D
                 End If
 
 
-                If Not (m_SWC_label.Length <= 1 AndAlso Not m_SWC_label(1) Is Nothing) Then
+                If Not (m_SWC_label.Length <> 1 AndAlso Not m_SWC_label(1) Is Nothing) Then
                     ' The SWC labels are cleared here whether or not Check32 is ticked. They are
                     ' redrawn only when Check33 is ticked.
                     For k = 1 To m_SWC_label.Length - 1
