@@ -11,11 +11,12 @@ Partial Class Form_EyeShot3D
     Private ReadOnly labelFont As New Font("Tahoma", 7.25)
 
     ''' <summary>
-    ''' A label of the view: white text on the element's colour, on a short leader above the
-    ''' point, with the level update_visibility filters it by; added to Viewport1.Labels.
+    ''' A label of the view: white text (black on a light colour) on the element's colour, on a
+    ''' short leader above the point, with the level update_visibility filters it by; added to
+    ''' Viewport1.Labels.
     ''' </summary>
     Private Function AddLabel(ByVal x As Single, ByVal y As Single, ByVal z As Single, ByVal text As String, ByVal levelIndex As Integer, ByVal fill As Color) As myLeaderAndText
-        Dim label As New myLeaderAndText(New Point3D(x, y, z), text, labelFont, Color.White, New Vector2D(0, 10))
+        Dim label As New myLeaderAndText(New Point3D(x, y, z), text, labelFont, If(fill.GetBrightness() > 0.6, Color.Black, Color.White), New Vector2D(0, 10))
         label.levelIndex = levelIndex
         label.Fill = True
         label.FillColor = fill
@@ -178,13 +179,13 @@ Partial Class Form_EyeShot3D
         error_message = ""
     End Sub
 
-    ''' <summary>Tendon labels at the middle of each tendon, on the slab.</summary>
+    ''' <summary>Tendon labels at the first end of each tendon, on the slab.</summary>
     Private Sub plot_tendons_label(ByRef error_message As String)
         m_tendon_label = NewLabels(m_tendon_label, NTENDON)
         Dim level As Integer = TendonLevel()
         For k As Integer = 1 To NTENDON
             error_message = "Tendon label " & k
-            m_tendon_label(k) = AddLabel((TENDONS(k).x1 + TENDONS(k).x2) / 2, (TENDONS(k).y1 + TENDONS(k).y2) / 2, LevelElevation(level), TENDONS(k).label, level, tendon_color)
+            m_tendon_label(k) = AddLabel(TENDONS(k).x1, TENDONS(k).y1, LevelElevation(level), TENDONS(k).label, level, tendon_color)
         Next
         error_message = ""
     End Sub
