@@ -56,6 +56,21 @@ Partial Class Form_EyeShot3D
     End Sub
 
     ''' <summary>
+    ''' One block per brace: a line from its first end on its level to its second end on the level
+    ''' FloorsAbove storeys up (get_bracing_height_storey).
+    ''' </summary>
+    Private Sub plot_bracings()
+        For i As Integer = 1 To NBRACING
+            Dim tt, z1, z2 As Single
+            get_bracing_height_storey(i, tt, z1, z2)
+            b_br(i) = New myBlock
+            b_br(i).levelIndex = BRACINGS(i).LevelINDEX
+            b_br(i).Entities.Add(New Line(BRACINGS(i).x1, BRACINGS(i).y1, z1, BRACINGS(i).x2, BRACINGS(i).y2, z2))
+            AddBlock("Bracing " & i, b_br(i))
+        Next
+    End Sub
+
+    ''' <summary>
     ''' One block per slab mesh group in contact with the soil: a layer of soil 0.3 deep under the
     ''' slab.
     ''' </summary>

@@ -60,6 +60,7 @@ Partial Class Form_EyeShot3D
         plot_inclined_columns()
         plot_piles()
         plot_springs()
+        plot_bracings()
         If Mesh2009 Then
             plot_soil()
             plot_geometrylinegroups()
@@ -68,6 +69,7 @@ Partial Class Form_EyeShot3D
 
         FillAnimationCombos()
         LoadInternalForcesDiagrams()
+        SetLoadSizes()
         update_color(999)
         update_visibility(999)
         DisplayMode()

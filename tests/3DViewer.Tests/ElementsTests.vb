@@ -10,6 +10,7 @@ Public Class ElementsTests
         Assert.Equal(1, level("InclinedColumn 1"))
         Assert.Equal(2, level("Pile 1"))
         Assert.Equal(2, level("Spring 1"))
+        Assert.Equal(2, level("Bracing 1"))
         Assert.Equal(2, level("Soil 4"))               ' the slab group in contact with the soil
         Assert.Null(form.Viewport1.Blocks("Soil 1"))   ' not in contact
         Assert.Equal(0, level("GeometryLineGroup 2"))
@@ -20,6 +21,9 @@ Public Class ElementsTests
         Assert.Equal(8.65, inclined.Vertices.Where(Function(p) p.Z > 5.9).Max(Function(p) p.X), 3)
         Assert.Equal(6.85, inclined.Vertices.Where(Function(p) p.Z < 3.1).Min(Function(p) p.X), 3)
         Assert.Equal(-8.0, form.Viewport1.Blocks("Pile 2").Entities(0).GetPoints().Min(Function(p) p.Z), 3)
+        ' The brace spans one storey: from (5, 8) at 0 m to (10, 8) at 3 m.
+        Dim brace = CType(form.Viewport1.Blocks("Bracing 1").Entities(0), Line)
+        Assert.Equal(3.0, brace.EndPoint.Z - brace.StartPoint.Z, 3)
         form.Close()
     End Sub
 
