@@ -1,0 +1,113 @@
+Imports devDept.Eyeshot.Entities
+Imports devDept.Geometry
+
+Public Class DeformedTests
+
+    ''' <summary>Row (1-based, levels from the top) of load case 1 in the sample's displ.$: dx, dy, dz.</summary>
+    Private Function Displacement(ByVal row As Integer) As Double()
+        Dim words = File.ReadAllLines(Path.Combine(Sample.Folder, "displ.$"))(1 + row).Split(","c)
+        Return {Val(words(1)), Val(words(2)), Val(words(3))}
+    End Function
+
+    Private Function Tick(ByVal form As Form_EyeShot3D) As Single
+        form.CheckBox1.Checked = True
+        Return CSng(Sample.FormField(form, "scale_factor"))
+    End Function
+
+    <Fact>
+    Public Sub DeformedTriangleVertexMovesByDisplacementTimesScale()
+        Dim form = Sample.OpenForm()
+        Dim scale = Tick(form)
+        Assert.True(scale > 0)
+
+        ' Element 3 of mesh01.$ (Level_1 = LEVELS(2)) is nodes 1 2 12; node 12 lies at (5, 0) and
+        ' is row StartingNodalPointNo 15 + 12 - 1 = 26 of displ.$.
+        Dim d = Displacement(26)
+        Assert.NotEqual(0.0, d(2))
+        Dim triangle = CType(CType(Sample.FormField(form, "b_slab_deformed_triangle"), myBlock())(2).Entities(2), Triangle)
+        Assert.Equal(5 + d(0) * scale, triangle.Vertices(2).X, 4)
+        Assert.Equal(0 + d(1) * scale, triangle.Vertices(2).Y, 4)
+        Assert.Equal(3 + d(2) * scale, triangle.Vertices(2).Z, 4)
+        Assert.True(Sample.BlockShown(form, "Deformed slab 2"))
+        Assert.False(Sample.BlockShown(form, "SlabMeshGroup 1"))
+        form.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ColumnJoinsTheMovedNodesAtItsEnds()
+        Dim form = Sample.OpenForm()
+        Dim scale = Tick(form)
+        ' Column 5 (Level_1, at (0, 0)) stands on node 10 of Level_1 (row 24) and reaches node 9
+        ' of the roof (row 9).
+        Dim column = CType(form.Viewport1.Blocks("Deformed column 5").Entities(0), Line)
+        Dim bottom = Displacement(24), top = Displacement(9)
+        Assert.Equal(bottom(0) * scale, column.StartPoint.X, 4)
+        Assert.Equal(3 + bottom(2) * scale, column.StartPoint.Z, 4)
+        Assert.Equal(top(0) * scale, column.EndPoint.X, 4)
+        Assert.Equal(6 + top(2) * scale, column.EndPoint.Z, 4)
+        form.Close()
+    End Sub
+
+    <Fact>
+    Public Sub DriftOutlineMovesByTheLevelsDrift()
+        Dim form = Sample.OpenForm()
+        Dim scale = Tick(form)
+        form.RadioButton14.Checked = True
+
+        ' hdispl00.$ (the roof, LEVELS(3)), load case 1: the largest corner drifts are 0.0044 in X
+        ' and 0.0022 in Y.
+        Dim moved = CType(form.Viewport1.Blocks("Drift outline 3").Entities(0), LinearPath)
+        Dim wire = CType(form.Viewport1.Blocks("Undeformed slab 3").Entities(0), LinearPath)
+        Assert.Equal(0.0044 * scale, moved.Vertices(0).X - wire.Vertices(0).X, 4)
+        Assert.Equal(0.0022 * scale, moved.Vertices(0).Y - wire.Vertices(0).Y, 4)
+        Assert.Equal(wire.Vertices(0).Z, moved.Vertices(0).Z, 4)
+        Assert.True(Sample.BlockShown(form, "Drift outline 3"))
+        Assert.False(Sample.BlockShown(form, "Deformed slab 3"))
+        form.Close()
+    End Sub
+
+    <Fact>
+    Public Sub UntickingTheUndeformedShapeHidesTheWireframe()
+        Dim form = Sample.OpenForm()
+        Tick(form)
+        form.CheckBox8.Checked = True
+        Assert.True(Sample.BlockShown(form, "Undeformed column 1"))
+        Assert.True(Sample.BlockShown(form, "Undeformed slab 2"))
+
+        form.CheckBox8.Checked = False
+        Assert.False(Sample.BlockShown(form, "Undeformed column 1"))
+        Assert.False(Sample.BlockShown(form, "Undeformed slab 2"))
+        Assert.True(Sample.BlockShown(form, "Deformed column 1"))
+        form.Close()
+    End Sub
+
+    <Fact>
+    Public Sub UntickingDeformedShowsTheBuildingAgain()
+        Dim form = Sample.OpenForm()
+        Tick(form)
+        Assert.False(Sample.BlockShown(form, "Column 1"))
+
+        form.CheckBox1.Checked = False
+        Assert.True(Sample.BlockShown(form, "Column 1"))
+        Assert.False(Sample.BlockShown(form, "Deformed column 1"))
+        Assert.False(Sample.BlockShown(form, "Deformed slab 1"))
+        form.Close()
+    End Sub
+
+    <Fact>
+    Public Sub WithoutDisplacementsNothingIsBuilt()
+        Dim folder = Path.Combine(Path.GetTempPath(), "deformed_" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(folder)
+        For Each name In {"temporarybackup.$", "3dViewParam.$"}
+            File.Copy(Path.Combine(Sample.Folder, name), Path.Combine(folder, name))
+        Next
+        Dim form = Sample.OpenForm(folder)
+        Tick(form)
+        Assert.Null(form.Viewport1.Blocks("Deformed column 1"))
+
+        form.CheckBox1.Checked = False
+        Assert.True(Sample.BlockShown(form, "Column 1"))
+        form.Close()
+        Directory.Delete(folder, True)
+    End Sub
+End Class
