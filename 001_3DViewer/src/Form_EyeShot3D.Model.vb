@@ -57,6 +57,7 @@ Partial Class Form_EyeShot3D
         plot_walls()
         plot_columns()
 
+        SetupResultsGroup()
         update_color(999)
         update_visibility(999)
         DisplayMode()

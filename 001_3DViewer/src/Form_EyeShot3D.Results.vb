@@ -21,10 +21,10 @@ Module ResultShow
     ''' </summary>
     Public CTRange(NCTRange, 2) As Single
     ''' <summary>
-    ''' SurfaceLayer is the viewport layer that ClearColorSurfaceLayer empties; 0 turns clearing
-    ''' off.
+    ''' SurfaceLayer is the viewport layer that ReadNodeRGB adds the contours to and
+    ''' ClearColorSurfaceLayer empties; 0 turns clearing off.
     ''' </summary>
-    Public SurfaceLayer As Int32 = 0
+    Public SurfaceLayer As Int32 = 1
     Public ShowColorResults As Int32 = 0
 
     ''' <summary>
@@ -1056,7 +1056,9 @@ Module ResultShow
                     Dim S As Single
                     If loadpatternType = 0 Then
                         For lc = 1 To LCASE_MAX
-                            aline = sr.ReadLine()
+                            Do
+                                aline = sr.ReadLine()
+                            Loop Until aline.StartsWith("Load")
                             ' Removing the prefix turns "Load Case 3" into " 3", and Val ignores
                             ' the leading space.
                             If Trim(aline).StartsWith("Load Case") Then
@@ -1077,7 +1079,7 @@ Module ResultShow
                                         S = CSng(Val(TotalWords(n)))
                                         myList.Add(S / 1000) 'bending moment change on 30/10/2019
                                     Next
-                                Loop While True
+                                Loop While j < LEVELS(storey).NNode
                                 Exit For
                             End If
                         Next
@@ -1087,7 +1089,9 @@ Module ResultShow
                             If Trim(aline).StartsWith("Load Combination") Then Exit Do
                         Loop While True
                         For lcLoadsTypeCombo = 1 To LCASE_MAX
-                            If lcLoadsTypeCombo > 1 Then aline = sr.ReadLine()
+                            Do While lcLoadsTypeCombo > 1 AndAlso Not aline.StartsWith("Load")
+                                aline = sr.ReadLine()
+                            Loop
                             If Trim(aline).StartsWith("Load Combination") Then
                                 aline = aline.Remove(0, "Load Combination".Length)
                             End If
@@ -1104,7 +1108,7 @@ Module ResultShow
                                         S = CSng(Val(TotalWords(n)))
                                         myList.Add(S / 1000) 'bending moment change on 30/10/2019
                                     Next
-                                Loop While True
+                                Loop While j < LEVELS(storey).NNode
                                 Exit For
                             End If
                         Next
@@ -1209,6 +1213,8 @@ Module ResultShow
                     Dim NNODE As Int32 = LEVELS(storey).NNode
                     Dim mesh1 As New Mesh
                     mesh1.NormalAveragingMode = Mesh.normalAveragingType.Averaged
+                    mesh1.LayerIndex = SurfaceLayer
+                    mesh1.EntityData = LEVELS(storey).Elevation
                     Dim myPointRGBList1 As New List(Of PointRGB)(NNODE)
                     aline = ""
                     ' Advances to the "Level n: ..." header for this storey. The header is split
@@ -1227,7 +1233,9 @@ Module ResultShow
                     Loop While True
                     If loadpatternType = 0 Then
                         For lc = 1 To LCASE_MAX
-                            aline = sr.ReadLine()
+                            Do
+                                aline = sr.ReadLine()
+                            Loop Until aline.StartsWith("Load")
                             If Trim(aline).StartsWith("Load Case") Then
                                 aline = aline.Remove(0, "Load Case".Length)
                             End If
@@ -1235,8 +1243,8 @@ Module ResultShow
                                 Dim j = 0
                                 Do
                                     aline = sr.ReadLine()
-                                    ' Any line beginning with "Load" ends the value block, because
-                                    ' the next case or combination header follows directly.
+                                    ' The value block ends after the level's NNode values, or at a
+                                    ' line beginning with "Load" when the case has no values.
                                     If aline.StartsWith("Load") Then Exit Do
                                     Dim TotalWords() As String
                                     Dim delimiters() As Char = {","}
@@ -1268,7 +1276,7 @@ Module ResultShow
                                             myPointRGBList1.Add(New PointRGB(x, y, S, rgbcolor1.R, rgbcolor1.G, rgbcolor1.B))
                                         End If
                                     Next
-                                Loop While True
+                                Loop While j < LEVELS(storey).NNode
                                 Dim myTriangleList01 As New List(Of devDept.Geometry.SmoothTriangle)(NELEMENT)
                                 For i = 1 To NELEMENT
                                     ' ELM_NODE holds 1-based node numbers, while the vertex array
@@ -1297,9 +1305,11 @@ Module ResultShow
                             If Trim(aline).StartsWith("Load Combination") Then Exit Do
                         Loop While True
                         For lcLoadsTypeCombo = 1 To LCASE_MAX
-                            ' From the second pass on, the next header is read here. The first
-                            ' pass reuses the line found above.
-                            If lcLoadsTypeCombo > 1 Then aline = sr.ReadLine()
+                            ' From the second pass on, the lines up to the next header are read
+                            ' here. The first pass reuses the line found above.
+                            Do While lcLoadsTypeCombo > 1 AndAlso Not aline.StartsWith("Load")
+                                aline = sr.ReadLine()
+                            Loop
                             If Trim(aline).StartsWith("Load Combination") Then
                                 aline = aline.Remove(0, "Load Combination".Length)
                             End If
@@ -1328,7 +1338,7 @@ Module ResultShow
                                             myPointRGBList1.Add(New PointRGB(x, y, S, rgbcolor1.R, rgbcolor1.G, rgbcolor1.B))
                                         End If
                                     Next
-                                Loop While True
+                                Loop While j < LEVELS(storey).NNode
                                 Dim myTriangleList01 As New List(Of devDept.Geometry.SmoothTriangle)(NELEMENT)
                                 For i = 1 To NELEMENT
                                     Dim n1 = ELM_NODE(i, 1) - 1
@@ -1399,9 +1409,9 @@ Module ResultShow
     Public Function GetRegionColor(LineIndex As Int32) As Color
         Dim ShadeColor As Color = New Color()
         If LineIndex = NCTRange Then
-            ShadeColor = GetColor_Color((CTRange(LineIndex, 1) + MaxV) / 2)
-        ElseIf LineIndex = 1 Then
             ShadeColor = GetColor_Color((CTRange(LineIndex, 1) + MinV) / 2)
+        ElseIf LineIndex = 1 Then
+            ShadeColor = GetColor_Color((CTRange(LineIndex, 1) + MaxV) / 2)
         Else
             ' Inner bands use the colour halfway between their bound and the next lower one:
             ' bounds 4 and 3 give the colour at 3.5.

@@ -263,8 +263,9 @@ Partial Friend Class Form_EyeShot3D
 
     ''' <summary>
     ''' This field is Public, unlike most of the state here, so other classes can read or change it.
+    ''' True until the Load has run, so handlers raised while the designer sets the controls return.
     ''' </summary>
-    Public FormLoading As Boolean
+    Public FormLoading As Boolean = True
 
     Dim TendonShow_Error As Boolean
 
