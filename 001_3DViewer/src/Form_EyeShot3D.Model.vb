@@ -70,6 +70,7 @@ Partial Class Form_EyeShot3D
         FillAnimationCombos()
         LoadInternalForcesDiagrams()
         SetLoadSizes()
+        SetupResultsGroup()
         update_color(999)
         update_visibility(999)
         DisplayMode()
