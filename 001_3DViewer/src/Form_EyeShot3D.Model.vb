@@ -66,6 +66,9 @@ Partial Class Form_EyeShot3D
             plot_geometrylinegroups()
         End If
         plot_level_lines()
+        Dim error_message As String = ""
+        If programType = 3 Then plot_tendons(error_message)
+        If Check52.Checked Then plot_level_label(error_message)
 
         FillAnimationCombos()
         LoadInternalForcesDiagrams()

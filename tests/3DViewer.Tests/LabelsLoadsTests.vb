@@ -17,14 +17,6 @@ Public Class LabelsLoadsTests
     <Fact>
     Public Sub EachElementLabelRoutineGivesOneLabelPerElementWithItsText()
         Dim form = Sample.OpenForm()
-        ' The sample has none of these; one of each.
-        General.NPiles = 1 : ReDim General.PILES(1) : General.PILES(1).label = "PI1" : General.PILES(1).Length = 6
-        General.NSPRING = 1 : ReDim General.SPRINGS(1) : General.SPRINGS(1).label = "K1"
-        General.NBRACING = 1 : ReDim General.BRACINGS(1) : General.BRACINGS(1).label = "BR1" : General.BRACINGS(1).LevelINDEX = 2 : General.BRACINGS(1).FloorsAbove = 1
-        General.NCOL_INCLINED = 1 : ReDim General.COLUMNS_INCLINED(1) : General.COLUMNS_INCLINED(1).GeneralProperty.label = "CI1" : General.COLUMNS_INCLINED(1).GeneralProperty.LevelINDEX = 1
-        General.nSWC = 1 : ReDim General.SWC(1) : General.SWC(1).Label = "Core1" : General.SWC(1).ncorner = 4
-        General.SWC(1).x = {0, 0, 2, 2, 0} : General.SWC(1).y = {0, 6, 6, 8, 8}
-
         For Each routine In {"plot_slabs_label", "plot_beams_label", "plot_walls_label", "plot_bracings_label", "plot_SWC_labels", "plot_columns_label",
                              "plot_inclined_columns_label", "plot_piles_label", "plot_springs_label", "plot_tendons_label", "plot_supportline_label", "plot_level_label"}
             Sample.CallForm(form, routine, "")
@@ -36,8 +28,8 @@ Public Class LabelsLoadsTests
         AssertLabels(form, "m_br_label", {"BR1"})
         AssertLabels(form, "m_SWC_label", {"Core1"})
         AssertLabels(form, "m_col_label", General.COLUMNS.Skip(1).Select(Function(c) c.label))
-        AssertLabels(form, "m_col_inc_label", {"CI1"})
-        AssertLabels(form, "m_pile_label", {"PI1"})
+        AssertLabels(form, "m_col_inc_label", {"IC1"})
+        AssertLabels(form, "m_pile_label", {"P1", "P2"})
         AssertLabels(form, "m_spring_label", {"K1"})
         AssertLabels(form, "m_tendon_label", {"T1", "T2"})
         AssertLabels(form, "m_supportline_label", {"SL1", "SL2"})

@@ -65,9 +65,9 @@ Public Class ModelTests
     <Fact>
     Public Sub LevelRangeShowsOnlyThoseLevels()
         Dim form = Sample.OpenForm()
+        ' The combos' handler updates colours and visibility.
         form.Combo2.SelectedIndex = 1
         form.Combo3.SelectedIndex = 1
-        Sample.CallForm(form, "update_visibility", 999)
 
         Assert.True(Sample.BlockShown(form, "Column 5"))      ' level 1
         Assert.False(Sample.BlockShown(form, "Column 1"))     ' level 2
@@ -76,7 +76,6 @@ Public Class ModelTests
 
         ' Check10: the unselected levels stay shown.
         form.Check10.Checked = True
-        Sample.CallForm(form, "update_visibility", 999)
         Assert.True(Sample.BlockShown(form, "Column 1"))
         form.Close()
     End Sub
