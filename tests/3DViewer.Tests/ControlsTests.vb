@@ -31,7 +31,7 @@ Public Class ControlsTests
         Assert.True(form.DataGridView1.Visible)
         Assert.Equal({"0.150", "0.200", "0.250", "Ribbed"}, form.DataGridView1.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(0).Value)).ToArray())
         Dim row020 = form.DataGridView1.Rows(1).Cells(1).Style.BackColor
-        Assert.Equal(Color.FromArgb(255, row020).ToArgb(), Color.FromArgb(255, form.Viewport1.Blocks("SlabMeshGroup 1").Entities(0).Color).ToArgb())
+        Assert.Equal(Color.FromArgb(255, row020).ToArgb(), Color.FromArgb(255, form.Viewport1.Blocks("SlabMeshGroup 2").Entities(0).Color).ToArgb())
         form.CheckBox13.Checked = False
         Assert.False(form.DataGridView1.Visible)
         form.Close()

@@ -29,7 +29,7 @@ Public Class DeformedTests
         Assert.Equal(0 + d(1) * scale, triangle.Vertices(2).Y, 4)
         Assert.Equal(3 + d(2) * scale, triangle.Vertices(2).Z, 4)
         Assert.True(Sample.BlockShown(form, "Deformed slab 2"))
-        Assert.False(Sample.BlockShown(form, "SlabMeshGroup 1"))
+        Assert.False(Sample.BlockShown(form, "SlabMeshGroup 2"))
         form.Close()
     End Sub
 

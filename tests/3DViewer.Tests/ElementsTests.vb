@@ -11,7 +11,7 @@ Public Class ElementsTests
         Assert.Equal(2, level("Pile 1"))
         Assert.Equal(2, level("Spring 1"))
         Assert.Equal(2, level("Bracing 1"))
-        Assert.Equal(2, level("Soil 4"))               ' the slab group in contact with the soil
+        Assert.Equal(2, level("Soil 5"))               ' the slab group in contact with the soil
         Assert.Null(form.Viewport1.Blocks("Soil 1"))   ' not in contact
         Assert.Equal(0, level("GeometryLineGroup 2"))
         Assert.Equal(0, level("LevelLine 3"))          ' LEVELS(3), the roof

@@ -61,9 +61,9 @@ Public Class LabelsLoadsTests
         Assert.Equal({"3", "5"}, Labels(form, "m_AL_label").Skip(1).Select(Function(l) l.Text).ToArray())
         ' One per slab mesh group and load case with a pressure, in slab order.
         Dim pp = Labels(form, "m_PP_label")
-        Assert.Equal({"2.5", "3", "1.5", "2", "4"}, pp.Skip(1).Select(Function(l) l.Text).ToArray())
+        Assert.Equal({"1.5", "2", "2.5", "3", "4"}, pp.Skip(1).Select(Function(l) l.Text).ToArray())
         Assert.Equal({1, 2, 1, 2, 2}, pp.Skip(1).Select(Function(l) l.loadCaseNo).ToArray())
-        Assert.Equal({0, 0}, {CType(Sample.FormField(form, "b_PP"), myBlock())(3).levelIndex, pp(3).levelIndex})
+        Assert.Equal({0, 0}, {CType(Sample.FormField(form, "b_PP"), myBlock())(1).levelIndex, pp(1).levelIndex})
         form.Close()
     End Sub
 

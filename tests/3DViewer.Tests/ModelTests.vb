@@ -17,8 +17,8 @@ Public Class ModelTests
         Assert.Equal(1.5!, General.BuildingModelSettings.LoadCombFactors(1, 2))
 
         Assert.Equal(5, General.NSlabMeshGroup)
-        Assert.Equal(2, General.SlabMeshGroups(3).nProfile)
-        Assert.Equal(10.5!, General.SlabMeshGroups(3).Profile(2).x(2))
+        Assert.Equal(2, General.SlabMeshGroups(1).nProfile)
+        Assert.Equal(10.5!, General.SlabMeshGroups(1).Profile(2).x(2))
         Assert.Equal(4, General.NBEAM)
         Assert.Equal(0.6!, General.BEAMS(3).depth)
         Assert.Equal(3, General.NWALL)
@@ -50,8 +50,8 @@ Public Class ModelTests
             Assert.Equal(General.COLUMNS(i).LevelINDEX, CType(form.Viewport1.Blocks("Column " & i), myBlock).levelIndex)
         Next
         ' The void group, the ribbed roof, the pin-pin wall and its door as a void.
-        Assert.Equal("void", CType(form.Viewport1.Blocks("SlabMeshGroup 2"), myBlock).Description)
-        Assert.Equal("ribbed", CType(form.Viewport1.Blocks("SlabMeshGroup 3"), myBlock).Description)
+        Assert.Equal("void", CType(form.Viewport1.Blocks("SlabMeshGroup 3"), myBlock).Description)
+        Assert.Equal("ribbed", CType(form.Viewport1.Blocks("SlabMeshGroup 1"), myBlock).Description)
         Assert.Equal("pin-pin", CType(form.Viewport1.Blocks("Wall3"), myBlock).Description)
         Assert.Equal(999, form.Viewport1.Blocks("Wall1").Entities(1).GroupIndex)
 
