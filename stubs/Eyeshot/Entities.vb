@@ -26,7 +26,6 @@ Namespace devDept.Eyeshot.Entities
         Public Property LayerIndex As Integer
         Public Property LayerName As String
         Public Property EntityData As Object
-        Public Property LineWeight As Single = 1.0F
 
         ''' <summary>The entity's points (array slots may be Nothing). The same object may appear twice.</summary>
         Public MustOverride Function GetPoints() As Point3D()
@@ -398,39 +397,8 @@ Namespace devDept.Eyeshot.Entities
         End Function
     End Class
 
-    ''' <summary>A curve made of other curves (lines, polylines).</summary>
+    ''' <summary>Curves; the program only intersects lines with it.</summary>
     Public Class CompositeCurve
-        Inherits Entity
-
-        Public ReadOnly Property CurveList As New List(Of Entity)
-
-        Public Sub New()
-        End Sub
-
-        Public Sub New(ParamArray curves() As Entity)
-            If curves IsNot Nothing Then CurveList.AddRange(curves)
-        End Sub
-
-        Public Overrides Function GetPoints() As Point3D()
-            Dim all As New List(Of Point3D)
-            For Each c In CurveList
-                If c IsNot Nothing Then all.AddRange(c.GetPoints())
-            Next
-            Return all.ToArray()
-        End Function
-
-        Public Overrides Function GetSegments() As List(Of Integer())
-            Dim result As New List(Of Integer())
-            Dim offset = 0
-            For Each c In CurveList
-                If c Is Nothing Then Continue For
-                For Each s In c.GetSegments()
-                    result.Add(New Integer() {s(0) + offset, s(1) + offset})
-                Next
-                offset += c.GetPoints().Length
-            Next
-            Return result
-        End Function
 
         ''' <summary>Intersection of the two infinite lines through l1 and l2, both projected onto
         ''' the plane. Returns False (and leaves inters) when they are parallel or degenerate.

@@ -236,7 +236,6 @@ Namespace devDept.Eyeshot
         Public Property Min As Double = 0
         Public Property Title As String = ""
         Public Property Subtitle As String = ""
-        Public Property FormatString As String = "0.###"
 
         Public Sub New()
         End Sub

@@ -69,7 +69,7 @@ Namespace devDept.Eyeshot
         End Property
 
         ''' <summary>The legends of the first viewport (or of the control itself when it has no viewport).</summary>
-        Public ReadOnly Property Legends As List(Of Legend)
+        Private ReadOnly Property Legends As List(Of Legend)
             Get
                 If _viewports.Count > 0 AndAlso _viewports(0) IsNot Nothing Then Return _viewports(0).Legends
                 Return _legends
@@ -113,11 +113,6 @@ Namespace devDept.Eyeshot
         End Sub
 
         Public Sub EndInit() Implements ISupportInitialize.EndInit
-            Invalidate()
-        End Sub
-
-        ''' <summary>The view is fitted on every paint, so this only repaints.</summary>
-        Public Sub ZoomFit()
             Invalidate()
         End Sub
 
@@ -321,7 +316,7 @@ Namespace devDept.Eyeshot
             For Each it In items
                 Dim hasVertexColors = TypeOf it.Entity Is Mesh AndAlso it.Points.Length > 0 AndAlso TypeOf it.Points(0) Is PointRGB
                 If hasVertexColors AndAlso DisplayMode <> displayType.Wireframe Then Continue For
-                Dim width = If(it.Entity.Selected, 2.5F, Math.Max(1.0F, it.Entity.LineWeight))
+                Dim width = If(it.Entity.Selected, 2.5F, 1.0F)
                 Using pen As New Pen(it.Color, width)
                     For Each s In it.Entity.GetSegments()
                         If s Is Nothing OrElse s.Length < 2 Then Continue For
@@ -371,8 +366,8 @@ Namespace devDept.Eyeshot
                         g.FillRectangle(br, bar)
                     End Using
                     g.DrawRectangle(Pens.Black, bar)
-                    g.DrawString(lg.Max.ToString(lg.FormatString), f, Brushes.Black, bar.Right + 4, bar.Top - 6)
-                    g.DrawString(lg.Min.ToString(lg.FormatString), f, Brushes.Black, bar.Right + 4, bar.Bottom - 8)
+                    g.DrawString(lg.Max.ToString("0.###"), f, Brushes.Black, bar.Right + 4, bar.Top - 6)
+                    g.DrawString(lg.Min.ToString("0.###"), f, Brushes.Black, bar.Right + 4, bar.Bottom - 8)
                 End Using
                 x -= LegendWidth
             Next
