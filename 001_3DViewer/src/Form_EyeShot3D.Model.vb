@@ -372,7 +372,6 @@ Partial Class Form_EyeShot3D
             For k As Integer = 1 To wall.nDoorWindows
                 Dim opening As Wall_DoorWindow_structure = wall.DoorWindows(k)
                 For Each side As Single In {wall.thickness / 2 + 0.001!, -wall.thickness / 2 - 0.001!}
-                    Dim p(3) As Point3D
                     Dim xa, ya, xb, yb As Single
                     node_bw_2pointsY(wall.x1, wall.y1, wall.x2, wall.y2, opening.x0, side, xa, ya)
                     node_bw_2pointsY(wall.x1, wall.y1, wall.x2, wall.y2, opening.x0 + opening.width, side, xb, yb)
