@@ -3,13 +3,11 @@ Imports devDept.Geometry
 
 Partial Class Form_EyeShot3D
 
-    ''' <summary>The result types of InputComboBox1, in its order: those ReadNodalPointResults reads.</summary>
+    ''' <summary>The result types of InputComboBox1, in its order: those GenerateNoderesultFile writes.</summary>
     Private ReadOnly contourTypes() As ResultType = {ResultType.Deflection, ResultType.LongTermDeflections_EC, ResultType.LongTermDeflections_TS,
-        ResultType.Mxx, ResultType.Myy, ResultType.Mxy, ResultType.SoilPressure, ResultType.inplane_sigmaX, ResultType.inplane_sigmaY, ResultType.inplane_tauXY,
-        ResultType.EnvelopeMx, ResultType.EnvelopeMy, ResultType.Reoxx, ResultType.Reoyy}
+        ResultType.Mxx, ResultType.Myy, ResultType.Mxy, ResultType.SoilPressure, ResultType.inplane_sigmaX, ResultType.inplane_sigmaY, ResultType.inplane_tauXY}
     Private ReadOnly contourNames() As String = {"Deflection", "Long-term deflection (EC)", "Long-term deflection (TS)",
-        "Moment Mxx", "Moment Myy", "Moment Mxy", "Soil pressure", "Stress sigma-x", "Stress sigma-y", "Stress tau-xy",
-        "Envelope Mx", "Envelope My", "Reinforcement x", "Reinforcement y"}
+        "Moment Mxx", "Moment Myy", "Moment Mxy", "Soil pressure", "Stress sigma-x", "Stress sigma-y", "Stress tau-xy"}
     ''' <summary>The factor the contour surfaces' height above their level is drawn at.</summary>
     Private contourScale As Single = 1
 
@@ -64,13 +62,15 @@ Partial Class Form_EyeShot3D
         ClearColorSurfaceLayer()
         RESULTS = iResult
         ReadNodalPointResults(iResult)
-        ' GenerateNoderesultFile writes only the types it knows; for the others no file is better
-        ' than the last result's.
-        IO.File.Delete(PathBRANORIOapp & "\nodalResults.$")
         GenerateNoderesultFile(iResult)
         Dim ierr As Integer
         Try
             ReadNodeRGB(iResult, If(RadioButton7.Checked, 0, 1), ComboBox2.SelectedIndex + 1, ierr)
+            ' ReadNodeRGB sets the legend's range for deflections only; the others show their own.
+            If iResult <> ResultType.Deflection Then
+                Legend0.Min = MinV
+                Legend0.Max = MaxV
+            End If
         Catch ex As InvalidOperationException
             ' No value of this case in nodalResults.$ (its result file is missing): nothing to colour.
         End Try

@@ -1368,8 +1368,8 @@ Module ResultShow
             Form_EyeShot3D.Legend0.Title = LegendTitle
             Form_EyeShot3D.Legend0.Subtitle = ""
         End If
-        ' Only deflections set the legend range, scaled by MULTP1(UNITS). Other results keep
-        ' whatever range the legend already shows.
+        ' Only deflections set the legend range here, scaled by MULTP1(UNITS). The caller
+        ' (ShowNodalResults) sets the other results' range.
         If iResult = ResultType.Deflection Then
             Form_EyeShot3D.Legend0.Max = MaxV * MULTP1(UNITS)
             Form_EyeShot3D.Legend0.Min = MinV * MULTP1(UNITS)

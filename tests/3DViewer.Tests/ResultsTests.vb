@@ -8,11 +8,11 @@ Public Class ResultsTests
         Return form.Viewport1.Entities.OfType(Of Mesh).Where(Function(m) m.LayerIndex = ResultShow.SurfaceLayer).ToList()
     End Function
 
-    ''' <summary>The deflections (-dz) of block `block` (0-based) of a sample file like displ.$, all nodes.</summary>
-    Private Function Deflections(ByVal fileName As String, ByVal block As Integer) As List(Of Double)
+    ''' <summary>The deflections (-dz, or minus another column) of block `block` (0-based) of a sample file like displ.$, all nodes.</summary>
+    Private Function Deflections(ByVal fileName As String, ByVal block As Integer, Optional ByVal column As Integer = 3) As List(Of Double)
         Dim lines = File.ReadAllLines(Path.Combine(Sample.Folder, fileName))
         Dim total = 47
-        Return lines.Skip(block * (2 + total) + 2).Take(total).Select(Function(l) -Val(l.Split(","c)(3))).ToList()
+        Return lines.Skip(block * (2 + total) + 2).Take(total).Select(Function(l) -Val(l.Split(","c)(column))).ToList()
     End Function
 
     ''' <summary>Shows the deflection of a load case (radio 7) or combination (radio 8), as Show does.</summary>
@@ -52,6 +52,13 @@ Public Class ResultsTests
         Dim form = ShowDeflection(True, 1)
         Assert.Equal(3, Contours(form).Count)
         Assert.Equal(Deflections("displC.$", 1).Max() * 1000, form.Legend0.Max, 2)
+
+        ' Mxx after it: the legend shows Mxx's own range (sign reversed, / 1000 as coloured).
+        form.InputComboBox1.SelectedIndex = Array.IndexOf(Of String)(Sample.FormField(form, "contourNames"), "Moment Mxx")
+        Sample.CallForm(form, "ShowNodalResults")
+        Dim mxx = Deflections("smom2.$", 1, 1)
+        Assert.Equal(mxx.Max() / 1000, form.Legend0.Max, 5)
+        Assert.Equal(mxx.Min() / 1000, form.Legend0.Min, 5)
         form.Close()
     End Sub
 
@@ -72,6 +79,18 @@ Public Class ResultsTests
         form.InputComboBox1.SelectedIndex = Array.IndexOf(Of String)(Sample.FormField(form, "contourNames"), "Soil pressure")
         Sample.CallForm(form, "ShowNodalResults")
         Assert.Empty(Contours(form))
+        form.Close()
+    End Sub
+
+    <Fact>
+    Public Sub EveryListedTypeWritesNodalResults()
+        Dim form = Sample.OpenForm()
+        Dim file = Path.Combine(Sample.Folder, "nodalResults.$")
+        For Each type As ResultType In Sample.FormField(form, "contourTypes")
+            IO.File.Delete(file)
+            ResultShow.GenerateNoderesultFile(type)
+            Assert.True(IO.File.Exists(file), type.ToString())
+        Next
         form.Close()
     End Sub
 
