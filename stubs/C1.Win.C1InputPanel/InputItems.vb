@@ -77,7 +77,12 @@ Namespace C1.Win.C1InputPanel
             ' All items share one parent control, so the grouping is done here, not by WinForms.
             mRadio.AutoCheck = False
             AddHandler mRadio.Click, Sub(s, e) Checked = True
-            AddHandler mRadio.CheckedChanged, Sub(s, e) RaiseEvent CheckedChanged(Me, e)
+            ' The rest of the group is unchecked before the new one's CheckedChanged, so that its
+            ' handler sees it alone ticked (Mono's click checks the button before Click).
+            AddHandler mRadio.CheckedChanged, Sub(s, e)
+                                                  If mRadio.Checked AndAlso Owner IsNot Nothing Then Owner.UncheckRadioGroup(Me)
+                                                  RaiseEvent CheckedChanged(Me, e)
+                                              End Sub
         End Sub
 
         Public Property Checked As Boolean
@@ -86,7 +91,6 @@ Namespace C1.Win.C1InputPanel
             End Get
             Set(value As Boolean)
                 mRadio.Checked = value
-                If value AndAlso Owner IsNot Nothing Then Owner.UncheckRadioGroup(Me)
             End Set
         End Property
 

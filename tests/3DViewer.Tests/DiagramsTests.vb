@@ -85,6 +85,13 @@ Public Class DiagramsTests
         Dim top = ResultShow.GetRegionColor(1)
         Assert.Equal(top.ToArgb(), Color.FromArgb(vertex.R, vertex.G, vertex.B).ToArgb())
         Assert.Equal(255, CInt(vertex.R))
+
+        ' A click on another stress radio redraws with that stress alone ticked.
+        Dim flags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
+        Dim radio = GetType(C1.Win.C1InputPanel.InputComponent).GetProperty("InnerControl", flags).GetValue(form.SigmaXXRadioButton)
+        GetType(RadioButton).GetMethod("OnClick", flags).Invoke(radio, {EventArgs.Empty})
+        Assert.False(form.SigmaYYRadioButton.Checked)
+        Assert.Equal("σx (MPa)", form.Legend0.Title)
         form.Close()
     End Sub
 
