@@ -663,16 +663,15 @@ Partial Class Form_EyeShot3D
             ' dimension of m_level_labels must include 1 and 2, or an IndexOutOfRangeException is
             ' raised.
             For i = 0 To General.NLEVEL
+                If Not m_level_labels(i, 1) Is Nothing Then m_level_labels(i, 1).Visible = False
+                If Not m_level_labels(i, 2) Is Nothing Then m_level_labels(i, 2).Visible = False
                 If Not b_level_lines(i) Is Nothing Then
                     For j = 0 To b_level_lines(i).Entities.Count - 1
                         b_level_lines(i).Entities(j).Visible = False
                     Next j
-                    ' This range check ignores Check10. Lines outside the range stay hidden.
+                    ' This range check ignores Check10. Lines and labels outside the range stay hidden.
                     If b_level_lines(i).levelIndex < Combo2.SelectedIndex Or b_level_lines(i).levelIndex > Combo3.SelectedIndex Then Continue For
                 End If
-
-                If Not m_level_labels(i, 1) Is Nothing Then m_level_labels(i, 1).Visible = False
-                If Not m_level_labels(i, 2) Is Nothing Then m_level_labels(i, 2).Visible = False
 
                 ' Level lines and their two labels show only for programType 1 with Check52. For
                 ' other types they keep the hidden state set above.

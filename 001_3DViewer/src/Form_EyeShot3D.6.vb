@@ -366,7 +366,7 @@ Partial Friend Class Form_EyeShot3D
                             b_supportline(i).Entities(k).Color = Color.FromArgb(255, R, G, a)
 
                             If i = General.iFindEyeShotNumber And General.iFindEyeshot = True And General.iFindtypeEyeshot = 9 Then
-                                b_supportline(i).Entities(k).Color = supportline_color
+                                b_supportline(i).Entities(k).Color = find_color
                             End If
                         Next 'k
                     End If

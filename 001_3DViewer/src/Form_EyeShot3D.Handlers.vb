@@ -100,10 +100,15 @@ Partial Class Form_EyeShot3D
         update_visibility(9)
     End Sub
 
-    ''' <summary>Tendons: ticked, they are drawn again (update_plotting 8); unticked, hidden.</summary>
+    ''' <summary>Tendons: ticked, they are drawn again (update_plotting 8) with their labels (108); unticked, hidden.</summary>
     Private Sub Check7_CheckedChanged(sender As Object, e As EventArgs) Handles Check7.CheckedChanged
         If FormLoading Then Return
-        If Check7.Checked Then update_plotting(8) Else update_visibility(8)
+        If Check7.Checked Then
+            update_plotting(8)
+            update_plotting(108)
+        Else
+            update_visibility(8)
+        End If
     End Sub
 
     ''' <summary>The label boxes build their labels once (update_plotting) and show or hide them.</summary>
@@ -125,8 +130,16 @@ Partial Class Form_EyeShot3D
         column_transparent = TrackBar5.Value
         If sender Is TrackBar2 Then update_color(0)
         If sender Is TrackBar3 Then update_color(1)
-        If sender Is TrackBar4 Then update_color(2)
-        If sender Is TrackBar5 Then update_color(3)
+        ' Braces take wall_transparent; inclined columns, piles and springs column_transparent.
+        If sender Is TrackBar4 Then
+            update_color(2)
+            update_color(6)
+        End If
+        If sender Is TrackBar5 Then
+            For Each code As Integer In {3, 4, 5, 7}
+                update_color(code)
+            Next
+        End If
     End Sub
 
 #End Region

@@ -58,7 +58,11 @@ Public Class ControlsTests
         Dim beamLabels = CType(Sample.FormField(form, "m_beam_label"), myLeaderAndText())
         Assert.True(beamLabels(1).Visible)
         form.TrackBar5.Value = 90
-        Assert.Equal(90, form.Viewport1.Blocks("Column 1").Entities(0).Color.A)
+        For Each name In {"Column 1", "InclinedColumn 1", "Pile 1", "Spring 1"}
+            Assert.Equal(90, form.Viewport1.Blocks(name).Entities(0).Color.A)
+        Next
+        form.TrackBar4.Value = 70
+        Assert.Equal(70, form.Viewport1.Blocks("Bracing 1").Entities(0).Color.A)
         form.Close()
     End Sub
 

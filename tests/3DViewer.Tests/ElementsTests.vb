@@ -31,9 +31,16 @@ Public Class ElementsTests
     Public Sub LevelLinesFollowHeightLabels()
         Dim form = Sample.OpenForm()
         Assert.True(Sample.BlockShown(form, "LevelLine 2"))
+        Dim labels = CType(Sample.FormField(form, "m_level_labels"), devDept.Eyeshot.Labels.TextOnly(,))
+        ' Range Roof to Roof: Level_1 loses its line and both labels.
+        form.Combo3.SelectedIndex = 0
+        Assert.False(Sample.BlockShown(form, "LevelLine 2"))
+        Assert.False(labels(2, 1).Visible Or labels(2, 2).Visible)
+        Assert.True(labels(3, 1).Visible)
         form.Check52.Checked = False
         Sample.CallForm(form, "update_visibility", 15)
-        Assert.False(Sample.BlockShown(form, "LevelLine 2"))
+        Assert.False(Sample.BlockShown(form, "LevelLine 3"))
+        Assert.False(labels(3, 1).Visible Or labels(2, 1).Visible)
         form.Close()
     End Sub
 

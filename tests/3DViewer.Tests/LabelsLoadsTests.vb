@@ -106,6 +106,14 @@ Public Class LabelsLoadsTests
         Assert.Equal(2.875, profile.First().Z, 3)
         Assert.Equal(2.95, profile.Max(Function(p) p.Z), 3)
         Assert.True(profile.Min(Function(p) p.Z) < 2.81)
+
+        ' Tendons unticked and ticked again come back with their labels.
+        form.Check72.Checked = True
+        form.Check7.Checked = False
+        form.Check7.Checked = True
+        Dim tendonLabels = Labels(form, "m_tendon_label")
+        Assert.True(tendonLabels(1).Visible)
+        Assert.Contains(tendonLabels(1), form.Viewport1.Labels)
         form.Close()
     End Sub
 

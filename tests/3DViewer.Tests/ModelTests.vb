@@ -87,5 +87,13 @@ Public Class ModelTests
         Assert.Equal(Color.Red.ToArgb(), form.Viewport1.Blocks("Column 2").Entities(0).Color.ToArgb())
         Assert.NotEqual(Color.Red.ToArgb(), form.Viewport1.Blocks("Column 1").Entities(0).Color.ToArgb())
         form.Close()
+
+        ' A support line (type 9) of sample_pt.
+        form = Sample.OpenForm(Path.Combine(Path.GetDirectoryName(Sample.Folder), "sample_pt"))
+        General.iFindtypeEyeshot = 9 : General.iFindEyeshot = True : General.iFindEyeShotNumber = 2
+        Sample.CallForm(form, "update_color", 9, "")
+        Assert.Equal(Color.Red.ToArgb(), form.Viewport1.Blocks("SupportLine 2").Entities(0).Color.ToArgb())
+        Assert.NotEqual(Color.Red.ToArgb(), form.Viewport1.Blocks("SupportLine 1").Entities(0).Color.ToArgb())
+        form.Close()
     End Sub
 End Class
