@@ -33,8 +33,10 @@ Partial Class Form_EyeShot3D
         AnimationSpeed = InputTrackBar1.Value
     End Sub
 
+    ''' <summary>No tick while a frame (and a message it shows) is on; a failed frame stops the animation.</summary>
     Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles Timer1.Tick
-        NextModeShapeFrame()
+        Timer1.Stop()
+        If NextModeShapeFrame() Then Timer1.Start() Else Check5.Checked = False
     End Sub
 
     Private Sub Check9_CheckedChanged(sender As Object, e As EventArgs) Handles Check9.CheckedChanged
@@ -89,19 +91,24 @@ Partial Class Form_EyeShot3D
 
     ''' <summary>
     ''' One frame: the phase advances by AnimationSpeed x pi / 16 and the amplitude is the peak
-    ''' times its sine; the previous frame is replaced and the rest of the model hidden.
+    ''' times its sine; the previous frame is replaced and the rest of the model hidden. False when
+    ''' a plot routine failed (it clears imessage_error only when it finishes).
     ''' </summary>
-    Private Sub NextModeShapeFrame()
+    Private Function NextModeShapeFrame() As Boolean
         modePhase = modePhase + AnimationSpeed * Math.PI / 16
         maxAplitude = maxAplitudePeak * Math.Sin(modePhase)
         ClearModeShapeFrame()
         HideModelBlocks()
-        Dim imessage_error As String = ""
+        Dim imessage_error As String = "mode shape"
         plot_slabs_modeshape(Xn_GL, Yn_GL, Zn_GL, ModeShape, maxXYZ, maxAplitude, imessage_error)
+        If imessage_error <> "" Then Return False
+        imessage_error = "mode shape"
         plot_columns_modeshape(Xn_GL, Yn_GL, Zn_GL, ModeShape, maxXYZ, maxAplitude, imessage_error)
+        If imessage_error <> "" Then Return False
         update_color(18)
         update_visibility(18)
-    End Sub
+        Return True
+    End Function
 
     Private Function IsModeShapeBlock(ByVal name As String) As Boolean
         Return name.StartsWith("Slab_ModeShape") Or name.StartsWith("Col_Mode_Shape ")

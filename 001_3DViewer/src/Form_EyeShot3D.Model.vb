@@ -16,6 +16,9 @@ Partial Class Form_EyeShot3D
     ''' empty.
     ''' </summary>
     Friend Sub LoadModelView()
+        ' A running animation (File > Open) stops first: its handler stops the timer and restores the view.
+        Check5.Checked = False
+        Check9.Checked = False
         FormLoading = True
         Viewport1.Entities.Clear()
         Viewport1.Blocks.Clear()

@@ -76,6 +76,43 @@ Public Class AnimationTests
     End Sub
 
     <Fact>
+    Public Sub AFailedFrameStopsTheAnimationAndShowsTheBuilding()
+        ' geometry_nodes.$ cut after the geometry line groups' count: the slabs' frame fails.
+        Dim folder = Path.Combine(Path.GetTempPath(), "issue13_badnodes")
+        Directory.CreateDirectory(folder)
+        For Each name In {"temporarybackup.$", "3dViewParam.$", "eigen1.$"}
+            File.Copy(Path.Combine(Sample.Folder, name), Path.Combine(folder, name), True)
+        Next
+        Dim lines = File.ReadAllLines(Path.Combine(Sample.Folder, "geometry_nodes.$")).ToList()
+        File.WriteAllLines(Path.Combine(folder, "geometry_nodes.$"), lines.Take(lines.IndexOf(" GEOMETRY LINE GROUPS") + 2))
+        Dim form = Sample.OpenForm(folder)
+        form.Check5.Checked = True
+        Assert.True(form.Timer1.Enabled)
+        Tick(form, "Timer1")
+
+        Assert.False(form.Check5.Checked)
+        Assert.False(form.Timer1.Enabled)
+        Assert.True(Sample.BlockShown(form, "Column 1"))
+        form.Close()
+    End Sub
+
+    <Fact>
+    Public Sub OpeningAModelStopsTheAnimations()
+        Dim form = Sample.OpenForm()
+        form.Check5.Checked = True
+        Tick(form, "Timer1")
+        form.Check9.Checked = True
+        General.PathBRANORIOapp = Path.Combine(Path.GetDirectoryName(Sample.Folder), "sample_pt")
+        form.LoadModelView()
+
+        Assert.False(form.Check5.Checked Or form.Check9.Checked)
+        Assert.False(form.Timer1.Enabled Or form.Timer2.Enabled)
+        Assert.Null(form.Viewport1.Blocks("Slab_ModeShape1"))
+        Assert.True(Sample.BlockShown(form, "Tendon 1"))
+        form.Close()
+    End Sub
+
+    <Fact>
     Public Sub BuildShowsOnlyTheLowestLevelAfterItsFirstTickThenGrowsToCombo4()
         Dim form = Sample.OpenForm()
         form.Combo4.SelectedIndex = 1
