@@ -63,11 +63,7 @@ Public Class AnimationTests
 
     <Fact>
     Public Sub WithoutModeFilesAnimateDoesNotStart()
-        Dim folder = Path.Combine(Path.GetTempPath(), "issue10_nomodes")
-        Directory.CreateDirectory(folder)
-        For Each name In {"temporarybackup.$", "3dViewParam.$", "geometry_nodes.$"}
-            File.Copy(Path.Combine(Sample.Folder, name), Path.Combine(folder, name), True)
-        Next
+        Dim folder = Sample.CopyOf({"temporarybackup.$", "3dViewParam.$", "geometry_nodes.$"})
         Dim form = Sample.OpenForm(folder)
         Assert.Equal(0, form.Combo1.Items.Count)
         form.Check5.Checked = True
@@ -78,11 +74,7 @@ Public Class AnimationTests
     <Fact>
     Public Sub AFailedFrameStopsTheAnimationAndShowsTheBuilding()
         ' geometry_nodes.$ cut after the geometry line groups' count: the slabs' frame fails.
-        Dim folder = Path.Combine(Path.GetTempPath(), "issue13_badnodes")
-        Directory.CreateDirectory(folder)
-        For Each name In {"temporarybackup.$", "3dViewParam.$", "eigen1.$"}
-            File.Copy(Path.Combine(Sample.Folder, name), Path.Combine(folder, name), True)
-        Next
+        Dim folder = Sample.CopyOf({"temporarybackup.$", "3dViewParam.$", "eigen1.$"})
         Dim lines = File.ReadAllLines(Path.Combine(Sample.Folder, "geometry_nodes.$")).ToList()
         File.WriteAllLines(Path.Combine(folder, "geometry_nodes.$"), lines.Take(lines.IndexOf(" GEOMETRY LINE GROUPS") + 2))
         Dim form = Sample.OpenForm(folder)
@@ -102,7 +94,7 @@ Public Class AnimationTests
         form.Check5.Checked = True
         Tick(form, "Timer1")
         form.Check9.Checked = True
-        General.PathBRANORIOapp = Path.Combine(Path.GetDirectoryName(Sample.Folder), "sample_pt")
+        General.PathBRANORIOapp = Sample.FolderPT
         form.LoadModelView()
 
         Assert.False(form.Check5.Checked Or form.Check9.Checked)

@@ -96,11 +96,7 @@ Public Class DeformedTests
 
     <Fact>
     Public Sub WithoutDisplacementsNothingIsBuilt()
-        Dim folder = Path.Combine(Path.GetTempPath(), "deformed_" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(folder)
-        For Each name In {"temporarybackup.$", "3dViewParam.$"}
-            File.Copy(Path.Combine(Sample.Folder, name), Path.Combine(folder, name))
-        Next
+        Dim folder = Sample.CopyOf({"temporarybackup.$", "3dViewParam.$"})
         Dim form = Sample.OpenForm(folder)
         Tick(form)
         Assert.Null(form.Viewport1.Blocks("Deformed column 1"))

@@ -89,7 +89,7 @@ Public Class LabelsLoadsTests
 
     <Fact>
     Public Sub Code8RebuildsTheTendonsWithoutLeavingTheOldBlocks()
-        Dim form = Sample.OpenForm(Path.Combine(Path.GetDirectoryName(Sample.Folder), "sample_pt"))
+        Dim form = Sample.OpenForm(Sample.FolderPT)
         Sample.CallForm(form, "update_plotting", 8)
         Dim first = form.Viewport1.Blocks("Tendon 1")
         Sample.CallForm(form, "update_plotting", 8)

@@ -89,7 +89,7 @@ Public Class ModelTests
         form.Close()
 
         ' A support line (type 9) of sample_pt.
-        form = Sample.OpenForm(Path.Combine(Path.GetDirectoryName(Sample.Folder), "sample_pt"))
+        form = Sample.OpenForm(Sample.FolderPT)
         General.iFindtypeEyeshot = 9 : General.iFindEyeshot = True : General.iFindEyeShotNumber = 2
         Sample.CallForm(form, "update_color", 9, "")
         Assert.Equal(Color.Red.ToArgb(), form.Viewport1.Blocks("SupportLine 2").Entities(0).Color.ToArgb())

@@ -4,6 +4,18 @@ Imports _3D_Viewer.My
 ''' <summary>Opens the main form on an input folder (the sample by default), as the start does.</summary>
 Module Sample
     Public ReadOnly Folder As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "..", "001_3DViewer", "sample"))
+    ''' <summary>The second sample folder (programType 3, tendons).</summary>
+    Public ReadOnly FolderPT As String = Path.Combine(Path.GetDirectoryName(Folder), "sample_pt")
+
+    ''' <summary>A new temporary input folder holding only these files of the sample.</summary>
+    Public Function CopyOf(ByVal names As String()) As String
+        Dim target = Path.Combine(Path.GetTempPath(), "3dview_" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(target)
+        For Each name In names
+            File.Copy(Path.Combine(Folder, name), Path.Combine(target, name))
+        Next
+        Return target
+    End Function
 
     ''' <summary>A new main form (the default instance) shown, so its Load has run.</summary>
     Public Function OpenForm(Optional ByVal inputFolder As String = Nothing) As Form_EyeShot3D
