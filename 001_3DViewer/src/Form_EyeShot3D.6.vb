@@ -291,6 +291,7 @@ Partial Friend Class Form_EyeShot3D
                 For i As Integer = 1 To b_br.Length - 1
                     If Not IsNothing(b_br(i)) Then
                         For k As Integer = 0 To b_br(i).Entities.Count - 1
+                            b_br(i).Entities(k).ColorMethod = colorMethodType.byEntity
                             ' Bracings reuse wall_transparent as their in-range alpha.
                             ConvertColorToRGB(bracing_color, R, G, a)
 

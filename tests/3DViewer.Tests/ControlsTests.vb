@@ -62,7 +62,9 @@ Public Class ControlsTests
             Assert.Equal(90, form.Viewport1.Blocks(name).Entities(0).Color.A)
         Next
         form.TrackBar4.Value = 70
-        Assert.Equal(70, form.Viewport1.Blocks("Bracing 1").Entities(0).Color.A)
+        Dim brace = form.Viewport1.Blocks("Bracing 1").Entities(0)
+        Assert.Equal(colorMethodType.byEntity, brace.ColorMethod)   ' drawn in its own colour
+        Assert.Equal(Color.FromArgb(70, 150, 60, 150).ToArgb(), brace.Color.ToArgb())
         form.Close()
     End Sub
 
