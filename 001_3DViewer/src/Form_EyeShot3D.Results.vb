@@ -1041,9 +1041,9 @@ Module ResultShow
             Using sr As StreamReader = New StreamReader(strPath)
                 Dim aline As String = ""
                 For storey = 1 To NLEVEL()
-                    aline = ""
+                    ' The header may be in aline already: an empty last combination ends at it.
                     Do 'Level 1: Level 1 &&   Node number = 126
-                        aline = sr.ReadLine()
+                        If Not aline.StartsWith("Level " & storey & ":") Then aline = sr.ReadLine()
                         If sr.EndOfStream = True Then Exit Do
                         If aline.StartsWith("Level") Then
                             Dim TotalWords() As String
@@ -1099,7 +1099,7 @@ Module ResultShow
                                 Dim j = 0
                                 Do
                                     aline = sr.ReadLine()
-                                    If aline.StartsWith("Load") Then Exit Do
+                                    If aline Is Nothing OrElse aline.StartsWith("Load") OrElse aline.StartsWith("Level") Then Exit Do
                                     Dim TotalWords() As String
                                     Dim delimiters() As Char = {","}
                                     TotalWords = aline.Split(delimiters)

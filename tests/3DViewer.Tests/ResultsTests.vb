@@ -79,6 +79,11 @@ Public Class ResultsTests
         form.InputComboBox1.SelectedIndex = Array.IndexOf(Of String)(Sample.FormField(form, "contourNames"), "Soil pressure")
         Sample.CallForm(form, "ShowNodalResults")
         Assert.Empty(Contours(form))
+        ' The last combination: its empty block ends at the next level's header, or at the end.
+        form.RadioButton8.Checked = True
+        form.ComboBox2.SelectedIndex = 1
+        Sample.CallForm(form, "ShowNodalResults")
+        Assert.Empty(Contours(form))
         form.Close()
     End Sub
 
