@@ -223,6 +223,7 @@ Partial Class Form_EyeShot3D
     Private Sub ReadWallStresses()
         If WallStressAlreadyRead IsNot Nothing AndAlso iwalls_to_plot.All(Function(iw) WallStressAlreadyRead(iw)) Then Exit Sub
         Read_WallStress_Results()
+        If iwalls_to_plot.Count = 0 Then Exit Sub   ' it read nothing
         ReDim WallStressAlreadyRead(NWALL)
         For iw As Integer = 1 To NWALL
             WallStressAlreadyRead(iw) = True

@@ -21,10 +21,10 @@ Partial Module Module1
     ''' combination number, and index 0 stays unused.
     ''' </summary>
     Public Sub Read_WallStress_Results()
-        ' The panel is re-enabled only at the end of this routine.
-        Form_EyeShot3D.C1SplitterPanel2.Enabled = False
         Dim NEntities As Integer = Form_EyeShot3D.iwalls_to_plot.Count
         If NEntities <= 0 Then Exit Sub
+        ' The panel is re-enabled only at the end of this routine.
+        Form_EyeShot3D.C1SplitterPanel2.Enabled = False
 
         Dim Ncombinations As Integer = 0
         Dim Nloads As Integer = 0

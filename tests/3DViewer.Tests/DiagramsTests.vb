@@ -74,8 +74,10 @@ Public Class DiagramsTests
     <Fact>
     Public Sub WallStressMeshTakesTheTopColourAtItsLargestSigmaY()
         Dim form = Sample.OpenForm()
-        form.InputCheckBox9.Checked = True
+        ' With no wall to plot yet, Wall Stresses draws nothing and leaves the side panel working.
         form.ResultTypeCombo.SelectedIndex = 1
+        Assert.True(form.C1SplitterPanel2.Enabled)
+        form.InputCheckBox9.Checked = True
         Assert.True(form.SigmaYYRadioButton.Checked)
         ' Wall 1 holds the largest sigma-y of load case 1 (0.4 MPa, w08f.$).
         Dim mesh = Diagrams(form).OfType(Of Mesh)().Single(Function(m) CStr(m.EntityData) = "w1")
