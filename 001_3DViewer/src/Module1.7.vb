@@ -354,9 +354,8 @@ Partial Module Module1
                             End If
                         End If
                     Next j
-                    ' Every row gets a left edge point for a first-column centre, a right edge
-                    ' point for a last-column centre, and then the centre itself. The right edge
-                    ' point is stored just before its centre.
+                    ' Every row gets a left edge point for a first-column centre, then the centre
+                    ' itself, and then a right edge point for a last-column centre.
                     For j As Integer = 1 To .nInternalVertices
                         Dim dx_FE_size As Single = .dx_FE_size, dy_FE_size As Single = .dy_FE_size
                         Dim x1 As Single = 0, y1 As Single = 0
@@ -374,6 +373,15 @@ Partial Module Module1
                             Walls(iw).Vertices(nel).isBorderNode = True
                             Walls(iw).Vertices(nel).borderlocation = PlaneDirection.left
                         End If
+                        nel = nel + 1
+                        Walls(iw).Vertices(nel) = copywallelement(Walls(iw).InternalVertices(j))
+                        .Vertices(nel).dx = .InternalVertices(j).dx
+                        .Vertices(nel).dy = .InternalVertices(j).dy
+                        node_bw_2points(Walls(iw).x1, Walls(iw).y1, Walls(iw).x2, Walls(iw).y2, Walls(iw).Vertices(nel).dx, x1, y1)
+
+                        Walls(iw).Vertices(nel).X = x1
+                        Walls(iw).Vertices(nel).Y = y1
+                        Walls(iw).Vertices(nel).Z = Walls(iw).Vertices(nel).dy + LEVELS(NLEVEL - Walls(iw).LevelINDEX).Elevation
                         If Abs(.length - (.InternalVertices(j).dx + dx_FE_size / 2)) <= ZERO Then
                             nel = nel + 1
                             Walls(iw).Vertices(nel) = copywallelement(Walls(iw).InternalVertices(j))
@@ -387,15 +395,6 @@ Partial Module Module1
                             Walls(iw).Vertices(nel).isBorderNode = True
                             Walls(iw).Vertices(nel).borderlocation = PlaneDirection.right
                         End If
-                        nel = nel + 1
-                        Walls(iw).Vertices(nel) = copywallelement(Walls(iw).InternalVertices(j))
-                        .Vertices(nel).dx = .InternalVertices(j).dx
-                        .Vertices(nel).dy = .InternalVertices(j).dy
-                        node_bw_2points(Walls(iw).x1, Walls(iw).y1, Walls(iw).x2, Walls(iw).y2, Walls(iw).Vertices(nel).dx, x1, y1)
-
-                        Walls(iw).Vertices(nel).X = x1
-                        Walls(iw).Vertices(nel).Y = y1
-                        Walls(iw).Vertices(nel).Z = Walls(iw).Vertices(nel).dy + LEVELS(NLEVEL - Walls(iw).LevelINDEX).Elevation
                     Next
                     For j As Integer = 1 To .nInternalVertices
                         Dim dx_FE_size As Single = .dx_FE_size, dy_FE_size As Single = .dy_FE_size

@@ -87,6 +87,14 @@ Public Class DiagramsTests
         Dim top = ResultShow.GetRegionColor(1)
         Assert.Equal(top.ToArgb(), Color.FromArgb(vertex.R, vertex.G, vertex.B).ToArgb())
         Assert.Equal(255, CInt(vertex.R))
+        ' The vertices are stored row by row, left to right, nx to a row, as the mesh takes them.
+        Dim wall = General.WALLS(1)
+        Dim nx = CInt(Math.Round(wall.length / wall.dx_FE_size)) + 2
+        For Each row In wall.Vertices.Skip(1).Take(wall.n_vertices).Select(Function(v, i) New With {v.dx, .Row = i \ nx}).GroupBy(Function(v) v.Row)
+            Dim dxs = row.Select(Function(v) v.dx).ToList()
+            Assert.Equal(dxs.OrderBy(Function(d) d), dxs)
+            Assert.Equal(wall.length, dxs.Last())
+        Next
 
         ' A click on another stress radio redraws with that stress alone ticked.
         Dim flags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
