@@ -675,8 +675,8 @@ Module ResultShow
         End If
         '###########################################################################################
         If iType = 13 Then
-            ' eigen1 has five header lines, then one row for each of the NNODE nodes of the whole
-            ' model, not just one level.
+            ' eigen1 has five header lines, then one row for each node of the whole model, not
+            ' just one level, so rows before this level's first node are skipped as above.
             Dim fname1 As String
             fname1 = PathBRANORIOapp & "\eigen1.$" 'first mode shape
             If System.IO.File.Exists(fname1) = False Then
@@ -693,7 +693,10 @@ Module ResultShow
                 line = LTrim(sr.ReadLine()) 'wy
                 line = LTrim(sr.ReadLine()) 'wx
                 line = LTrim(sr.ReadLine()) 'Th
-                For i = 1 To NNODE
+                For i = 1 To LEVELS(lcSTART).StartingNodalPointNo - 1
+                    sr.ReadLine()
+                Next
+                For i = 1 To LEVELS(lcSTART).NNode
                     line = LTrim(sr.ReadLine())
                     Dim delimiters() As Char = {","}
                     Dim words() As String = line.Split(delimiters)

@@ -97,6 +97,15 @@ Public Class ResultsTests
             Assert.True(IO.File.Exists(file), type.ToString())
         Next
         form.Close()
+
+        ' Mode shapes: eigen1.$ holds a row per node of the model; each level writes its own rows.
+        Dim folder = Sample.CopyOf({"temporarybackup.$", "3dViewParam.$"})
+        IO.File.WriteAllLines(Path.Combine(folder, "eigen1.$"), {"1", "0.452", "0.03", "0.02", "0.81"}.Concat(Enumerable.Range(1, 47).Select(Function(n) n & ", " & n & ", 0, 0")))
+        form = Sample.OpenForm(folder)
+        ResultShow.GenerateNoderesultFile(ResultType.ModeShape)
+        ' Level 1 (Ground) holds nodes 36 to 47.
+        Assert.Equal(String.Join(",", Enumerable.Range(36, 12)), IO.File.ReadAllLines(Path.Combine(folder, "nodalResults.$"))(2))
+        form.Close()
     End Sub
 
     <Fact>
