@@ -43,6 +43,13 @@ Public Class ResultsTests
         Assert.True(form.Legend0.Visible)
         Assert.Equal(data.Max() * 1000, form.Legend0.Max, 2)
         Assert.Equal(data.Min() * 1000, form.Legend0.Min, 2)
+
+        ' Load case 2: its block follows case 1's values; the legend and the heights are its own.
+        form.ComboBox2.SelectedIndex = 1
+        Sample.CallForm(form, "ShowNodalResults")
+        Dim data2 = Deflections("displ.$", 1)
+        Assert.Equal(data2.Max() * 1000, form.Legend0.Max, 2)
+        Assert.Equal(data2.Max(), Contours(form).Max(Function(m) m.Vertices.Max(Function(p) p.Z) - CSng(m.EntityData)), 4)
         form.Close()
     End Sub
 
