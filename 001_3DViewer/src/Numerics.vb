@@ -1755,7 +1755,7 @@ last2:      Next ilst
 
         ' A crossing at an end point, which Section_Dll excludes, is accepted here when the point
         ' lies within ZERO of both segments by the distance-sum test.
-        If S = 0 And ly1 <> 0 And ly2 <> 0 Then
+        If S = 0 And (ly1 <> -1 Or ly2 <> -1) Then
 
             s1 = get_distance_two_points(x1, y1, ly1, ly2)
             s2 = get_distance_two_points(x2, y2, ly1, ly2)
@@ -1794,7 +1794,7 @@ last2:      Next ilst
             End If
 
             If (Math.Abs(x1 - x4) <= ZERO And Math.Abs(y1 - y4) <= ZERO) Then
-                sum = get_distance_two_points((x2), (x3), (y2), (y3))
+                sum = get_distance_two_points(x2, y2, x3, y3)
                 s1 = get_distance_two_points(x2, y2, x4, y4)
                 s2 = get_distance_two_points(x3, y3, x1, y1)
                 s3 = get_distance_two_points(x3, y3, x2, y2)
@@ -1808,10 +1808,10 @@ last2:      Next ilst
             End If
 
             If (Math.Abs(x2 - x3) <= ZERO And Math.Abs(y2 - y3) <= ZERO) Then
-                sum = get_distance_two_points(x1, x3, y1, y3)
-                s1 = get_distance_two_points(x1, x4, y1, y4)
-                s2 = get_distance_two_points(x4, x1, y4, y1)
-                s3 = get_distance_two_points(x4, x2, y4, y2)
+                sum = get_distance_two_points(x1, y1, x3, y3)
+                s1 = get_distance_two_points(x1, y1, x4, y4)
+                s2 = get_distance_two_points(x4, y4, x1, y1)
+                s3 = get_distance_two_points(x4, y4, x2, y2)
 
                 If (Math.Abs(sum + s1 - L3) > ZERO And Math.Abs(s2 + s3 - L) > ZERO) Then
                     isec = 1
@@ -1823,10 +1823,10 @@ last2:      Next ilst
 
 
             If (Math.Abs(x2 - x4) <= ZERO And Math.Abs(y2 - y4) <= ZERO) Then
-                sum = get_distance_two_points(x1, x3, y1, y3)
-                s1 = get_distance_two_points(x1, x4, y1, y4)
-                s2 = get_distance_two_points(x3, x1, y3, y1)
-                s3 = get_distance_two_points(x3, x2, y3, y2)
+                sum = get_distance_two_points(x1, y1, x3, y3)
+                s1 = get_distance_two_points(x1, y1, x4, y4)
+                s2 = get_distance_two_points(x3, y3, x1, y1)
+                s3 = get_distance_two_points(x3, y3, x2, y2)
 
                 If (Math.Abs(sum + s1 - L3) > ZERO And Math.Abs(s2 + s3 - L) > ZERO) Then
                     isec = 1
@@ -1837,10 +1837,10 @@ last2:      Next ilst
             End If
 
             If (Math.Abs(x3 - x1) <= ZERO And Math.Abs(y3 - y1) <= ZERO) Then
-                sum = get_distance_two_points(x4, x1, y4, y1)
-                s1 = get_distance_two_points(x4, x2, y4, y2)
-                s2 = get_distance_two_points(x2, x3, y2, y3)
-                s3 = get_distance_two_points(x2, x4, y2, y4)
+                sum = get_distance_two_points(x4, y4, x1, y1)
+                s1 = get_distance_two_points(x4, y4, x2, y2)
+                s2 = get_distance_two_points(x2, y2, x3, y3)
+                s3 = get_distance_two_points(x2, y2, x4, y4)
 
                 If (Math.Abs(sum + s1 - L) > ZERO And Math.Abs(s2 + s3 - L3) > ZERO) Then
                     isec = 1
@@ -1852,10 +1852,10 @@ last2:      Next ilst
 
 
             If (Math.Abs(x3 - x2) <= ZERO And Math.Abs(y3 - y2) <= ZERO) Then
-                sum = get_distance_two_points(x4, x1, y4, y1)
-                s1 = get_distance_two_points(x4, x2, y4, y2)
-                s2 = get_distance_two_points(x1, x3, y1, y3)
-                s3 = get_distance_two_points(x1, x4, y1, y4)
+                sum = get_distance_two_points(x4, y4, x1, y1)
+                s1 = get_distance_two_points(x4, y4, x2, y2)
+                s2 = get_distance_two_points(x1, y1, x3, y3)
+                s3 = get_distance_two_points(x1, y1, x4, y4)
 
                 If (Math.Abs(sum + s1 - L) > ZERO And Math.Abs(s2 + s3 - L3) > ZERO) Then
                     isec = 1
@@ -1867,10 +1867,10 @@ last2:      Next ilst
 
 
             If (Math.Abs(x4 - x1) <= ZERO And Math.Abs(y4 - y1) <= ZERO) Then
-                sum = get_distance_two_points(x3, x1, y3, y1)
-                s1 = get_distance_two_points(x3, x2, y3, y2)
-                s2 = get_distance_two_points(x2, x3, y2, y3)
-                s3 = get_distance_two_points(x2, x4, y2, y4)
+                sum = get_distance_two_points(x3, y3, x1, y1)
+                s1 = get_distance_two_points(x3, y3, x2, y2)
+                s2 = get_distance_two_points(x2, y2, x3, y3)
+                s3 = get_distance_two_points(x2, y2, x4, y4)
 
                 If (Math.Abs(sum + s1 - L) > ZERO And Math.Abs(s2 + s3 - L3) > ZERO) Then
                     isec = 1
@@ -1882,10 +1882,10 @@ last2:      Next ilst
 
 
             If (Math.Abs(x4 - x2) <= ZERO And Math.Abs(y4 - y2) <= ZERO) Then
-                sum = get_distance_two_points(x3, x1, y3, y1)
-                s1 = get_distance_two_points(x3, x2, y3, y2)
-                s2 = get_distance_two_points(x1, x3, y1, y3)
-                s3 = get_distance_two_points(x1, x4, y1, y4)
+                sum = get_distance_two_points(x3, y3, x1, y1)
+                s1 = get_distance_two_points(x3, y3, x2, y2)
+                s2 = get_distance_two_points(x1, y1, x3, y3)
+                s3 = get_distance_two_points(x1, y1, x4, y4)
 
                 If (Math.Abs(sum + s1 - L) > ZERO And Math.Abs(s2 + s3 - L3) > ZERO) Then
                     isec = 1

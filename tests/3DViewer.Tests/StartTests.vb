@@ -40,6 +40,29 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Public Sub SegmentsSharingAnEndMeetThereOnlyEndToEnd()
+        General.UNITS = 0
+        Numerics.make_zero()
+        ' Points A, B, C on one slanted line; each row: segment 1, segment 2, isec expected.
+        Dim A As New PointF(0, 1), B As New PointF(3, 5), C As New PointF(6, 9)
+        Dim cases As (Ends As PointF(), Isec As Integer)() = {({B, A, B, C}, 1), ({B, C, A, B}, 1), ({A, B, B, C}, 1), ({A, B, C, B}, 1),
+                     ({A, C, A, B}, 0), ({A, C, B, A}, 0), ({A, C, C, B}, 0), ({A, C, B, C}, 0),
+                     ({A, B, A, C}, 0), ({C, B, A, C}, 0), ({B, C, C, A}, 0), ({B, C, A, C}, 0)}
+        Dim isec As Integer, xs, ys As Single
+        For Each row In cases
+            Dim p = row.Ends
+            Numerics.IntersectionPNT_twoLines(p(0).X, p(0).Y, p(1).X, p(1).Y, p(2).X, p(2).Y, p(3).X, p(3).Y, isec, xs, ys)
+            Assert.Equal(row.Isec, isec)
+            If isec = 1 Then Assert.Equal(B, New PointF(xs, ys))
+        Next
+
+        ' Not parallel, joined at an end on the y axis.
+        Numerics.IntersectionPNT_twoLines(0, 0, 0, 5, 0, 5, 4, 8, isec, xs, ys)
+        Assert.Equal(1, isec)
+        Assert.Equal(New PointF(0, 5), New PointF(xs, ys))
+    End Sub
+
+    <Fact>
     Public Sub WallForcesAreReadFromWall1()
         Dim folder = Path.Combine(Path.GetTempPath(), "walltest")
         Directory.CreateDirectory(folder)
