@@ -2117,7 +2117,7 @@ last2:      Next ilst
 
 
         Dim pt As Integer = 0
-        For ii2 As Integer = 0 To nNode
+        For ii2 As Integer = 0 To nNode - 1
 
             Dim HHx As Single = HH(ii2).X
             Dim HHy As Single = HH(ii2).Y
@@ -2148,8 +2148,8 @@ last2:      Next ilst
 
         Next ii2
 
-        Array.Resize(pArray, pt - 1)
-        nNode = pt - 1
+        Array.Resize(pArray, pt)
+        nNode = pt
 
 
         Exit Sub

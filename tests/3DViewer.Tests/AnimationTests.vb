@@ -139,4 +139,14 @@ Public Class AnimationTests
         Assert.False(Sample.BlockShown(form, "Beam 3"))
         form.Close()
     End Sub
+
+    <Fact>
+    Public Sub AClockwiseTriangleWithACornerAtTheOriginIsFoundClockwise()
+        ' The mode-shape slabs reverse a clockwise outline before meshing it.
+        General.UNITS = 0
+        Numerics.make_zero()
+        Dim clockwise As Boolean
+        Numerics.isPolygoneClockwise(3, {New PointF(0, 0), New PointF(0, 8), New PointF(10, 0), New PointF(0, 0)}, clockwise)
+        Assert.True(clockwise)
+    End Sub
 End Class
