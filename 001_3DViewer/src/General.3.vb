@@ -106,13 +106,13 @@ Partial Module General
 
                     ' Wall shears acting away from the group centroid add torsion. For example, Vx
                     ' = 10 with y0 - yc = 3 adds 30 to Mzz, and Vy = 10 with x0 - xc = -2 adds
-                    ' -20.
+                    ' 20.
                     InternalForce_lcase(iLcase).Mzz_btm = InternalForce_lcase(iLcase).Mzz_btm + WALLS(iobj).InternalForce_lcase(iLcase).Vx_global * (y0 - yc)
-                    InternalForce_lcase(iLcase).Mzz_btm = InternalForce_lcase(iLcase).Mzz_btm + WALLS(iobj).InternalForce_lcase(iLcase).Vy_global * (x0 - xc)
+                    InternalForce_lcase(iLcase).Mzz_btm = InternalForce_lcase(iLcase).Mzz_btm - WALLS(iobj).InternalForce_lcase(iLcase).Vy_global * (x0 - xc)
 
 
                     InternalForce_lcomb(iLcase).Mzz_btm = InternalForce_lcomb(iLcase).Mzz_btm + WALLS(iobj).InternalForce_lcomb(iLcase).Vx_global * (y0 - yc)
-                    InternalForce_lcomb(iLcase).Mzz_btm = InternalForce_lcomb(iLcase).Mzz_btm + WALLS(iobj).InternalForce_lcomb(iLcase).Vy_global * (x0 - xc)
+                    InternalForce_lcomb(iLcase).Mzz_btm = InternalForce_lcomb(iLcase).Mzz_btm - WALLS(iobj).InternalForce_lcomb(iLcase).Vy_global * (x0 - xc)
 
                     ' Shears need no transfer, so they are simply summed.
                     InternalForce_lcase(iLcase).Vx_btm += WALLS(iobj).InternalForce_lcase(iLcase).Vx_global
@@ -469,9 +469,9 @@ Partial Module General
 
             Dim ang_new(,) As Single
 
-            ' At most 20 distinct directions fit, in rows 1 to 20. Column 1 is the angle, column 2
-            ' the wall count, and column 3 the first wall's object index.
-            ReDim ang_new(20, 3)
+            ' One row per distinct direction, at most one per wall, from row 1. Column 1 is the
+            ' angle, column 2 the wall count, and column 3 the first wall's object index.
+            ReDim ang_new(WallList.Count, 3)
 
             Dim n As Integer
             n = 0

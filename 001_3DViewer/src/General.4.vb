@@ -236,10 +236,11 @@ Partial Module General
             '===================================================================
 
             Call closest_point_to_line(Line2.P0.X, Line2.P0.Y, PP1.X, PP1.Y, PP2.X, PP2.Y, NEAR_POINTX, NEAR_POINTy, distance1, point_image)
-            ' dmin1 and dmin2 stay at 1.0E+30, so each test passes for any finite distance1.
-            ' distance therefore ends as the second result, the gap from Line2.P1 to Line1.
+            ' The first gap also becomes the bound of the second test, so distance ends as the
+            ' smaller gap from Line2's ends to Line1.
             If distance1 < dmin1 Then
                 distance = distance1
+                dmin2 = distance1
             End If
             '(2). check #2 point
             Call closest_point_to_line(Line2.P1.X, Line2.P1.Y, PP1.X, PP1.Y, PP2.X, PP2.Y, NEAR_POINTX, NEAR_POINTy, distance1, index1)
@@ -666,8 +667,8 @@ Partial Module General
                     Call CheckPointInsideClosedPolygon(xx, yy, Me.ncorner, xyz, bln1, KK1, KK2, 1)
                     If bln1 = True Then
                         Dim Ix1 As Single, Iy1 As Single
-                        Ix1 = k1 * k2 ^ 3 / 12 + cellArea * Math_Renamed.Abs(xc - xx) ^ 2
-                        Iy1 = k2 * k1 ^ 3 / 12 + cellArea * Math_Renamed.Abs(yc - yy) ^ 2
+                        Ix1 = k1 * k2 ^ 3 / 12 + cellArea * Math_Renamed.Abs(yc - yy) ^ 2
+                        Iy1 = k2 * k1 ^ 3 / 12 + cellArea * Math_Renamed.Abs(xc - xx) ^ 2
                         Ix = Ix + Ix1
                         Iy = Iy + Iy1
                     End If
@@ -676,10 +677,10 @@ Partial Module General
         End Sub
 
         ''' <summary>
-        ''' Area-weighted average over a 50 x 50 grid. Each inside cell adds its area times the
-        ''' square root of (k1^2 + k2^2)/12 plus its centre distance squared, and the sum is divided
-        ''' by the polygon area. A 100 x 100 cell at the centroid adds 10000 * sqrt(20000/12), about
-        ''' 10000 * 40.8.
+        ''' Radius of gyration sqrt(J / A) over a 50 x 50 grid. Each inside cell adds its area times
+        ''' (k1^2 + k2^2)/12 plus its centre distance squared to the polar moment J, and the root of J
+        ''' over the polygon area is returned. A 100 x 100 cell at the centroid adds 10000 * 20000/12,
+        ''' about 10000 * 1667.
         ''' </summary>
         Sub GetRyrationAboutCentroidalZAxis(ByRef Rz_mass As Single)
             Dim num As Integer = 50
@@ -705,13 +706,13 @@ Partial Module General
                     Call CheckPointInsideClosedPolygon(xx, yy, Me.ncorner, xyz, bln1, KK1, KK2, 1)
                     If bln1 = True Then
                         Dim R1 As Single
-                        R1 = k1 * k2 * Math_Renamed.Sqrt((k1 ^ 2 + k2 ^ 2) / 12 + get_distance_two_points(xx, yy, xc, yc) ^ 2)
+                        R1 = k1 * k2 * ((k1 ^ 2 + k2 ^ 2) / 12 + get_distance_two_points(xx, yy, xc, yc) ^ 2)
                         Rz_mass = Rz_mass + R1
                     End If
                 Next
             Next
             ' A zero area gives Infinity or NaN here, since Single division does not throw.
-            Rz_mass = Rz_mass / Me.GetArea
+            Rz_mass = Math_Renamed.Sqrt(Rz_mass / Me.GetArea)
         End Sub
 
         Private Function IsParallelLineOutsideSlab(ByVal ilevel As Integer, ByVal x0 As Single, ByVal y0 As Single, _
