@@ -576,12 +576,12 @@ Partial Module General
             Dim wallLength As Single = length()
 
             node_bw_2pointsY(x1, y1, x2, y2, -edgeD, edgeD, bounDaryPolygon.x(1), bounDaryPolygon.y(1))
-            node_bw_2pointsY(x1, y1, x2, y2, wallLength, edgeD, bounDaryPolygon.x(2), bounDaryPolygon.y(2))
-            node_bw_2pointsY(x1, y1, x2, y2, wallLength, -edgeD, bounDaryPolygon.x(3), bounDaryPolygon.y(3))
+            node_bw_2pointsY(x1, y1, x2, y2, wallLength + edgeD, edgeD, bounDaryPolygon.x(2), bounDaryPolygon.y(2))
+            node_bw_2pointsY(x1, y1, x2, y2, wallLength + edgeD, -edgeD, bounDaryPolygon.x(3), bounDaryPolygon.y(3))
             node_bw_2pointsY(x1, y1, x2, y2, -edgeD, -edgeD, bounDaryPolygon.x(4), bounDaryPolygon.y(4))
 
             ' The box is tested with PointInside on the four corners built above, whose extent is
-            ' set by the ±edgeD offsets and by -edgeD and wallLength along the wall.
+            ' set by the ±edgeD offsets and by -edgeD and wallLength + edgeD along the wall.
             If bounDaryPolygon.PointInside(x0, y0, 1) Then
                 myOutput = True
             End If

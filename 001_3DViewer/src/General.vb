@@ -976,6 +976,6 @@ Partial Module General
     ''' resolves against the new directory. Win32 returns nonzero on success and zero on failure.
     ''' </summary>
     Public Declare Function SetCurrentDirectoryA Lib "KERNEL32" (
-                        ByVal lpPathName As String) As Long
+                        ByVal lpPathName As String) As Integer
 
 End Module
