@@ -947,7 +947,8 @@ Module ResultShow
     ''' Writes nodalResults.$, which GetMinMax and ReadNodeRGB read back. Each level starts with a
     ''' "Level i: name &amp;&amp;   Node number = N" line. Then for each l from 1 to LCASE_MAX comes
     ''' a "Load Case l" header with its values, followed by the same for "Load Combination l".
-    ''' Values are comma-separated, 20 per line.
+    ''' Values are comma-separated, 20 per line, with '.' as the decimal separator whatever the
+    ''' culture, as Val reads them back.
     ''' </summary>
     Public Sub GenerateNoderesultFile(iResult As ResultType)
         If iResult = ResultType.Deflection OrElse iResult = ResultType.LongTermDeflections_EC OrElse iResult = ResultType.LongTermDeflections_TS OrElse iResult = ResultType.SoilPressure OrElse iResult = ResultType.Mxx OrElse iResult = ResultType.Myy OrElse iResult = ResultType.Mxy OrElse iResult = ResultType.inplane_sigmaX OrElse iResult = ResultType.inplane_sigmaY OrElse iResult = ResultType.inplane_tauXY OrElse iResult = ResultType.ModeShape Then
@@ -985,11 +986,11 @@ Module ResultShow
                                     ' nodes give lines of 20, 20 and 5 values; 40 nodes give
                                     ' exactly two lines with nothing left over.
                                     If p Mod 20 = 0 Then
-                                        line += ResultData(p).ToString()
+                                        line += ResultData(p).ToString(Globalization.CultureInfo.InvariantCulture)
                                         sw.WriteLine(line)
                                         line = ""
                                     Else
-                                        line = line & ResultData(p).ToString()
+                                        line = line & ResultData(p).ToString(Globalization.CultureInfo.InvariantCulture)
                                         line = line & ","
                                     End If
                                 Next
@@ -1009,11 +1010,11 @@ Module ResultShow
                                 line = ""
                                 For p = 1 To NNODE
                                     If p Mod 20 = 0 Then
-                                        line += ResultData(p).ToString()
+                                        line += ResultData(p).ToString(Globalization.CultureInfo.InvariantCulture)
                                         sw.WriteLine(line)
                                         line = ""
                                     Else
-                                        line = line & ResultData(p).ToString()
+                                        line = line & ResultData(p).ToString(Globalization.CultureInfo.InvariantCulture)
                                         line = line & ","
                                     End If
                                 Next

@@ -50,6 +50,19 @@ Public Class ResultsTests
         Dim data2 = Deflections("displ.$", 1)
         Assert.Equal(data2.Max() * 1000, form.Legend0.Max, 2)
         Assert.Equal(data2.Max(), Contours(form).Max(Function(m) m.Vertices.Max(Function(p) p.Z) - CSng(m.EntityData)), 4)
+
+        ' Load case 1 again under a culture whose decimal separator is a comma.
+        form.ComboBox2.SelectedIndex = 0
+        Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Sample.CallForm(form, "ShowNodalResults")
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+        Assert.Equal(3, Contours(form).Count)
+        Assert.Equal(data.Max() * 1000, form.Legend0.Max, 2)
+        Assert.Equal(data.Max(), Contours(form).Max(Function(m) m.Vertices.Max(Function(p) p.Z) - CSng(m.EntityData)), 4)
         form.Close()
     End Sub
 
