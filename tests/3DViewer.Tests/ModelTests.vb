@@ -96,4 +96,38 @@ Public Class ModelTests
         Assert.NotEqual(Color.Red.ToArgb(), form.Viewport1.Blocks("SupportLine 1").Entities(0).Color.ToArgb())
         form.Close()
     End Sub
+
+    <Fact>
+    Public Sub ColumnWallHistoryIsComparedWithTheModel()
+        Dim folder = Sample.CopyOf({"temporarybackup.$"})
+        General.PathBRANORIOapp = folder
+        FileIO.ReadModel(Path.Combine(folder, "temporarybackup.$"))
+        Numerics.make_zero()
+        Dim ncol = General.NCOL, nwall = General.NWALL
+        Dim colFile = Path.Combine(folder, "column_stages.$"), wallFile = Path.Combine(folder, "wall_stages.$")
+        ' A stage file: the count in the third field of the first line, two more header lines,
+        ' then index, level and coordinates per member.
+        Dim columns = {"0,0," & ncol, "-", "-"}.Concat(Enumerable.Range(1, ncol).Select(Function(c) String.Join(",", c, General.COLUMNS(c).LevelINDEX, General.COLUMNS(c).x, General.COLUMNS(c).y))).ToArray()
+        Dim walls = {"0,0," & nwall, "-", "-"}.Concat(Enumerable.Range(1, nwall).Select(Function(w) String.Join(",", w, General.WALLS(w).LevelINDEX, General.WALLS(w).x1, General.WALLS(w).y1, General.WALLS(w).x2, General.WALLS(w).y2))).ToArray()
+
+        ' A model without columns needs no column stage file, one without walls no wall file.
+        File.WriteAllLines(wallFile, walls)
+        General.NCOL = 0
+        Assert.True(FileIO.isColumnWallLoadHistoryDone())
+        File.Delete(wallFile)
+        File.WriteAllLines(colFile, columns)
+        General.NCOL = ncol : General.NWALL = 0
+        Assert.True(FileIO.isColumnWallLoadHistoryDone())
+
+        ' A moved column, then a moved wall: no match, and each stage file is closed again.
+        General.COLUMNS(1).x += 1
+        Assert.False(FileIO.isColumnWallLoadHistoryDone())
+        File.Open(colFile, FileMode.Open, FileAccess.ReadWrite, FileShare.None).Close()
+        General.COLUMNS(1).x -= 1 : General.NWALL = nwall
+        File.WriteAllLines(wallFile, walls)
+        General.WALLS(2).y2 += 1
+        Assert.False(FileIO.isColumnWallLoadHistoryDone())
+        File.Open(wallFile, FileMode.Open, FileAccess.ReadWrite, FileShare.None).Close()
+        Directory.Delete(folder, True)
+    End Sub
 End Class
