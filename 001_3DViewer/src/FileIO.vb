@@ -10,7 +10,7 @@ Partial Module FileIO
     '==============================================================================
     '   - SUBROUTINE TO READ THE FINITE ELEMENT MESH (NEW VERSION)
     '==============================================================================
-    Public Sub MeshRead(ByVal ierr As Integer)
+    Public Sub MeshRead(ByRef ierr As Integer)
         Dim ilevelIndex As Integer = General.ilevelComboindex
         Dim icount As Integer = 1
         ierr = 1
@@ -159,9 +159,10 @@ Partial Module FileIO
         End If
 
         ' Groups on lower levels come first in SlabMeshGroups. This level's groups are written to
-        ' slots count+1 through count+ngroup, so that ordering must hold.
+        ' slots count+1 through count+ngroup, so that ordering must hold. Outside programType 1 a
+        ' level's groups carry LevelINDEX one higher (see GetGroupOnFloor).
         For i = 1 To NSlabMeshGroup
-            If SlabMeshGroups(i).LevelINDEX < ilevelindex Then
+            If SlabMeshGroups(i).LevelINDEX < ilevelindex + If(programType = 1, 0, 1) Then
                 count = count + 1
             End If
         Next

@@ -106,4 +106,30 @@ Public Class DeformedTests
         form.Close()
         Directory.Delete(folder, True)
     End Sub
+
+    <Fact>
+    Public Sub MeshReadReportsAMissingMeshAndFillsEachLevelsOwnGroups()
+        Dim folder = Sample.CopyOf({"temporarybackup.$"})
+        General.PathBRANORIOapp = folder
+        FileIO.ReadModel(Path.Combine(folder, "temporarybackup.$"))
+        ' The one-argument form reads the level of ilevelComboindex; this folder has no mesh file.
+        General.ilevelComboindex = 0
+        Dim ierr As Integer = 0
+        FileIO.MeshRead(ierr)
+        Assert.Equal(1, ierr)
+
+        ' Above grade one mesh.$ holds level 1's group; its LevelINDEX is 2 and it follows the
+        ' group of level 0 (LevelINDEX 1).
+        File.WriteAllLines(Path.Combine(folder, "mesh.$"), {"Mesh", "3 1", "Above grade", "1 0 0", "2 4 0", "3 0 3", "1 1 2 3", "SLAB Mesh Group", "1", "1, 1", "1, 1", "0"})
+        General.programType = 3
+        General.NSlabMeshGroup = 2
+        ReDim General.SlabMeshGroups(2)
+        General.SlabMeshGroups(1).LevelINDEX = 1
+        General.SlabMeshGroups(2).LevelINDEX = 2
+        FileIO.MeshRead(1, ierr)
+        General.programType = 1
+        Assert.Equal(6.0!, General.SlabMeshGroups(2).area)
+        Assert.Equal(0, General.SlabMeshGroups(1).nelement)
+        Directory.Delete(folder, True)
+    End Sub
 End Class
