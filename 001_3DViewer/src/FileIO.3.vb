@@ -112,9 +112,8 @@ Partial Module FileIO
                     ' The SLABS section is read into SLABS or into GeometryLineGroup depending on
                     ' Mesh2009. The line layout is the same either way.
                     If Not Mesh2009 Then
-                        ' Errors inside the slab block are swallowed here. Slabs read before the
-                        ' bad line stay loaded, the file is not deleted, and the later sections
-                        ' still load.
+                        ' Errors inside the slab block go on to the outer Catch, as in every other
+                        ' section, so nSlab never counts slabs that were not read.
                         Try
                             str = sr.ReadLine
                             MeshImage.nSlab = str
@@ -144,6 +143,7 @@ Partial Module FileIO
                                 Next
                             Next
                         Catch ex As Exception
+                            Throw
                         End Try
                     Else
                         ' This branch has no inner Try, so an error here goes to the outer Catch.

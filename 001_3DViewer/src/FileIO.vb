@@ -31,6 +31,7 @@ Partial Module FileIO
             NELEMENT = Val(substr1(1))
             ' Outside programType 1 an empty mesh leaves ierr at 1 and skips group reading.
             If (programType <> 1) And (NNODE = 0) And (NELEMENT = 0) Then
+                sr1.Close()
                 Exit Sub
             End If
 

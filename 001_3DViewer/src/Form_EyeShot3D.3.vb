@@ -45,45 +45,48 @@ Partial Class Form_EyeShot3D
 
         '  read displ file
         reader_mr = New System.IO.StreamReader((ResultFilePath & "\displ.$"))
+        Try
 
-        ' find number of nodal displacements per level
-        nnode_check = 0
-        For i = 1 To NLEVEL()
-            nnode_check = nnode_check + LEVELS(i).NNode
-        Next i
+            ' find number of nodal displacements per level
+            nnode_check = 0
+            For i = 1 To NLEVEL()
+                nnode_check = nnode_check + LEVELS(i).NNode
+            Next i
 
-        '  read node displacements
-        i_lev = iLC_LCOMBINATION_DETAIL_index + 1
+            '  read node displacements
+            i_lev = iLC_LCOMBINATION_DETAIL_index + 1
 
-        '  skip to start level
-        For i = 1 To i_lev - 1
-            ' Each load-case block is two header lines followed by one line per node of every
-            ' level, so block 3 starts after 2 × (2 + nnode_check) lines.
-            line_from_displ_string = reader_mr.ReadLine
-            line_from_displ_string = reader_mr.ReadLine
-            '  skip load type line & column headings
-            For k = 1 To nnode_check
+            '  skip to start level
+            For i = 1 To i_lev - 1
+                ' Each load-case block is two header lines followed by one line per node of every
+                ' level, so block 3 starts after 2 × (2 + nnode_check) lines.
                 line_from_displ_string = reader_mr.ReadLine
-            Next k
+                line_from_displ_string = reader_mr.ReadLine
+                '  skip load type line & column headings
+                For k = 1 To nnode_check
+                    line_from_displ_string = reader_mr.ReadLine
+                Next k
 
-        Next i
-        line_from_displ_string = reader_mr.ReadLine
+            Next i
+            line_from_displ_string = reader_mr.ReadLine
 
-        line_from_displ_string = reader_mr.ReadLine
+            line_from_displ_string = reader_mr.ReadLine
 
-        ' Rows and columns start at 1, so index 0 is unused.
-        ReDim displ_level_values(nnode_check, 3)
+            ' Rows and columns start at 1, so index 0 is unused.
+            ReDim displ_level_values(nnode_check, 3)
 
-        For j = 1 To nnode_check
-            ' Field 0 is ignored; fields 1 to 3 are the x, y and z movements, and Val gives 0 for
-            ' text that is not a number.
-            line_split = reader_mr.ReadLine.Split(","c)
+            For j = 1 To nnode_check
+                ' Field 0 is ignored; fields 1 to 3 are the x, y and z movements, and Val gives 0 for
+                ' text that is not a number.
+                line_split = reader_mr.ReadLine.Split(","c)
 
-            displ_level_values(j, 1) = Val(line_split(1))
-            displ_level_values(j, 2) = Val(line_split(2))
-            displ_level_values(j, 3) = Val(line_split(3))
-        Next j
-        reader_mr.Close()
+                displ_level_values(j, 1) = Val(line_split(1))
+                displ_level_values(j, 2) = Val(line_split(2))
+                displ_level_values(j, 3) = Val(line_split(3))
+            Next j
+        Finally
+            reader_mr.Close()
+        End Try
 
         For imod = 0 To ilevelComboindexCount - 1
             ' NODE_XY holds the mesh just read for this level, so the matching below depends on

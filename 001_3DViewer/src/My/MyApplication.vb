@@ -14,7 +14,7 @@ Namespace My
             If ArgsStr.Length > 1 Then
                 '--------------------------------------RECEIVE PARAMETERS FROM BRANORIO.exe--------------------------
                 ParameterStr = Trim(ArgsStr(1))
-                PathBRANORIOapp = ArgsStr(2)
+                If ArgsStr.Length > 2 Then PathBRANORIOapp = ArgsStr(2)
             Else
                 '--------------------------->NO RECEIVED PARAMETER FILE OR PATH -------------------- 
                 programType = 4
