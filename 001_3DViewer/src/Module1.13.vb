@@ -44,8 +44,8 @@ Partial Module Module1
                 actual_y = COLUMNS(columns_to_plot(actual_col)).y
                 counter_col_NEW = 0
                 For col = 1 To NCOL
-                    ' Only the column being tested against itself is skipped.
-                    If col <> columns_to_plot(actual_col) Then
+                    ' Columns already selected or already found are skipped, so none is added twice.
+                    If Array.IndexOf(columns_to_plot, col, 1, Ncol_to_plot) < 0 And Array.IndexOf(aligned, col, 1, naligned_NEW) < 0 Then
                         test = (Abs(actual_x - COLUMNS(col).x) <= tol And Abs(actual_y - COLUMNS(col).y) <= tol)
                         If test = True Then
                             naligned_NEW += 1
@@ -111,7 +111,7 @@ Partial Module Module1
                 actual_y2 = WALLS(walls_to_plot(actual_col)).y2
                 counter_col_NEW = 0
                 For col = 1 To NWALL
-                    If col <> walls_to_plot(actual_col) Then
+                    If Array.IndexOf(walls_to_plot, col, 1, Nwall_to_plot) < 0 And Array.IndexOf(aligned, col, 1, naligned_NEW) < 0 Then
                         Dim distance As Single
                         distance = get_distance_two_points(actual_x1, actual_y1, actual_x2, actual_y2)
                         Dim A2x, A2y, A1x, A1y As Single
@@ -197,7 +197,7 @@ Partial Module Module1
                 actual_y2 = COLUMNS_INCLINED(columnsInc_to_plot(actual_col)).y2
                 counter_col_NEW = 0
                 For col = 1 To NCOL_INCLINED
-                    If col <> columnsInc_to_plot(actual_col) Then
+                    If Array.IndexOf(columnsInc_to_plot, col, 1, NcolInc_to_plot) < 0 And Array.IndexOf(aligned, col, 1, naligned_NEW) < 0 Then
                         test = (Abs(actual_x1 - COLUMNS_INCLINED(col).x2) <= tol And Abs(actual_y1 - COLUMNS_INCLINED(col).y2) <= tol) OrElse (Abs(actual_x2 - COLUMNS_INCLINED(col).x1) <= tol And Abs(actual_y2 - COLUMNS_INCLINED(col).y1) <= tol)
                         If test = True Then
                             naligned_NEW += 1

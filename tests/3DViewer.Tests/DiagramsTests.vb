@@ -58,6 +58,21 @@ Public Class DiagramsTests
         ' The value line is 8/10 of the widest diagram (InputTrackBar2 5 x 0.2 m) off the axis at the bottom.
         Assert.Equal(0.8, Point3D.Distance(quad.Vertices(0), quad.Vertices(1)), 3)
         form.Close()
+
+        ' Members selected together that match each other are not added again: columns 2 and 6,
+        ' the collinear walls 1 and 2, and inclined column 1 with a second one from its top end.
+        Dim columns() As Integer = {0, 2, 6}, walls() As Integer = {0, 1, 2}, inclined() As Integer = {0, 1, 2}
+        Dim nc = 2, nw = 2, ni = 2
+        Module1.find_columns_aligned(nc, columns)
+        Module1.find_walls_aligned(nw, walls)
+        General.NCOL_INCLINED = 2
+        ReDim Preserve General.COLUMNS_INCLINED(2)
+        General.COLUMNS_INCLINED(2) = General.COLUMNS_INCLINED(1)
+        General.COLUMNS_INCLINED(2).x1 = 8.5 : General.COLUMNS_INCLINED(2).x2 = 10
+        Module1.find_columnsInc_aligned(ni, inclined)
+        Assert.Equal({0, 2, 6}, columns.Take(nc + 1))
+        Assert.Equal({0, 1, 2}, walls.Take(nw + 1))
+        Assert.Equal({0, 1, 2}, inclined.Take(ni + 1))
     End Sub
 
     <Fact>
