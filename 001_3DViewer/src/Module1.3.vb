@@ -58,7 +58,9 @@ Partial Module Module1
 
                     ' Each recorded index is removed by shifting the corners after it down one
                     ' slot. The count then drops by one and both arrays shrink to match. With none
-                    ' recorded, this loop does not run.
+                    ' recorded, this loop does not run. The indices are sorted first, so they are
+                    ' removed from the highest down and no shift moves a corner still to be removed.
+                    Array.Sort(dupl_list_sd, 1, k_sd)
                     For n_td = k_sd To 1 Step -1
                         'Koordinatlarin yukardan asagiya deger atamasi
                         If dupl_list_sd(n_td) <> COLUMNS(i_sd).CurveArray(1).ncorner Then
@@ -132,6 +134,7 @@ Partial Module Module1
                     Next
 
                     If k_sd > 0 Then
+                        Array.Sort(dupl_list_sd, 1, k_sd)
                         For n_td = k_sd To 1 Step -1
                             'Koordinatlarin yukardan asagiya deger atamasi
                             If dupl_list_sd(n_td) <> GeometryLineGroups(i_sd).ncorner Then
@@ -234,11 +237,10 @@ Partial Module Module1
 
 
         array_Out_No = 0
-        ' array_Out_No is the number of rows of array_out, up to its upper bound, with a nonzero x
-        ' or y. It is not j. Rows the caller left filled past the kept ones are counted, and a
-        ' kept point at exactly (0,0) is not.
+        ' array_Out_No is the number of rows kept, j. Rows the caller left filled past the kept
+        ' ones are not counted, and a kept point at exactly (0,0) is.
         For i = 1 To UBound(array_out)
-            If array_out(i, 1) <> 0 Or array_out(i, 2) <> 0 Then
+            If i <= j Then
                 array_Out_No = array_Out_No + 1
             End If
         Next i
@@ -307,7 +309,7 @@ Partial Module Module1
 
         array_Out_No = 0
         For i = 1 To UBound(array_out)
-            If array_out(i, 1) <> 0 Or array_out(i, 2) <> 0 Then
+            If i <= j Then
                 array_Out_No = array_Out_No + 1
             End If
         Next i

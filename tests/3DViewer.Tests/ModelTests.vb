@@ -34,6 +34,37 @@ Public Class ModelTests
     End Sub
 
     <Fact>
+    Public Sub DuplicateCornersAndRowsAreRemovedKeepingTheFirst()
+        FileIO.ReadModel(Path.Combine(Sample.Folder, "temporarybackup.$"))
+        Numerics.make_zero()
+        ' Corners A B B A C: the inner repeat (3) is recorded after the outer one (4).
+        With General.COLUMNS(4).CurveArray(1)
+            .ncorner = 5 : .x = {0, 0, 1, 1, 0, 1} : .y = {0, 0, 0, 0, 0, 1}
+        End With
+        With General.GeometryLineGroups(1)
+            .ncorner = 5 : .x = {0, 0, 1, 1, 0, 1} : .y = {0, 0, 0, 0, 0, 1}
+        End With
+        Module1.DeleteDuplicateCornersinComplexColumns()
+        Module1.DeleteDuplicateGeometryLineNode2()
+        Assert.Equal({0!, 0!, 1!, 1!}, General.COLUMNS(4).CurveArray(1).x)
+        Assert.Equal({0!, 0!, 0!, 1!}, General.COLUMNS(4).CurveArray(1).y)
+        Assert.Equal({0!, 0!, 1!, 1!}, General.GeometryLineGroups(1).x)
+        Assert.Equal({0!, 0!, 0!, 1!}, General.GeometryLineGroups(1).y)
+
+        ' Rows (1,1) (0,0) (1,1) (2,2) into an output holding older rows: the count is of the rows
+        ' kept, the origin among them (the second routine leaves the first and last row unsearched).
+        Dim rows(,) As Single = {{0, 0, 0}, {0, 1, 1}, {0, 0, 0}, {0, 1, 1}, {0, 2, 2}}
+        Dim out1(6, 2) As Single, out2(6, 2) As Single, n1, n2 As Integer
+        For i = 1 To 6
+            out1(i, 1) = 9 : out1(i, 2) = 9 : out2(i, 1) = 9 : out2(i, 2) = 9
+        Next
+        Module1.delete_duplicate_elements_in_array_Type2(4, rows, n1, out1)
+        Module1.delete_duplicate_elements_in_array_Type2_version2(4, rows, n2, out2)
+        Assert.Equal(3, n1)
+        Assert.Equal(4, n2)
+    End Sub
+
+    <Fact>
     Public Sub LoadBuildsOneBlockPerElementAtItsLevel()
         Dim form = Sample.OpenForm()
 
