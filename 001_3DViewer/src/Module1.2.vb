@@ -82,7 +82,7 @@ Partial Module Module1
                 Dim Yb2_MINMAX As Single = -1.0E+30
                 Dim n As Integer = 0
 
-                Call GetSlabsBoundary(LevelComboINDEX.SelectedIndex, Xb1_MINMAX, Yb1_MINMAX, Xb2_MINMAX, Yb2_MINMAX, n)
+                Call GetSlabsBoundary(level - 1, Xb1_MINMAX, Yb1_MINMAX, Xb2_MINMAX, Yb2_MINMAX, n)
                 If Mesh2009 = True Then
                     Call GetGeometryLineGroupsBoundary(level - 1, Xb1_MINMAX, Yb1_MINMAX, Xb2_MINMAX, Yb2_MINMAX, n)
                 End If
@@ -439,9 +439,9 @@ Partial Module Module1
             For slabpresentt = 1 To NSlabMeshGroup
                 If SlabMeshGroups(slabpresentt).LevelINDEX = ilevel Then
                     If SlabMeshGroups(slabpresentt).thickness > 0 Then
-                        slab_alani = SlabMeshGroups(slabpresentt).area
+                        slab_alani = slab_alani + SlabMeshGroups(slabpresentt).area
                     Else
-                        kiris_alani = SlabMeshGroups(slabpresentt).area
+                        kiris_alani = kiris_alani + SlabMeshGroups(slabpresentt).area
                     End If
                 End If
             Next
@@ -568,10 +568,12 @@ Partial Module Module1
                 If COLUMNS(i_column).LevelINDEX = NLEVEL() - ilevel Then
                     above_column = 0
                     For j_column = 1 To NCOL
-                        If COLUMNS(j_column).LevelINDEX = COLUMNS(i_column).LevelINDEX + 1 Then
+                        If COLUMNS(j_column).LevelINDEX = COLUMNS(i_column).LevelINDEX + 1 Or j_column = NCOL Then
                             ' A column counts as supported when a column above sits within ZERO in
-                            ' both X and Y, or when it lies on a wall of the level above.
-                            If Math.Abs(COLUMNS(j_column).x - COLUMNS(i_column).x) < ZERO And Math.Abs(COLUMNS(j_column).y - COLUMNS(i_column).y) < ZERO Then
+                            ' both X and Y, or when it lies on a wall of the level above. The walls
+                            ' are also searched at the last column, so a level above without columns
+                            ' has its walls checked too.
+                            If COLUMNS(j_column).LevelINDEX = COLUMNS(i_column).LevelINDEX + 1 And Math.Abs(COLUMNS(j_column).x - COLUMNS(i_column).x) < ZERO And Math.Abs(COLUMNS(j_column).y - COLUMNS(i_column).y) < ZERO Then
                                 above_column = 1
                                 Exit For
                             Else

@@ -64,6 +64,22 @@ Public Class DeformedTests
         Assert.True(Sample.BlockShown(form, "Drift outline 3"))
         Assert.False(Sample.BlockShown(form, "Deformed slab 3"))
         form.Close()
+
+        ' With Mesh2009 0 the roof's drift is read at the corners of its slab alike (SLABS: the
+        ' four slabs PRESSURES names, one on the roof).
+        Dim folder = Sample.CopyOf(Directory.GetFiles(Sample.Folder).Select(Function(f) Path.GetFileName(f)).ToArray())
+        Dim model = Path.Combine(folder, "temporarybackup.$")
+        Dim slabs = {0, 1, 2, 2}.Select(Function(l) "S " & l & " 0.2 1 4 -0.5 -0.5 10.5 -0.5 10.5 8.5 -0.5 8.5")
+        File.WriteAllText(model, File.ReadAllText(model).Replace("Mesh2009 1", "Mesh2009 0") & "SLABS" & vbLf & "4" & vbLf & String.Join(vbLf, slabs) & vbLf)
+        form = Sample.OpenForm(folder)
+        scale = Tick(form)
+        form.RadioButton14.Checked = True
+        moved = CType(form.Viewport1.Blocks("Drift outline 3").Entities(0), LinearPath)
+        wire = CType(form.Viewport1.Blocks("Undeformed slab 3").Entities(0), LinearPath)
+        Assert.Equal(0.0044 * scale, moved.Vertices(0).X - wire.Vertices(0).X, 4)
+        Assert.Equal(0.0022 * scale, moved.Vertices(0).Y - wire.Vertices(0).Y, 4)
+        form.Close()
+        Directory.Delete(folder, True)
     End Sub
 
     <Fact>

@@ -65,6 +65,29 @@ Public Class ModelTests
     End Sub
 
     <Fact>
+    Public Sub SeismicChecksCountEverySlabGroupAndWallOfALevel()
+        General.PathBRANORIOapp = Sample.Folder
+        FileIO.ReadModel(Path.Combine(Sample.Folder, "temporarybackup.$"))
+        Numerics.make_zero()
+        ' Level_1 (LevelINDEX 1): the void V1 (4 m2) is under a third of its slabs S1 and S4
+        ' (99 + 8.25 m2), though above a third of S4 alone.
+        General.SlabMeshGroups(2).area = 99 : General.SlabMeshGroups(3).area = 4 : General.SlabMeshGroups(4).area = 8.25
+        Dim imsg = ""
+        Module1.Check_A2_I_TDY(imsg)
+        Assert.Equal("", imsg)
+
+        ' Ground (LevelINDEX 2) keeps wall 1, (0, 8) to (5, 8), and no column; column 5 of
+        ' Level_1 moves onto that wall's end.
+        For i = 1 To 4
+            General.COLUMNS(i).LevelINDEX = 0
+        Next
+        General.COLUMNS(5).y = 8
+        Dim msg1 = "", msg2 = "", msg3 = ""
+        Module1.Check_B3_TDY(msg1, msg2, msg3)
+        Assert.Equal("6,  7,  8,  ", msg1)
+    End Sub
+
+    <Fact>
     Public Sub LoadBuildsOneBlockPerElementAtItsLevel()
         Dim form = Sample.OpenForm()
 
