@@ -29,8 +29,9 @@ Partial Module Module1
             GetGeometryLineGroupsBoundary(ilevelindex, X1G, Y1G, X2G, Y2G, n)
         End If
 
-        ' The count guards matter because a helper assigns nothing when its whole list is empty.
-        ' Its four locals then stay at 0 and would pull the box to the origin. When the list is
+        ' The count guards matter because a helper assigns nothing when its whole list is empty
+        ' (the line groups' helper, nor when Mesh2009 is off, so their guards test it too). Its
+        ' four locals then stay at 0 and would pull the box to the origin. When the list is
         ' non-empty but holds nothing on this storey, the helper returns its sentinels, and those
         ' never pass these tests. For example, slabs spanning x 2 to 10 with walls only on other
         ' storeys leave X1W at 1e11, which is not below 2.
@@ -46,7 +47,7 @@ Partial Module Module1
         If X1C < xLeft And NCOL > 0 Then
             xLeft = X1C
         End If
-        If X1G < xLeft And NGeometryLineGroup > 0 Then
+        If X1G < xLeft And Mesh2009 And NGeometryLineGroup > 0 Then
             xLeft = X1G
         End If
 
@@ -62,7 +63,7 @@ Partial Module Module1
         If Y1C < ybtm And NCOL > 0 Then
             ybtm = Y1C
         End If
-        If Y1G < ybtm And NGeometryLineGroup > 0 Then
+        If Y1G < ybtm And Mesh2009 And NGeometryLineGroup > 0 Then
             ybtm = Y1G
         End If
 
@@ -78,7 +79,7 @@ Partial Module Module1
         If X2C > xright And NCOL > 0 Then
             xright = X2C
         End If
-        If X2G > xright And NGeometryLineGroup > 0 Then
+        If X2G > xright And Mesh2009 And NGeometryLineGroup > 0 Then
             xright = X2G
         End If
 
@@ -94,7 +95,7 @@ Partial Module Module1
         If Y2C > ytop And NCOL > 0 Then
             ytop = Y2C
         End If
-        If Y2G > ytop And NGeometryLineGroup > 0 Then
+        If Y2G > ytop And Mesh2009 And NGeometryLineGroup > 0 Then
             ytop = Y2G
         End If
         If Mesh2009 And NGeometryLineGroup > 0 Then

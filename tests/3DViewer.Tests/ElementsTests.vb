@@ -53,6 +53,18 @@ Public Class ElementsTests
         Sample.CallForm(form, "update_visibility", 16)
         Assert.False(ground.Visible)
         form.Close()
+
+        ' A slab from (20, 20) to (30, 28) with Mesh2009 0 and a geometry line group: the ground
+        ' is a fifth (+ 1 m) larger than the slab and keeps clear of the origin.
+        Dim folder = Sample.CopyOf({"3dViewParam.$"})
+        File.WriteAllText(Path.Combine(folder, "temporarybackup.$"), String.Join(vbLf, {"RCB 1.0", "SETTINGS", "1", "Mesh2009 0", "LEVELS", "2", "Ground 0 3 0 0", "Roof 3 0 0 0",
+            "SLABS", "1", "S1 0 0.2 1 4 20 20 30 20 30 28 20 28", "GEOMETRYLINEGROUPS", "1", "GL1 0 1 4 20 20 30 20 30 28 20 28", ""}))
+        form = Sample.OpenForm(folder)
+        ground = CType(Sample.FormField(form, "m_ground"), Quad)
+        Assert.Equal(17.0, ground.Vertices.Min(Function(p) p.X), 3)
+        Assert.Equal(17.4, ground.Vertices.Min(Function(p) p.Y), 3)
+        form.Close()
+        Directory.Delete(folder, True)
     End Sub
 
     <Fact>
