@@ -109,7 +109,7 @@ Partial Module Module1
             BuildingModelSettings.EARTHQ_X = 999
             BuildingModelSettings.EARTHQ_Y = 999
             BuildingModelSettings.EARTHQ_X_Analysis = 999
-            BuildingModelSettings.EARTHQ_X_Analysis = 999
+            BuildingModelSettings.EARTHQ_Y_Analysis = 999
 
             BuildingModelSettings.AVL_MEMORY = 4
 
