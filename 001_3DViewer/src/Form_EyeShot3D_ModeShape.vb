@@ -35,11 +35,12 @@ Partial Class Form_EyeShot3D
                     If nOutput.EndOfStream = True Then
                         Dim Output As DialogResult = MsgBox("No Frequency Analysis Results.", vbCritical + vbOKOnly, "ERROR")
                         nOutput.Close()
+                        Exit Sub
                     End If
                 Loop
                 ' Skips the line that follows the section header before the slab rows begin.
                 line = nOutput.ReadLine
-                Dim ncorner As Int16 = SLABS(NSLAB).ncorner
+                Dim ncorner As Int16 = SLABS.Max(Function(slab) slab.ncorner)
                 ReDim Slab_GL(NSLAB, ncorner)
                 Dim n As Integer
                 Dim nInteger() As Integer
@@ -50,7 +51,7 @@ Partial Class Form_EyeShot3D
                     Dim elements As String() = Regex.Split(Trim(txt), "\s+") ' line separator
                     n = Val(elements(0))
                     ReDim nInteger(ncorner)
-                    For j = 1 To ncorner
+                    For j = 1 To SLABS(i).ncorner
                         ' Node numbers are kept as strings in an Object array and are converted
                         ' when used as array indices below.
                         Slab_GL(i, j) = elements(j)
@@ -63,6 +64,7 @@ Partial Class Form_EyeShot3D
                     If nOutput.EndOfStream = True Then
                         Dim Output As DialogResult = MsgBox("No Frequency Analysis Results.", vbCritical + vbOKOnly, "ERROR")
                         nOutput.Close()
+                        Exit Sub
                     End If
                 Loop
                 line = nOutput.ReadLine
@@ -119,12 +121,14 @@ Partial Class Form_EyeShot3D
                     Dim istop = 0
                     If ncorner = 4 Then
                         ' A four-corner panel whose first and fourth nodes share undeformed
-                        ' coordinates is a triangle. The closing slot is dropped, and istop = 1
-                        ' limits the 3D vertex copy to three points.
+                        ' coordinates is a triangle. The closing slot is dropped, the fourth corner
+                        ' closing the outline, so it goes on with three corners, and istop = 1
+                        ' limits the 3D vertex copy to those three points.
                         If Xn_GL(Slab_GL(i, 1)) = Xn_GL(Slab_GL(i, 4)) And Yn_GL(Slab_GL(i, 1)) = Yn_GL(Slab_GL(i, 4)) And _
                             Zn_GL(Slab_GL(i, 1)) = Zn_GL(Slab_GL(i, 4)) Then
                             ReDim Preserve pO.Vertices(ncorner - 1)
                             istop = 1
+                            ncorner = ncorner - 1
                         Else
                             pO.Vertices(ncorner) = pO.Vertices(0)
                         End If
@@ -185,7 +189,7 @@ Partial Class Form_EyeShot3D
                             sO.Vertices(j) = Vertices3D
                         Next
                     ElseIf istop = 1 Then
-                        For j = 0 To ncorner - 2
+                        For j = 0 To ncorner - 1
                             Dim Vertices3D As Point3D = New Point3D
                             Vertices3D.x = xs_r(j)
                             Vertices3D.y = ys_r(j)
@@ -256,6 +260,7 @@ Partial Class Form_EyeShot3D
                                     Zn_GL(GL_GL(i).nInteger(1)) = Zn_GL(GL_GL(i).nInteger(4)) Then
                                     ReDim Preserve pO.Vertices(ncorner - 1)
                                     istop = 1
+                                    ncorner = ncorner - 1
                                 Else
                                     pO.Vertices(ncorner) = pO.Vertices(0)
                                 End If
@@ -310,7 +315,7 @@ Partial Class Form_EyeShot3D
                                     sO.Vertices(j) = Vertices3D
                                 Next
                             ElseIf istop = 1 Then
-                                For j = 0 To ncorner - 2
+                                For j = 0 To ncorner - 1
                                     Dim Vertices3D As Point3D = New Point3D
                                     Vertices3D.x = xs_r(j)
                                     Vertices3D.y = ys_r(j)

@@ -26,6 +26,31 @@ Public Class AnimationTests
         Assert.True(form.Timer1.Enabled)
         form.Check5.Checked = False
         form.Close()
+
+        ' GL1 closed by a fourth corner on its first node: a triangle of three corners.
+        Dim folder = Sample.CopyOf({"temporarybackup.$", "3dViewParam.$", "eigen1.$"})
+        Dim nodes = File.ReadAllText(Path.Combine(Sample.Folder, "geometry_nodes.$"))
+        File.WriteAllText(Path.Combine(folder, "geometry_nodes.$"), nodes.Replace("    4     8", "    4     5"))
+        form = Sample.OpenForm(folder)
+        form.Check5.Checked = True
+        Tick(form, "Timer1")
+        Assert.Equal(3, CType(form.Viewport1.Blocks("Slab_ModeShape1").Entities(0), Mesh).Vertices.Length)
+        form.Check5.Checked = False
+        form.Close()
+
+        ' Slab panels (Mesh2009 0): S2 a four-corner triangle, S4 (the last) of three corners.
+        folder = Sample.CopyOf({"3dViewParam.$", "eigen1.$"})
+        File.WriteAllText(Path.Combine(folder, "temporarybackup.$"), File.ReadAllText(Path.Combine(Sample.Folder, "temporarybackup.$")).Replace("Mesh2009 1", "Mesh2009 0") &
+            "SLABS" & vbLf & "4" & vbLf & "S1 0 0.2 1 4 -0.5 -0.5 10.5 -0.5 10.5 8.5 -0.5 8.5" & vbLf & "S2 1 0.2 1 4 -0.5 -0.5 10.5 -0.5 10.5 8.5 -0.5 -0.5" & vbLf &
+            "S3 2 0.25 1 4 -0.5 -0.5 10.5 -0.5 10.5 8.5 -0.5 8.5" & vbLf & "S4 2 0.25 1 3 0 0 10 0 10 8" & vbLf)
+        File.WriteAllText(Path.Combine(folder, "geometry_nodes.$"), nodes & " SLAB PANEL NODES" & vbLf & "4" & vbLf & "1 9 10 11 12" & vbLf & "2 5 6 7 5" & vbLf & "3 1 2 3 4" & vbLf & "4 13 14 16" & vbLf)
+        form = Sample.OpenForm(folder)
+        form.Check5.Checked = True
+        Tick(form, "Timer1")
+        Assert.True(form.Check5.Checked)
+        Assert.Equal({4, 3, 4, 3}, Enumerable.Range(1, 4).Select(Function(i) CType(form.Viewport1.Blocks("Slab_ModeShape" & i).Entities(0), Mesh).Vertices.Length))
+        form.Check5.Checked = False
+        form.Close()
     End Sub
 
     <Fact>
