@@ -117,7 +117,7 @@ Partial Friend Class Form_EyeShot3D
                 Dim RESULT_CASE = Me.LoadCaseDetailCombo.SelectedIndex + 1
 
                 Dim nvertices = General.WALLS(IW).n_vertices
-                If nvertices = 0 Then Exit Sub
+                If nvertices = 0 Then GoTo 10
                 Dim mymesh1 As Entities.Mesh = New Entities.Mesh(Entities.Mesh.natureType.ColorPlain)
                 mymesh1.NormalAveragingMode = Entities.Mesh.normalAveragingType.Averaged
 
