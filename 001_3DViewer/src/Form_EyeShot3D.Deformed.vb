@@ -103,8 +103,7 @@ Partial Class Form_EyeShot3D
     ''' </summary>
     Private Sub plot_slabs_deformed(ByVal lc As Integer)
         Dim dx(NLEVEL(), 4) As Single, dy(NLEVEL(), 4) As Single, ierr As Integer
-        ' ReadStoreyDrifts reads the plan view's level combo and the grid, which this viewer lacks.
-        If LevelComboINDEX Is Nothing Then LevelComboINDEX = New ToolStripComboBox
+        ' ReadStoreyDrifts reads the grid, which this viewer lacks.
         If Grid Is Nothing Then ReDim Grid(1)
         ReadStoreyDrifts(0, lc, dx, dy, ierr)
 
