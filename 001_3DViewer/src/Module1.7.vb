@@ -240,9 +240,9 @@ Partial Module Module1
                             Walls(nNode).InternalVertices(ivert).sigmay_comb(ncomb_input) *= -1
                             Walls(nNode).InternalVertices(ivert).taoxy_comb(ncomb_input) *= -1
                         Next
-                        ' Reading stops early once the last wall has combination arrays and the
-                        ' last combination number is reached.
-                        If Not Walls(NWALL).InternalVertices Is Nothing AndAlso Not Walls(NWALL).InternalVertices(1).sigmax_comb Is Nothing And ncomb_input = Ncombinations Then
+                        ' Reading stops early once the last wall's block of the last combination
+                        ' is read, whether the file lists its blocks by wall or by combination.
+                        If nNode = NWALL And ncomb_input = Ncombinations Then
                             objReader.Close()
                             Exit Do
                         End If
@@ -507,11 +507,12 @@ Partial Module Module1
                             x1 = Walls(iw).Vertices(iel).X
                             y1 = Walls(iw).Vertices(iel).Y
                             z1 = Walls(iw).Vertices(iel).Z
-                            ' Top edge points only match entries recorded with a LevelINDEX one
-                            ' less than this wall's.
+                            ' Top edge points only match entries recorded with this wall's
+                            ' LevelINDEX or one less (the level above).
                             If Walls(iw).Vertices(iel).borderlocation = PlaneDirection.top Then
                                 For i As Integer = 1 To listwall.Count
-                                    If listwall(i - 1).levelIndex = Walls(iw).LevelINDEX - 1 Then
+                                    If listwall(i - 1).levelIndex = Walls(iw).LevelINDEX - 1 OrElse
+                                       listwall(i - 1).levelIndex = Walls(iw).LevelINDEX Then
                                         Dim dist, x2, y2, z2 As Single
                                         x2 = listwall(i - 1).X
                                         y2 = listwall(i - 1).Y
@@ -554,7 +555,8 @@ Partial Module Module1
                                     ' Bottom points match entries from the same LevelINDEX or one
                                     ' more. A top point at level n and a bottom point at level n-1
                                     ' therefore meet whichever wall is visited first, since each
-                                    ' searches the other's level.
+                                    ' searches the other's level as well as its own, and the
+                                    ' entry is kept under the level of the one visited first.
                                     If listwall(i - 1).levelIndex = Walls(iw).LevelINDEX + 1 OrElse
                                        listwall(i - 1).levelIndex = Walls(iw).LevelINDEX Then
                                         Dim dist, x3, y3, z3 As Single
@@ -660,7 +662,8 @@ Partial Module Module1
                             z1 = Walls(iw).Vertices(iel).Z
                             If Walls(iw).Vertices(iel).borderlocation = PlaneDirection.top Then
                                 For i As Integer = 1 To listwall.Count
-                                    If listwall(i - 1).levelIndex = Walls(iw).LevelINDEX - 1 Then
+                                    If listwall(i - 1).levelIndex = Walls(iw).LevelINDEX - 1 OrElse
+                                       listwall(i - 1).levelIndex = Walls(iw).LevelINDEX Then
                                         Dim dist, x2, y2, z2 As Single
                                         x2 = listwall(i - 1).X
                                         y2 = listwall(i - 1).Y

@@ -117,6 +117,25 @@ Public Class DiagramsTests
         GetType(RadioButton).GetMethod("OnClick", flags).Invoke(radio, {EventArgs.Empty})
         Assert.False(form.SigmaYYRadioButton.Checked)
         Assert.Equal("σx (MPa)", form.Legend0.Title)
+
+        ' Without fast reading, W1's top edge (Ground) and W2's bottom edge (Level_1 above it) share
+        ' their average.
+        form.fastReadingDataCheckbox.Checked = False
+        Dim topOfW1 = General.WALLS(1).Vertices.First(Function(v) v.isBorderNode AndAlso v.borderlocation = PlaneDirection.top)
+        Dim bottomOfW2 = General.WALLS(2).Vertices.First(Function(v) v.isBorderNode AndAlso v.borderlocation = PlaneDirection.bottom AndAlso v.dx = topOfW1.dx)
+        Assert.Equal(bottomOfW2.sigmay(1), topOfW1.sigmay(1))
+        Dim lastCombination = General.WALLS(3).InternalVertices(1).sigmay_comb(2)
+        form.Close()
+
+        ' w09f.$ listed by combination, then by wall: every wall still gets the last combination.
+        Dim folder = Sample.CopyOf(Directory.GetFiles(Sample.Folder).Select(Function(f) Path.GetFileName(f)).ToArray())
+        Dim w09 = File.ReadAllLines(Path.Combine(folder, "w09f.$"))
+        File.WriteAllLines(Path.Combine(folder, "w09f.$"), w09.Select(Function(l, i) New With {l, .block = i \ 9}).OrderBy(Function(x) w09(9 * x.block).Split(" "c)(1)).Select(Function(x) x.l))
+        form = Sample.OpenForm(folder)
+        form.ResultTypeCombo.SelectedIndex = 1
+        form.InputCheckBox9.Checked = True
+        Assert.NotEqual(0.0!, lastCombination)
+        Assert.Equal(lastCombination, General.WALLS(3).InternalVertices(1).sigmay_comb(2))
         form.Close()
     End Sub
 
