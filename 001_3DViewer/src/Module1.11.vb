@@ -139,10 +139,12 @@ Partial Module Module1
                         egde = D0(Ncp - 1, 4)
                         egde1 = D0(Ncp, 4)
                         z1 = 0
+                        ' The half-drape is the half of a symmetric drape z2 (twice the segment)
+                        ' long, so its low point falls on the last control point.
                         z2 = (D0(Ncp, 1) - D0(Ncp - 1, 1)) * 2
                         z3 = i - 1 + 2
                         ReDim Xb(z3, 3)
-                        plotdrape(4, egde, z1, egde1, D0(Ncp, 1) - D0(Ncp - 1, 1), i, D0(Ncp, 1) - D0(Ncp - 1, 1), D0(Ncp, 4), Xb)
+                        plotdrape(4, egde, z1, egde1, z2, i, D0(Ncp, 1) - D0(Ncp - 1, 1), D0(Ncp, 4), Xb)
                         d = d + 1
                         For i0 = 1 To UBound(Xb, 1)
                             Xb(i0, 1) = D0(Ncp - 1, 1) + Xb(i0, 1)
@@ -167,9 +169,13 @@ Partial Module Module1
                         egde = D0(2, 4)
                         egde1 = D0(1, 4)
                         z1 = 0
+                        ' As at the last support: a drape twice the segment long, its low point on
+                        ' the first control point. The segment length goes in as xmin, so the xmin
+                        ' plotdrape returns is not written back over the first point's X.
+                        z2 = (D0(2, 1) - D0(1, 1)) * 2
                         z3 = i - 1 + 2
                         ReDim Xb(z3, 3)
-                        plotdrape(5, z1, egde, egde1, D0(2, 1) - D0(1, 1), i, D0(1, 1), D0(1, 4), Xb)
+                        plotdrape(5, z1, egde, egde1, z2, i, D0(2, 1) - D0(1, 1), D0(1, 4), Xb)
                         d = d + 1
                         For i0 = 1 To UBound(Xb, 1)
                             Xb(i0, 1) = D0(1, 1) + Xb(i0, 1)

@@ -29,9 +29,12 @@ Partial Module Module1
                 pointset1(n, 2) = hright
                 f = (hleft + hright) / 2 - hmid
                 e = hright - hleft
+                ' With no sag (a straight tendon) the vertex is undefined, so only the endpoints
+                ' are set before leaving, as in case 3.
+                If f = 0 Then Exit Sub
                 ' This is the vertex of y = hleft + x*e/ll - 4f(x/ll - x^2/ll^2), where the slope
                 ' is zero. Example: ll 8, hleft 0.2, hright 0.1, hmid 0.05 give f 0.1, e -0.1,
-                ' xmin 5 and ymin about 0.044. With f = 0 this is a Single division by zero.
+                ' xmin 5 and ymin about 0.044.
                 xmin = ll / 2 - e * ll / (8 * f)
                 ymin = hleft + xmin * e / ll - 4 * f * (xmin / ll - xmin ^ 2 / ll ^ 2)
 
@@ -114,6 +117,7 @@ Partial Module Module1
                 pointset1(n, 2) = hright
                 f = (hleft + hright) / 2 - hmid
                 e = hright - hleft
+                If f = 0 Then Exit Sub
                 xmin = ll / 2 - e * ll / (8 * f)
                 ymin = hleft + xmin * e / ll - 4 * f * (xmin / ll - xmin ^ 2 / ll ^ 2)
 
@@ -227,6 +231,13 @@ Partial Module Module1
                 hright = hleft
                 f = (hleft + hright) / 2 - hmid
                 e = hright - hleft
+                ' With no sag the vertex is undefined: only the ends are set before leaving, the
+                ' low point at ll / 2 as the curved branch gives it for e = 0.
+                If f = 0 Then
+                    pointset1(n, 1) = ll / 2
+                    pointset1(n, 2) = hmid
+                    Exit Sub
+                End If
 
                 ' Only this flat profile sets column 3, to 1.0E+30 on every point; the curved
                 ' branch leaves it 0.
@@ -306,6 +317,11 @@ Partial Module Module1
                     pointset1(n, 3) = 1.0E+30
 
                 ElseIf f = 0 Then
+                    ' With no sag only the ends are set: the low point at x 0 and the support at
+                    ' ll / 2, as the curved branch sets them.
+                    pointset1(1, 2) = hmid
+                    pointset1(n, 1) = ll / 2
+                    pointset1(n, 2) = hright
                     Exit Sub
 
                 Else
@@ -360,6 +376,7 @@ Partial Module Module1
                 pointset1(n, 2) = hright
                 f = (hleft + hright) / 2 - hmid
                 e = hright - hleft
+                If f = 0 Then Exit Sub
                 xmin = ll / 2 - e * ll / (8 * f)
                 ymin = hleft + xmin * e / ll - 4 * f * (xmin / ll - xmin ^ 2 / ll ^ 2)
 

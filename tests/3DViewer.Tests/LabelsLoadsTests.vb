@@ -115,6 +115,25 @@ Public Class LabelsLoadsTests
         Assert.True(tendonLabels(1).Visible)
         Assert.Contains(tendonLabels(1), form.Viewport1.Labels)
         form.Close()
+
+        ' TX1's first low point at the mean of its supports' heights (a straight span); TY1 straight
+        ' and TY3 curved, each from a free end (3) over a support (2) to a free end.
+        Dim folder = Sample.CopyOf({"3dViewParam.$", "temporarybackup.$"}, Sample.FolderPT)
+        Dim model = Path.Combine(folder, "temporarybackup.$")
+        File.WriteAllLines(model, File.ReadAllLines(model).Select(Function(l) If(l.StartsWith("TX1 "), l.Replace(" 4 2 0.05 0.05 ", " 4 2 0.1625 0.1625 "),
+            If(l.StartsWith("TY1 "), "TY1 0.5 0 0.5 8 0 0 0 1 3 0 1 0.125 0.125 3 0 4 2 0.125 0.125 2 0 8 3 0.125 0.125 3 0",
+            If(l.StartsWith("TY3 "), "TY3 15.5 0 15.5 8 0 0 0 1 3 0 1 0.06 0.06 3 0 4 2 0.125 0.125 2 0 8 3 0.06 0.06 3 0", l)))))
+        form = Sample.OpenForm(folder)
+        Dim tx1 = CType(form.Viewport1.Blocks("Tendon 1").Entities(0), LinearPath).Vertices
+        Assert.All(tx1, Sub(p) Assert.False(Double.IsNaN(p.Z) OrElse Double.IsInfinity(p.Z)))
+        Dim ty1 = CType(form.Viewport1.Blocks("Tendon 3").Entities(0), LinearPath).Vertices
+        Assert.All(ty1, Sub(p) Assert.Equal(2.875, p.Z, 3))
+        Dim ty3 = CType(form.Viewport1.Blocks("Tendon 5").Entities(0), LinearPath).Vertices
+        For Each ends In {ty1, ty3}
+            Assert.Equal({0.0, 8.0}, {ends.First().Y, ends.Last().Y})
+        Next
+        Assert.Equal({2.81, 2.875, 2.81}, {ty3.First().Z, ty3.Max(Function(p) p.Z), ty3.Last().Z}.Select(Function(z) Math.Round(z, 3)))
+        form.Close()
     End Sub
 
     <Fact>

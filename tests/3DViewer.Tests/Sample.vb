@@ -7,12 +7,12 @@ Module Sample
     ''' <summary>The second sample folder (programType 3, tendons).</summary>
     Public ReadOnly FolderPT As String = Path.Combine(Path.GetDirectoryName(Folder), "sample_pt")
 
-    ''' <summary>A new temporary input folder holding only these files of the sample.</summary>
-    Public Function CopyOf(ByVal names As String()) As String
+    ''' <summary>A new temporary input folder holding only these files of the sample (or of from).</summary>
+    Public Function CopyOf(ByVal names As String(), Optional ByVal from As String = Nothing) As String
         Dim target = Path.Combine(Path.GetTempPath(), "3dview_" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(target)
         For Each name In names
-            File.Copy(Path.Combine(Folder, name), Path.Combine(target, name))
+            File.Copy(Path.Combine(If(from, Folder), name), Path.Combine(target, name))
         Next
         Return target
     End Function
