@@ -254,6 +254,9 @@ Partial Module Module1
                         pointset1(g + 1, 3) = 1.0E+30
                     Next
                     pointset1(1, 3) = 1.0E+30
+                    ' The last point is the low point, at the flat profile's height.
+                    pointset1(n, 1) = xmin
+                    pointset1(n, 2) = hright
                     pointset1(n, 3) = 1.0E+30
 
                 Else
@@ -313,7 +316,11 @@ Partial Module Module1
                         pointset1(g + 1, 2) = hleft
                         pointset1(g + 1, 3) = 1.0E+30
                     Next
+                    ' The ends lie on the flat profile too: x 0 and the end of the m steps.
+                    pointset1(1, 2) = hleft
                     pointset1(1, 3) = 1.0E+30
+                    pointset1(n, 1) = ll - xmin
+                    pointset1(n, 2) = hleft
                     pointset1(n, 3) = 1.0E+30
 
                 ElseIf f = 0 Then
