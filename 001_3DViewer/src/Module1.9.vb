@@ -683,8 +683,8 @@ Partial Module Module1
                 Exit Sub
 
             ' This is the right-segment counterpart of Case 4, with points = subpnt + 1. Row 1 is
-            ' x 0 at hleft, and the row x values step from there, while the row heights come from
-            ' the Case 2 right-side construction measured from the known point.
+            ' x 0 at hleft; the other rows step from the known point to the right end, their
+            ' heights from the Case 2 right-side construction measured from the known point.
             Case 5
                 '+++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
 
@@ -717,7 +717,7 @@ Partial Module Module1
 
                     For cnt = 1 To subpnt - 1
                         lim = pnts + lim
-                        pointset1(1 + cnt, 1) = lim / 1000
+                        pointset1(1 + cnt, 1) = xx + lim / 1000
                         pointset1(1 + cnt, 2) = yy
                         pointset1(1 + cnt, 3) = 0.0
                     Next cnt
@@ -837,11 +837,11 @@ Partial Module Module1
 
                     lim = pnts + lim
                     If lim <= rdrop Then
-                        pointset1(1 + cnt, 1) = pointset1(cnt, 1) + pnts / 1000  ' List the parabolic points
+                        pointset1(1 + cnt, 1) = xx + lim / 1000  ' List the parabolic points
                         pointset1(1 + cnt, 2) = (cffc * lim ^ 2 / 1000.0) + yy
                         pointset1(1 + cnt, 3) = 2 * cffc * 1000  ' List the parabolic slopes
                     Else
-                        pointset1(1 + cnt, 1) = pointset1(cnt, 1) + pnts / 1000  ' List the parabolic points
+                        pointset1(1 + cnt, 1) = xx + lim / 1000  ' List the parabolic points
                         hh = lim
                         pointset1(1 + cnt, 2) = (hright - curvature * (dist - hh) ^ 2 - cffd * (dist - hh)) / 1000.0
                         pointset1(1 + cnt, 3) = -2 * curvature * 1000  ' List the parabolic slopes

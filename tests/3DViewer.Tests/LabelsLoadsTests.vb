@@ -137,6 +137,19 @@ Public Class LabelsLoadsTests
     End Sub
 
     <Fact>
+    Public Sub DrapeType5WithAKnownLowPointRisesFromItToTheRightEnd()
+        ' Low point at x 4 (height 0.05) of a 10 m drape with its ends at 0.2.
+        Dim points(,) As Single = Nothing, ierr As Integer
+        Module1.plotdrape_LowPnt_Known(5, 0.2, 0.2, 10, 4, 4, 0.05, points, ierr)
+        Assert.Equal(0, ierr)
+        For row = 2 To 4
+            Dim t = (points(row, 1) - 4) / 6
+            Assert.InRange(t, 0.0, 1.0)
+            Assert.Equal(0.05 + 0.15 * t * t, points(row, 2), 4)
+        Next
+    End Sub
+
+    <Fact>
     Public Sub Code102WithoutShearWallCoresStillShowsTheWallLabels()
         Dim form = Sample.OpenForm()
         form.Check32.Checked = True
