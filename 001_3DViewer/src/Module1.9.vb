@@ -52,10 +52,10 @@ Partial Module Module1
         '+++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
 
         If General.RUNNING = 0 Then
-            ' Both modes show the message and return before pointset1 is touched. ierr becomes 1
-            ' only on the RUNNING <> 0 branch, so with RUNNING = 0 the caller gets ierr = 0.
+            ' Both modes show the message and return ierr = 1 before pointset1 is touched.
             If ll <= General.ZERO * 10 Then
                 Dim s As DialogResult = MsgBox("ERROR:  Profile.", MsgBoxStyle.Critical, "Error")
+                ierr = 1
                 Exit Sub
             End If
         Else
