@@ -594,12 +594,13 @@ Partial Module General
         ''' <summary>
         ''' Cut points are read from index 1 and in ascending x. A position exactly at a cut's x
         ''' already counts as past that cut. Example: NStrands 5, with points_cut(1) at x 3 removing
-        ''' 2 and points_cut(2) at x 7 removing 1, gives 5 at xx 2, 3 at xx 5 and 2 at xx 8.
+        ''' 2 and points_cut(2) at x 7 removing 1, gives 5 at xx 2, 3 at xx 5 and 2 at xx 8. A
+        ''' position off the tendon gives 99999.
         ''' </summary>
         Function Get_NStrands_Remaining(ByVal xx As Single)
 
             Get_NStrands_Remaining = 0
-            If xx < 0.0! Or xx > length() Then Get_NStrands_Remaining = 99999
+            If xx < 0.0! Or xx > length() Then Return 99999
             Select Case Npoints_cut
                 Case 0
                     Get_NStrands_Remaining = NStrands
