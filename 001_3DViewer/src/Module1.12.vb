@@ -656,8 +656,9 @@ Partial Module Module1
                 If ic <= 20 Then
                     rgb_C = System.Drawing.Color.FromArgb(colorCode((ic) * int_C))
                 Else
-                    ' Past 20 the palette repeats: ic 21 uses colour 1 and ic 45 uses colour 5.
-                    rgb_C = System.Drawing.Color.FromArgb(colorCode(ic - 20 * Int(ic / 20)) * int_C)
+                    ' Past 20 the palette repeats: ic 21 uses colour 1, ic 40 colour 20 and ic 45
+                    ' colour 5.
+                    rgb_C = System.Drawing.Color.FromArgb(colorCode(ic - 20 * Int((ic - 1) / 20)) * int_C)
                 End If
                 ' colorCode values are held in BGR order. FromArgb(Integer) reads them as RGB with
                 ' a zero alpha, so red and blue are swapped back here, and the three-argument
