@@ -422,14 +422,14 @@ Partial Module Module1
 
     ''' <summary>
     ''' Stores in each slab group's temValue the 1-based position of its thickness in tdif_UDL,
-    ''' appending values not yet listed, so duplicates share one entry. tdif_UDL is not cleared
-    ''' here, so entries from earlier calls are kept and reused. Groups with thickness 0 or less get
-    ''' 0.
+    ''' appending values not yet listed, so duplicates share one entry. tdif_UDL starts empty on
+    ''' each call, so the legend lists only the loaded model's thicknesses. Groups with thickness
+    ''' 0 or less get 0.
     ''' </summary>
     Sub GetModelSlabMeshGroupThicknesses()
         Dim a As Single = 0
         Dim found As Integer = 0
-        If tdif_UDL Is Nothing Then tdif_UDL = New List(Of Single)
+        tdif_UDL = New List(Of Single)
         For inx As Integer = 1 To NSlabMeshGroup
             found = 0
             a = SlabMeshGroups(inx).thickness

@@ -35,6 +35,12 @@ Public Class ControlsTests
         form.CheckBox13.Checked = False
         Assert.False(form.DataGridView1.Visible)
         form.Close()
+
+        ' Another model lists only its own thickness.
+        form = Sample.OpenForm(Sample.FolderPT)
+        form.CheckBox13.Checked = True
+        Assert.Equal({"0.250"}, form.DataGridView1.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(0).Value)).ToArray())
+        form.Close()
     End Sub
 
     <Fact>
