@@ -21,8 +21,9 @@ Partial Module FileIO
             Exit Sub
         End If
 
+        Dim file1 As IO.FileStream = Nothing
         Try
-            Dim file1 As IO.FileStream = IO.File.OpenRead(sFn)
+            file1 = IO.File.OpenRead(sFn)
             Dim sr1 As IO.StreamReader = New IO.StreamReader(file1)
             Dim line1 As String = sr1.ReadLine()
             ' The first line is ignored; the second holds the node count, then the element count.
@@ -62,10 +63,12 @@ Partial Module FileIO
             icount = 1
             ierr = 0
             If NNODE <> 0 Then ReDim ResultData(NNODE)
-        Catch ex As ApplicationException
+        Catch ex As Exception
+        Finally
+            If file1 IsNot Nothing Then file1.Close()
         End Try
 
-        Mesh_read_MeshGroupElement(ilevelIndex, ierr)
+        If ierr = 0 Then Mesh_read_MeshGroupElement(ilevelIndex, ierr)
 
     End Sub
     Public Sub MeshRead(ByVal ilevelIndex As Integer, ByRef ierr As Integer)
@@ -89,8 +92,9 @@ Partial Module FileIO
             Exit Sub
         End If
 
+        Dim file1 As IO.FileStream = Nothing
         Try
-            Dim file1 As IO.FileStream = IO.File.OpenRead(sFn)
+            file1 = IO.File.OpenRead(sFn)
             Dim sr1 As IO.StreamReader = New IO.StreamReader(file1)
             Dim line1 As String = sr1.ReadLine()
             Dim substr1() As String = Regex.Split(Trim(sr1.ReadLine()), "\s+")
@@ -130,12 +134,13 @@ Partial Module FileIO
 
             ierr = 0
 
-        Catch ex As ApplicationException
-
+        Catch ex As Exception
+        Finally
+            If file1 IsNot Nothing Then file1.Close()
         End Try
 
-        ' Groups are only read for the Mesh2009 format.
-        If Mesh2009 Then
+        ' Groups are only read for the Mesh2009 format, once the mesh itself was read.
+        If Mesh2009 And ierr = 0 Then
             Mesh_read_MeshGroupElement(ilevelIndex, ierr)
         End If
 
@@ -200,7 +205,7 @@ Partial Module FileIO
                 line1 = LTrim(sr1.ReadLine())
                 ' The group count stored in the file must equal the number of groups held in
                 ' memory for this level. On a mismatch the user is warned, the error files of
-                ' every level are deleted, and the groups stay unread.
+                ' every level are deleted, and the groups stay unread, with ierr set to 1.
                 If Val(line1) <> ngroup Then
                     Dim result As DialogResult = System.Windows.Forms.MessageBox.Show( _
                     "Mesh result file corrupted.  All mesh files will be deleted.", _
@@ -225,7 +230,7 @@ Partial Module FileIO
 
                         End Try
                     Next
-                    Exit Sub
+                    ierr = 1 : Exit Sub
                 End If
 
                 Dim imesh As Integer
