@@ -16,6 +16,7 @@ Partial Class Form_EyeShot3D
     ''' here.
     ''' </summary>
     Sub plot_slabs_modeshape(ByVal Xn_GL() As Single, ByVal Yn_GL() As Single, ByVal Zn_GL() As Single, ByVal ModeShape(,) As Single, ByVal maxXYZ As Single, ByVal maxAplitude As Single, ByRef imessage_error As String)
+        Dim nOutput As StreamReader = Nothing
         Try
             Dim Slab_GL(,) As Object
             Dim GL_GL() As GeometryLineGroup_Structure
@@ -26,7 +27,7 @@ Partial Class Form_EyeShot3D
             If (File.Exists(ResultFilePath & "\geometry_nodes.$") = False) Then Exit Sub
             Dim line, txt As String
             line = ""
-            Dim nOutput As StreamReader = New StreamReader(ResultFilePath & "\geometry_nodes.$")
+            nOutput = New StreamReader(ResultFilePath & "\geometry_nodes.$")
             If Mesh2009 = False Then
                 Do
                     line = nOutput.ReadLine
@@ -242,10 +243,10 @@ Partial Class Form_EyeShot3D
                                 xs_r(j) = Xn_GL(GL_GL(i).nInteger(j + 1)) + ModeShape(GL_GL(i).nInteger(j + 1), 1) / maxXYZ * maxAplitude
                                 ys_r(j) = Yn_GL(GL_GL(i).nInteger(j + 1)) + ModeShape(GL_GL(i).nInteger(j + 1), 2) / maxXYZ * maxAplitude
                                 zs_r(j) = Zn_GL(GL_GL(i).nInteger(j + 1)) + ModeShape(GL_GL(i).nInteger(j + 1), 3) / maxXYZ * maxAplitude
-                                ' A point whose coordinates sum to zero is replaced by the
-                                ' previous point, but only from the third corner on; corners 0 and
-                                ' 1 are kept as computed.
-                                If xs_r(j) + ys_r(j) + zs_r(j) = 0 Then
+                                ' A point at the origin (all three coordinates zero) is replaced
+                                ' by the previous point, but only from the third corner on; corners
+                                ' 0 and 1 are kept as computed.
+                                If xs_r(j) = 0 And ys_r(j) = 0 And zs_r(j) = 0 Then
                                     If j > 1 Then
                                         xs_r(j) = xs_r(j - 1)
                                         ys_r(j) = ys_r(j - 1)
@@ -343,6 +344,8 @@ go_next:
             imessage_error = ""
             Label11.Text = ""
         Catch ex As Exception
+        Finally
+            If nOutput IsNot Nothing Then nOutput.Close()
         End Try
     End Sub
 
@@ -351,9 +354,9 @@ go_next:
     ''' already hold at least NCOL + 1 entries, because it is never resized here.
     ''' </summary>
     Sub plot_columns_modeshape(ByVal Xn_GL() As Single, ByVal Yn_GL() As Single, ByVal Zn_GL() As Single, ByVal ModeShape(,) As Single, ByVal maxXYZ As Single, ByVal maxAplitude As Single, ByRef imessage_error As String)
+        Dim nOutput As StreamReader = Nothing
         Try
             Dim line, txt As String
-            Dim nOutput As StreamReader
             ProgressBar1.Value = 0
             If NCOL > 0 Then Label11.Text = "Columns"
             Label11.Refresh()
@@ -425,6 +428,8 @@ go_next:
             imessage_error = ""
             Label11.Text = ""
         Catch ex As Exception
+        Finally
+            If nOutput IsNot Nothing Then nOutput.Close()
         End Try
     End Sub
 End Class
