@@ -41,11 +41,12 @@ Partial Module Module1
             Dim iload As Integer = 0
             Form_EyeShot3D.Label11.Text = "Read wall stresses (load case)..."
             Form_EyeShot3D.Label11.Refresh()
-            ' Any exception ends reading of this file without a message. Values stored up to that
+            ' Any exception ends reading of this file with a message. Values stored up to that
             ' point stay.
+            Dim objReader As System.IO.StreamReader = Nothing
             Try
                 Dim FILE_NAME As String = PathBRANORIOapp & "\" & "w08f.$"
-                Dim objReader As New System.IO.StreamReader(FILE_NAME)
+                objReader = New System.IO.StreamReader(FILE_NAME)
                 Dim temp() As String
                 Dim nNode As Integer = 0
 
@@ -162,6 +163,9 @@ Partial Module Module1
                 Loop Until objReader.EndOfStream
 
             Catch ex As Exception
+                MsgBox("Wall stresses: w08f.$ read only in part. " & ex.Message, MsgBoxStyle.Critical, "Error")
+            Finally
+                If objReader IsNot Nothing Then objReader.Close()
             End Try
         End If
         System.Threading.Thread.Sleep(30)
@@ -173,9 +177,10 @@ Partial Module Module1
             Dim icomb As Integer = 0
             Form_EyeShot3D.Label11.Text = "Read wall stresses (load combination)..."
             Form_EyeShot3D.Label11.Refresh()
+            Dim objReader As System.IO.StreamReader = Nothing
             Try
                 Dim FILE_NAME As String = PathBRANORIOapp & "\" & "w09f.$"
-                Dim objReader As New System.IO.StreamReader(FILE_NAME)
+                objReader = New System.IO.StreamReader(FILE_NAME)
                 Dim words() As String
                 Dim temp() As String
                 Dim nNode As Integer = 0
@@ -208,7 +213,7 @@ Partial Module Module1
                         Next
 
                         For ivert As Integer = 1 To Walls(nNode).n_vertices
-                            If Walls(nNode).Vertices(ivert).sigma1 Is Nothing Then
+                            If Walls(nNode).Vertices(ivert).sigma1_comb Is Nothing Then
                                 ReDim Walls(nNode).Vertices(ivert).sigma1_comb(LCASE_MAX)
                                 ReDim Walls(nNode).Vertices(ivert).sigma2_comb(LCASE_MAX)
                                 ReDim Walls(nNode).Vertices(ivert).angle_comb(LCASE_MAX)
@@ -250,6 +255,9 @@ Partial Module Module1
                 Loop Until objReader.EndOfStream
 
             Catch ex As Exception
+                MsgBox("Wall stresses: w09f.$ read only in part. " & ex.Message, MsgBoxStyle.Critical, "Error")
+            Finally
+                If objReader IsNot Nothing Then objReader.Close()
             End Try
         End If
 
