@@ -576,6 +576,7 @@ Partial Module Module1
             .Columns(0).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
             Dim whitefont As New System.Drawing.Font(Form_EyeShot3D.DataGridView1.DefaultCellStyle.Font.FontFamily, 12, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Pixel)
             .Columns(0).DefaultCellStyle.Font = New System.Drawing.Font(whitefont, FontStyle.Regular)
+            whitefont.Dispose()
 
             .Columns(0).DefaultCellStyle.BackColor = System.Drawing.Color.Cornsilk
             ' Programmatic lets ColoringDGW call Sort while header clicks do not sort.
@@ -591,6 +592,11 @@ Partial Module Module1
             IsSize.Width = .Columns(0).Width + .Columns(1).Width
             .Size = IsSize
 
+            ' A close button left from an earlier setup (closed by unticking, not by the button)
+            ' goes, so only one sits on the grid.
+            For Each oldButton As Button In .Controls.OfType(Of Button)().ToArray()
+                oldButton.Dispose()
+            Next
             Dim b1 = New System.Windows.Forms.Button()
             ' The close button sits on the swatch column header and matches its 30 px width.
             b1.Location = New System.Drawing.Point(.Columns(0).Width, 0)

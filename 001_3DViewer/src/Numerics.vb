@@ -1936,6 +1936,7 @@ last2:      Next ilst
                           0, 0,
                           iViewport.Bounds.Size,
                           CopyPixelOperation.SourceCopy)
+        gr.Dispose()
     End Sub
 
 
