@@ -956,8 +956,8 @@ Module ResultShow
             If System.IO.File.Exists(filePath) = True Then
                 System.IO.File.Delete(filePath)
             End If
-            ' Any exception is swallowed, so the file can be left partly written. The old file has
-            ' already been deleted either way.
+            ' Any exception is swallowed and a partly written file is deleted, so no partial results
+            ' are shown. The old file has already been deleted either way.
             Try
                 ' Create or overwrite the file. 
                 Using sw As StreamWriter = New StreamWriter(filePath)
@@ -1027,6 +1027,7 @@ Module ResultShow
                     Next
                 End Using
             Catch ex As Exception
+                If System.IO.File.Exists(filePath) Then System.IO.File.Delete(filePath)
             End Try
 
         End If

@@ -111,6 +111,8 @@ Public Class ResultsTests
     Public Sub EveryListedTypeWritesNodalResults()
         Dim form = Sample.OpenForm()
         Dim file = Path.Combine(Sample.Folder, "nodalResults.$")
+        ' Show sizes the unit factors and result arrays first.
+        Sample.CallForm(form, "SizeResultArrays")
         For Each type As ResultType In Sample.FormField(form, "contourTypes")
             IO.File.Delete(file)
             ResultShow.GenerateNoderesultFile(type)
