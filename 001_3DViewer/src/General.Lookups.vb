@@ -257,13 +257,13 @@ Partial Module General
 
 #Region "	constructors "
 
-        Public Sub New(ByVal x__1 As Double, ByVal y__2 As Double, ByVal z__3 As Double)
+        Public Sub New(ByVal x As Double, ByVal y As Double, ByVal z As Double)
             m_x = 0.0
             m_y = 0.0
             m_z = 0.0
-            Me.X = x__1
-            Me.Y = y__2
-            Me.Z = z__3
+            Me.X = x
+            Me.Y = y
+            Me.Z = z
         End Sub
 
         Public Sub New(ByVal xyz As Double())

@@ -1,7 +1,6 @@
 Option Strict Off
 Option Explicit On
 Imports System.Drawing
-Imports Math_Renamed = System.Math
 Imports System.Collections.Generic
 Imports System.Linq
 Partial Module General
@@ -667,8 +666,8 @@ Partial Module General
                     Call CheckPointInsideClosedPolygon(xx, yy, Me.ncorner, xyz, bln1, KK1, KK2, 1)
                     If bln1 = True Then
                         Dim Ix1 As Single, Iy1 As Single
-                        Ix1 = k1 * k2 ^ 3 / 12 + cellArea * Math_Renamed.Abs(yc - yy) ^ 2
-                        Iy1 = k2 * k1 ^ 3 / 12 + cellArea * Math_Renamed.Abs(xc - xx) ^ 2
+                        Ix1 = k1 * k2 ^ 3 / 12 + cellArea * Math.Abs(yc - yy) ^ 2
+                        Iy1 = k2 * k1 ^ 3 / 12 + cellArea * Math.Abs(xc - xx) ^ 2
                         Ix = Ix + Ix1
                         Iy = Iy + Iy1
                     End If
@@ -712,7 +711,7 @@ Partial Module General
                 Next
             Next
             ' A zero area gives Infinity or NaN here, since Single division does not throw.
-            Rz_mass = Math_Renamed.Sqrt(Rz_mass / Me.GetArea)
+            Rz_mass = Math.Sqrt(Rz_mass / Me.GetArea)
         End Sub
 
         Private Function IsParallelLineOutsideSlab(ByVal ilevel As Integer, ByVal x0 As Single, ByVal y0 As Single, _

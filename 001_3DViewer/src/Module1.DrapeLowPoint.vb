@@ -7,7 +7,6 @@ Imports devDept.Geometry
 Imports devDept.Graphics
 Imports System.Math
 Imports System.Diagnostics.Process
-Imports vb = Microsoft.VisualBasic
 
 Partial Module Module1
 
