@@ -31,7 +31,7 @@ Partial Module FileIO
             NNODE = Val(substr1(0))
             NELEMENT = Val(substr1(1))
             ' Outside programType 1 an empty mesh leaves ierr at 1 and skips group reading.
-            If (programType <> 1) And (NNODE = 0) And (NELEMENT = 0) Then
+            If (programType <> myProgramType.oxst) And (NNODE = 0) And (NELEMENT = 0) Then
                 sr1.Close()
                 Exit Sub
             End If
@@ -77,7 +77,7 @@ Partial Module FileIO
         Dim isAboveGrade As Integer
         ierr = 1
         ' Above-grade runs (programType 2 or 3) share one mesh.$ file for all levels.
-        isAboveGrade = If(programType = 2 Or programType = 3, 1, 0)
+        isAboveGrade = If(programType = myProgramType.ox_3d Or programType = myProgramType.fb_3d, 1, 0)
 
         If isAboveGrade Then
 
@@ -102,7 +102,7 @@ Partial Module FileIO
             NELEMENT = Val(substr1(1))
 
             ' Above-grade files carry one extra header line before the nodes.
-            If (programType = 2 Or programType = 3) Then
+            If (programType = myProgramType.ox_3d Or programType = myProgramType.fb_3d) Then
                 'read the above grade mesh info
                 line1 = sr1.ReadLine()
 
@@ -151,11 +151,11 @@ Partial Module FileIO
         Dim sFn As String
         Dim count As Integer
 
-        If programType = 1 Then
+        If programType = myProgramType.oxst Then
             'all mesh are based on levelIndex
             sFn = PathBRANORIOapp + "\mesh" + Format(ilevelindex, "00") + ".$"
         End If
-        If programType = 2 Or programType = 3 Then
+        If programType = myProgramType.ox_3d Or programType = myProgramType.fb_3d Then
             sFn = PathBRANORIOapp + "\mesh.$"
             'append levels for ABOVE grade analysis
         End If
@@ -168,7 +168,7 @@ Partial Module FileIO
         ' slots count+1 through count+ngroup, so that ordering must hold. Outside programType 1 a
         ' level's groups carry LevelINDEX one higher (see GetGroupOnFloor).
         For i = 1 To NSlabMeshGroup
-            If SlabMeshGroups(i).LevelINDEX < ilevelindex + If(programType = 1, 0, 1) Then
+            If SlabMeshGroups(i).LevelINDEX < ilevelindex + If(programType = myProgramType.oxst, 0, 1) Then
                 count = count + 1
             End If
         Next
@@ -295,8 +295,8 @@ Partial Module FileIO
         For i = 1 To NSlabMeshGroup
             ' For programType 1 the group level matches directly; otherwise it is offset by one,
             ' e.g. a group with LevelINDEX 4 belongs to level 3.
-            If (programType = 1 And SlabMeshGroups(i).LevelINDEX = ilevelIndex) Or _
-               (programType <> 1 And SlabMeshGroups(i).LevelINDEX - 1 = ilevelIndex) Then
+            If (programType = myProgramType.oxst And SlabMeshGroups(i).LevelINDEX = ilevelIndex) Or _
+               (programType <> myProgramType.oxst And SlabMeshGroups(i).LevelINDEX - 1 = ilevelIndex) Then
                 ngroup = ngroup + 1
                 ' xGroup grows one slot per match; with no match it is left as passed and ngroup
                 ' is 0.

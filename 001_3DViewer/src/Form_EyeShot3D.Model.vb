@@ -70,7 +70,7 @@ Partial Class Form_EyeShot3D
         End If
         plot_level_lines()
         Dim error_message As String = ""
-        If programType = 3 Then plot_tendons(error_message)
+        If programType = myProgramType.fb_3d Then plot_tendons(error_message)
         If Check52.Checked Then plot_level_label(error_message)
 
         FillAnimationCombos()
@@ -173,7 +173,7 @@ Partial Class Form_EyeShot3D
     Private Sub VerticalExtent(ByVal levelIndex As Integer, ByVal height As Single, ByVal belowAbove As General.Location, ByRef z1 As Single, ByRef z2 As Single)
         z1 = LevelElevation(levelIndex)
         z2 = z1 + height
-        If programType <> 1 And belowAbove = General.Location.Below Then
+        If programType <> myProgramType.oxst And belowAbove = General.Location.Below Then
             z2 = z1
             z1 = z1 - height
         End If
@@ -181,7 +181,7 @@ Partial Class Form_EyeShot3D
 
     ''' <summary>The tag update_visibility reads for a wall or column of programType 2 and 3.</summary>
     Private Function AboveBelow(ByVal belowAbove As General.Location) As String
-        If programType = 2 Or programType = 3 Then
+        If programType = myProgramType.ox_3d Or programType = myProgramType.fb_3d Then
             If belowAbove = General.Location.Above Then Return "above"
             Return "below"
         End If
@@ -370,7 +370,7 @@ Partial Class Form_EyeShot3D
             b_wall(i) = New myBlock
             b_wall(i).levelIndex = wall.LevelINDEX
             b_wall(i).Description = AboveBelow(wall.BelowAbove)
-            If programType = 1 And wall.EndFixity = EndFixity.PinTop_PinBottom Then b_wall(i).Description = "pin-pin"
+            If programType = myProgramType.oxst And wall.EndFixity = EndFixity.PinTop_PinBottom Then b_wall(i).Description = "pin-pin"
             b_wall(i).Entities.Add(Prism(MemberOutline(wall.x1, wall.y1, wall.x2, wall.y2, wall.thickness), z1, z2))
             For k As Integer = 1 To wall.nDoorWindows
                 Dim opening As Wall_DoorWindow_structure = wall.DoorWindows(k)

@@ -328,10 +328,10 @@ Partial Class Form_EyeShot3D
 
         ' For programType 1 the load's own level sets the base. For types 2 and 3 the level of the
         ' first geometry line group sets it. Any other type leaves z_offset at 0.
-        If General.programType = 1 Then
+        If General.programType = myProgramType.oxst Then
             z_offset = General.LEVELS(General.NLEVEL - General.POINTLOADS(i).LevelINDEX).Elevation
         End If
-        If General.programType = 2 Or General.programType = 3 Then
+        If General.programType = myProgramType.ox_3d Or General.programType = myProgramType.fb_3d Then
             z_offset = General.LEVELS(General.NLEVEL - General.GeometryLineGroups(1).LevelINDEX).Elevation
         End If
         zz = z_offset + PL_length + arrow_length_PL
@@ -355,10 +355,10 @@ Partial Class Form_EyeShot3D
         LL_length = LL_length - arrow_length_LL
         dd = arrow_length_LL * 2
 
-        If General.programType = 1 Then
+        If General.programType = myProgramType.oxst Then
             z_offset = General.LEVELS(General.NLEVEL - General.LINELOADS(i).LevelINDEX).Elevation
         End If
-        If General.programType = 2 Or General.programType = 3 Then
+        If General.programType = myProgramType.ox_3d Or General.programType = myProgramType.fb_3d Then
             z_offset = General.LEVELS(General.NLEVEL - General.GeometryLineGroups(1).LevelINDEX).Elevation
         End If
         zz = z_offset + LL_length + arrow_length_LL

@@ -279,7 +279,7 @@ Partial Class Form_EyeShot3D
 
         ' Walls are also refreshed for the deformed view (17) when programType is 2, together with
         ' the columns below.
-        If iWhat = 999 Or iWhat = 2 Or (General.programType = 2 And iWhat = 17) Then
+        If iWhat = 999 Or iWhat = 2 Or (General.programType = myProgramType.ox_3d And iWhat = 17) Then
             For i = 1 To b_wall.Length - 1
                 If Not b_wall(i) Is Nothing Then
                     For j = 0 To b_wall(i).Entities.Count - 1
@@ -293,11 +293,11 @@ Partial Class Form_EyeShot3D
                             ' hides groups whose Description is "pin-pin". With programType 2 or
                             ' 3, either Check3 or Check31 lets the loop run, and the Description
                             ' then picks which groups show.
-                            If (General.programType = 1 And Check3.Checked = True And (CheckBox3.Checked = False Or b_wall(i).Description <> "pin-pin")) Or ((General.programType = 2 Or General.programType = 3) And (Check3.Checked = True Or Check31.Checked = True)) Then
+                            If (General.programType = myProgramType.oxst And Check3.Checked = True And (CheckBox3.Checked = False Or b_wall(i).Description <> "pin-pin")) Or ((General.programType = myProgramType.ox_3d Or General.programType = myProgramType.fb_3d) And (Check3.Checked = True Or Check31.Checked = True)) Then
                                 For j = 0 To b_wall(i).Entities.Count - 1
-                                    If General.programType = 1 Then b_wall(i).Entities(j).Visible = True
+                                    If General.programType = myProgramType.oxst Then b_wall(i).Entities(j).Visible = True
 
-                                    If General.programType = 2 Or General.programType = 3 Then
+                                    If General.programType = myProgramType.ox_3d Or General.programType = myProgramType.fb_3d Then
                                         ' With programType 2 or 3, only groups whose Description
                                         ' is "above" or "below" can become visible. Any other
                                         ' Description stays hidden.
@@ -333,7 +333,7 @@ Partial Class Form_EyeShot3D
 
         ' Uses the same above/below split as walls, with Check4 for "above" and Check41 for
         ' "below".
-        If iWhat = 999 Or iWhat = 3 Or (General.programType = 2 And iWhat = 17) Then
+        If iWhat = 999 Or iWhat = 3 Or (General.programType = myProgramType.ox_3d And iWhat = 17) Then
             For i = 1 To b_col.Length - 1
                 If Not b_col(i) Is Nothing Then
                     For j = 0 To b_col(i).Entities.Count - 1
@@ -345,11 +345,11 @@ Partial Class Form_EyeShot3D
                         Else
                             ' With programType 1, Description is not checked, so every in-range
                             ' column group shows when Check4 is on.
-                            If (General.programType = 1 And Check4.Checked = True) Or ((General.programType = 2 Or General.programType = 3) And (Check4.Checked = True Or Check41.Checked = True)) Then
+                            If (General.programType = myProgramType.oxst And Check4.Checked = True) Or ((General.programType = myProgramType.ox_3d Or General.programType = myProgramType.fb_3d) And (Check4.Checked = True Or Check41.Checked = True)) Then
                                 For j = 0 To b_col(i).Entities.Count - 1
-                                    If General.programType = 1 Then b_col(i).Entities(j).Visible = True
+                                    If General.programType = myProgramType.oxst Then b_col(i).Entities(j).Visible = True
 
-                                    If General.programType = 2 Or General.programType = 3 Then
+                                    If General.programType = myProgramType.ox_3d Or General.programType = myProgramType.fb_3d Then
                                         If Check4.Checked = True And b_col(i).Description = "above" Then b_col(i).Entities(j).Visible = True
                                         If Check41.Checked = True And b_col(i).Description = "below" Then b_col(i).Entities(j).Visible = True
                                     End If
@@ -384,7 +384,7 @@ Partial Class Form_EyeShot3D
                         Else
                             ' Only programType 1 can show these groups. For other types they stay
                             ' hidden here.
-                            If (General.programType = 1 And Check4.Checked = True) Then
+                            If (General.programType = myProgramType.oxst And Check4.Checked = True) Then
                                 For j = 0 To b_col_inc(i).Entities.Count - 1
                                     b_col_inc(i).Entities(j).Visible = True
                                 Next j
@@ -479,7 +479,7 @@ Partial Class Form_EyeShot3D
                         Else
                             ' Unlike walls, braces ignore Description, so a group shows all its
                             ' entities once the check-box condition holds.
-                            If (General.programType = 1 And Check3.Checked = True) Or ((General.programType = 2 Or General.programType = 3) And (Check3.Checked = True Or Check31.Checked = True)) Then
+                            If (General.programType = myProgramType.oxst And Check3.Checked = True) Or ((General.programType = myProgramType.ox_3d Or General.programType = myProgramType.fb_3d) And (Check3.Checked = True Or Check31.Checked = True)) Then
                                 For j = 0 To b_br(i).Entities.Count - 1
                                     b_br(i).Entities(j).Visible = True
                                 Next j
@@ -512,7 +512,7 @@ Partial Class Form_EyeShot3D
                     If b_tendon(i).Entities.Count > 0 Then 'to prevent that we are showing a level but it has no objects at all
                         ' Needs programType 3, TendonShow_Error False and Check7. If any of these
                         ' fails, the tendons stay hidden.
-                        If General.programType = 3 And TendonShow_Error = False And Check7.Checked = True Then
+                        If General.programType = myProgramType.fb_3d And TendonShow_Error = False And Check7.Checked = True Then
                             For j = 0 To b_tendon(i).Entities.Count - 1
                                 b_tendon(i).Entities(j).Visible = True
                             Next j
@@ -540,7 +540,7 @@ Partial Class Form_EyeShot3D
                     If b_supportline(i).Entities.Count > 0 Then 'to prevent that we are showing a level but it has no objects at all
                         ' Support lines are shown only for programType 3 with Check8. Their labels
                         ' below follow Check82 alone.
-                        If General.programType = 3 And Check8.Checked = True Then
+                        If General.programType = myProgramType.fb_3d And Check8.Checked = True Then
                             For j = 0 To b_supportline(i).Entities.Count - 1
                                 b_supportline(i).Entities(j).Visible = True
                             Next j
@@ -635,7 +635,7 @@ Partial Class Form_EyeShot3D
                         Else
                             ' The groups need programType 1, but their labels below do not check
                             ' programType.
-                            If General.programType = 1 And CheckBox10.Checked = True Then
+                            If General.programType = myProgramType.oxst And CheckBox10.Checked = True Then
                                 For j = 0 To b_HL(i).Entities.Count - 1
                                     If b_HL(i).loadCaseNo = iLoadCase Then b_HL(i).Entities(j).Visible = True
                                 Next j
@@ -675,7 +675,7 @@ Partial Class Form_EyeShot3D
 
                 ' Level lines and their two labels show only for programType 1 with Check52. For
                 ' other types they keep the hidden state set above.
-                If General.programType = 1 And Check52.Checked = True Then
+                If General.programType = myProgramType.oxst And Check52.Checked = True Then
                     If b_level_lines(i) Is Nothing = False Then
 
                         For j = 0 To b_level_lines(i).Entities.Count - 1
@@ -774,11 +774,11 @@ Partial Class Form_EyeShot3D
                                 ' Check3) Or (programType 2 And (Check3 Or Check31)). With
                                 ' programType 3, deformed walls never show here, although the
                                 ' plain walls above do.
-                                If General.programType = 1 And Check3.Checked = True Or General.programType = 2 And (Check3.Checked = True Or Check31.Checked = True) Then
+                                If General.programType = myProgramType.oxst And Check3.Checked = True Or General.programType = myProgramType.ox_3d And (Check3.Checked = True Or Check31.Checked = True) Then
                                     For j = 0 To b_wall_deformed(i).Entities.Count - 1
-                                        If General.programType = 1 Then b_wall_deformed(i).Entities(j).Visible = True
+                                        If General.programType = myProgramType.oxst Then b_wall_deformed(i).Entities(j).Visible = True
 
-                                        If General.programType = 2 Then
+                                        If General.programType = myProgramType.ox_3d Then
                                             If Check3.Checked = True And b_wall_deformed(i).Description = "above" Then b_wall_deformed(i).Entities(j).Visible = True
                                             If Check31.Checked = True And b_wall_deformed(i).Description = "below" Then b_wall_deformed(i).Entities(j).Visible = True
                                         End If
@@ -800,11 +800,11 @@ Partial Class Form_EyeShot3D
 
                         Else
                             If CheckBox1.Checked = True And CheckBox8.Checked = True Then
-                                If General.programType = 1 And Check3.Checked = True Or General.programType = 2 And (Check3.Checked = True Or Check31.Checked = True) Then
+                                If General.programType = myProgramType.oxst And Check3.Checked = True Or General.programType = myProgramType.ox_3d And (Check3.Checked = True Or Check31.Checked = True) Then
                                     For j = 0 To b_wall_undeformed_wire(i).Entities.Count - 1
-                                        If General.programType = 1 Then b_wall_undeformed_wire(i).Entities(j).Visible = True
+                                        If General.programType = myProgramType.oxst Then b_wall_undeformed_wire(i).Entities(j).Visible = True
 
-                                        If General.programType = 2 Then
+                                        If General.programType = myProgramType.ox_3d Then
                                             If Check3.Checked = True And b_wall_undeformed_wire(i).Description = "above" Then b_wall_undeformed_wire(i).Entities(j).Visible = True
                                             If Check31.Checked = True And b_wall_undeformed_wire(i).Description = "below" Then b_wall_undeformed_wire(i).Entities(j).Visible = True
                                         End If
@@ -826,11 +826,11 @@ Partial Class Form_EyeShot3D
 
                         Else
                             If CheckBox1.Checked = True Then
-                                If General.programType = 1 And Check4.Checked = True Or General.programType = 2 And (Check4.Checked = True Or Check41.Checked = True) Then
+                                If General.programType = myProgramType.oxst And Check4.Checked = True Or General.programType = myProgramType.ox_3d And (Check4.Checked = True Or Check41.Checked = True) Then
                                     For j = 0 To b_col_deformed(i).Entities.Count - 1
-                                        If General.programType = 1 Then b_col_deformed(i).Entities(j).Visible = True
+                                        If General.programType = myProgramType.oxst Then b_col_deformed(i).Entities(j).Visible = True
 
-                                        If General.programType = 2 Then
+                                        If General.programType = myProgramType.ox_3d Then
                                             If Check4.Checked = True And b_col_deformed(i).Description = "above" Then b_col_deformed(i).Entities(j).Visible = True
                                             If Check41.Checked = True And b_col_deformed(i).Description = "below" Then b_col_deformed(i).Entities(j).Visible = True
                                         End If
@@ -852,11 +852,11 @@ Partial Class Form_EyeShot3D
 
                         Else
                             If CheckBox1.Checked = True And CheckBox8.Checked = True Then
-                                If General.programType = 1 And Check4.Checked = True Or General.programType = 2 And (Check4.Checked = True Or Check41.Checked = True) Then
+                                If General.programType = myProgramType.oxst And Check4.Checked = True Or General.programType = myProgramType.ox_3d And (Check4.Checked = True Or Check41.Checked = True) Then
                                     For j = 0 To b_col_undeformed_wire(i).Entities.Count - 1
-                                        If General.programType = 1 Then b_col_undeformed_wire(i).Entities(j).Visible = True
+                                        If General.programType = myProgramType.oxst Then b_col_undeformed_wire(i).Entities(j).Visible = True
 
-                                        If General.programType = 2 Then
+                                        If General.programType = myProgramType.ox_3d Then
                                             If Check4.Checked = True And b_col_undeformed_wire(i).Description = "above" Then b_col_undeformed_wire(i).Entities(j).Visible = True
                                             If Check41.Checked = True And b_col_undeformed_wire(i).Description = "below" Then b_col_undeformed_wire(i).Entities(j).Visible = True
                                         End If
@@ -936,7 +936,7 @@ Partial Class Form_EyeShot3D
                     If b_wall_modeshape(i).Entities.Count > 0 Then 'to prevent that we are showing a level but it has no objects at all
                         ' Wall and column mode shapes need programType 1. Slab mode shapes need
                         ' only Check1.
-                        If General.programType = 1 And Check3.Checked = True Then
+                        If General.programType = myProgramType.oxst And Check3.Checked = True Then
                             For j = 0 To b_wall_modeshape(i).Entities.Count - 1
                                 b_wall_modeshape(i).Entities(j).Visible = True
                             Next
@@ -951,7 +951,7 @@ Partial Class Form_EyeShot3D
                         b_col_modeshape(i).Entities(j).Visible = False
                     Next
                     If b_col_modeshape(i).Entities.Count > 0 Then 'to prevent that we are showing a level but it has no objects at all
-                        If General.programType = 1 And Check4.Checked = True Then
+                        If General.programType = myProgramType.oxst And Check4.Checked = True Then
                             For j = 0 To b_col_modeshape(i).Entities.Count - 1
                                 b_col_modeshape(i).Entities(j).Visible = True
                             Next

@@ -407,7 +407,7 @@ go_next:
                     b_col_modeshape(i).Entities.Add(line1)
                     ' The above/below tag is set only for programType 2 or 3; otherwise
                     ' Description is left unset.
-                    If programType = 2 Or programType = 3 Then
+                    If programType = myProgramType.ox_3d Or programType = myProgramType.fb_3d Then
                         If COLUMNS(i).BelowAbove = General.Location.Above Then b_col_modeshape(i).Description = "above"
                         If COLUMNS(i).BelowAbove = General.Location.Below Then b_col_modeshape(i).Description = "below"
                     End If

@@ -546,13 +546,13 @@ Partial Module General
 
             Dim myHeight As Object = 3
 
-            If programType = 1 Then
+            If programType = myProgramType.oxst Then
                 ' Levels are looked up counting back from NLEVEL. Example: NLEVEL 5 and LevelINDEX
                 ' 0 read LEVELS(5).
                 myHeight = LEVELS(NLEVEL - LevelINDEX).Height
             End If
 
-            If programType = 2 Or programType = 3 Then
+            If programType = myProgramType.ox_3d Or programType = myProgramType.fb_3d Then
                 If iHeight = 0 Then
                     myHeight = Height_file_open
                 Else
@@ -742,11 +742,11 @@ Partial Module General
         Function Height(Optional ByVal iHeight As Single = 0)
             Dim myHeight As Object = 3
 
-            If programType = 1 Then
+            If programType = myProgramType.oxst Then
                 myHeight = LEVELS(NLEVEL - LevelINDEX).Height
             End If
 
-            If programType = 2 Or programType = 3 Then
+            If programType = myProgramType.ox_3d Or programType = myProgramType.fb_3d Then
                 If iHeight = 0 Then
                     myHeight = Height_file_open
                 Else
