@@ -45,7 +45,7 @@ Module ResultShow
         ierr = 0
         ' The search order is ResultFilePath, then Path_VirtualProgramFolder. If both miss, ierr =
         ' 99 and the values stay at zero.
-        If iType = 4 Or iType = 5 Then 'As required for enveloping surface reinforcement
+        If iType = ResultType.EnvelopeMx Or iType = ResultType.EnvelopeMy Then 'As required for enveloping surface reinforcement
             Dim fname As String = ""
             fname = ResultFilePath & "\env.$"
             If System.IO.File.Exists(fname) = False Then
@@ -75,29 +75,29 @@ Module ResultShow
                         Dim words() As String = line.Split(delimiters)
                         ' topbtm = 0 keeps only positive maxima: a field of -2.0 becomes 0.
                         If topbtm = 0 Then
-                            If iType = 4 Then LEVELS(j).Nodes(n).result.v_envelope = CSng(Val(words(1)))
-                            If iType = 5 Then LEVELS(j).Nodes(n).result.v_envelope = CSng(Val(words(3)))
+                            If iType = ResultType.EnvelopeMx Then LEVELS(j).Nodes(n).result.v_envelope = CSng(Val(words(1)))
+                            If iType = ResultType.EnvelopeMy Then LEVELS(j).Nodes(n).result.v_envelope = CSng(Val(words(3)))
                             If LEVELS(j).Nodes(n).result.v_envelope < 0 Then LEVELS(j).Nodes(n).result.v_envelope = 0
                         End If
                         ' topbtm = 1 keeps negative minima as magnitudes: -12.5 becomes 12.5 and
                         ' 3.0 becomes 0, so the stored value is never negative.
                         If topbtm = 1 Then
-                            If iType = 4 Then LEVELS(j).Nodes(n).result.v_envelope = CSng(Val(words(2)))
-                            If iType = 5 Then LEVELS(j).Nodes(n).result.v_envelope = CSng(Val(words(4)))
+                            If iType = ResultType.EnvelopeMx Then LEVELS(j).Nodes(n).result.v_envelope = CSng(Val(words(2)))
+                            If iType = ResultType.EnvelopeMy Then LEVELS(j).Nodes(n).result.v_envelope = CSng(Val(words(4)))
                             If LEVELS(j).Nodes(n).result.v_envelope > 0 Then LEVELS(j).Nodes(n).result.v_envelope = 0
                             LEVELS(j).Nodes(n).result.v_envelope = -LEVELS(j).Nodes(n).result.v_envelope
                         End If
                         ' topbtm = 2 keeps the signed maximum without clamping. Any other topbtm
                         ' leaves v_envelope at 0 for this file.
                         If topbtm = 2 Then
-                            If iType = 4 Then LEVELS(j).Nodes(n).result.v_envelope = CSng(Val(words(1)))
-                            If iType = 5 Then LEVELS(j).Nodes(n).result.v_envelope = CSng(Val(words(3)))
+                            If iType = ResultType.EnvelopeMx Then LEVELS(j).Nodes(n).result.v_envelope = CSng(Val(words(1)))
+                            If iType = ResultType.EnvelopeMy Then LEVELS(j).Nodes(n).result.v_envelope = CSng(Val(words(3)))
                         End If
                     Next
                 Next
             End Using
         End If
-        If (iType = 6 Or iType = 7) Then 'As required for enveloping steel reinforcement
+        If (iType = ResultType.Reoxx Or iType = ResultType.Reoyy) Then 'As required for enveloping steel reinforcement
             Dim fname As String = ""
             fname = ResultFilePath & "\steel.$"
             If System.IO.File.Exists(fname) = False Then
@@ -120,11 +120,11 @@ Module ResultShow
                         ' Any topbtm other than 1 falls to the top fields 1 and 3.
                         If topbtm = 1 Then 'bottom reinforcement
                             ' Steel values are multiplied by 1,000,000, so 0.000785 becomes 785.
-                            If iType = 6 Then LEVELS(j).Nodes(n).result.v_envelope = CSng(Val(words(2)) * 1000000)
-                            If iType = 7 Then LEVELS(j).Nodes(n).result.v_envelope = CSng(Val(words(4)) * 1000000)
+                            If iType = ResultType.Reoxx Then LEVELS(j).Nodes(n).result.v_envelope = CSng(Val(words(2)) * 1000000)
+                            If iType = ResultType.Reoyy Then LEVELS(j).Nodes(n).result.v_envelope = CSng(Val(words(4)) * 1000000)
                         Else 'top reinforcement
-                            If iType = 6 Then LEVELS(j).Nodes(n).result.v_envelope = CSng(Val(words(1)) * 1000000)
-                            If iType = 7 Then LEVELS(j).Nodes(n).result.v_envelope = CSng(Val(words(3)) * 1000000)
+                            If iType = ResultType.Reoxx Then LEVELS(j).Nodes(n).result.v_envelope = CSng(Val(words(1)) * 1000000)
+                            If iType = ResultType.Reoyy Then LEVELS(j).Nodes(n).result.v_envelope = CSng(Val(words(3)) * 1000000)
                         End If
                     Next
                 Next
@@ -149,7 +149,7 @@ Module ResultShow
             Next
         Next
         ierr = 0
-        If iType = 1 Or iType = 22 Then
+        If iType = ResultType.Deflection Or iType = ResultType.LongTermDeflections_EC Then
             Dim fname As String = ""
             'Read Displace.txt
             fname = ResultFilePath & "\displ.$"
@@ -182,7 +182,7 @@ Module ResultShow
                             If programType = myProgramType.oxst Then LEVELS(i).Nodes(n).result.v_loadcase(lc) = -Val(words(3)) * MULTP1(UNITS)
                             If programType = myProgramType.ox_3d Or programType = myProgramType.fb_3d Then LEVELS(i).Nodes(n).result.v_loadcase(lc) = Val(words(1)) * MULTP1(UNITS)
                             ' iType 22 applies Ig_to_Ieff_AVG after the unit factor.
-                            If iType = 22 Then LEVELS(i).Nodes(n).result.v_loadcase(lc) = LEVELS(i).Nodes(n).result.v_loadcase(lc) * Ig_to_Ieff_AVG
+                            If iType = ResultType.LongTermDeflections_EC Then LEVELS(i).Nodes(n).result.v_loadcase(lc) = LEVELS(i).Nodes(n).result.v_loadcase(lc) * Ig_to_Ieff_AVG
                         Next
                     Next
                 Next
@@ -214,7 +214,7 @@ Module ResultShow
                             Dim words() As String = line.Split(delimiters)
                             If programType = myProgramType.oxst Then LEVELS(i).Nodes(n).result.v_loadcombination(lc) = -Val(words(3)) * MULTP1(UNITS)
                             If programType = myProgramType.ox_3d Or programType = myProgramType.fb_3d Then LEVELS(i).Nodes(n).result.v_loadcombination(lc) = Val(words(1)) * MULTP1(UNITS)
-                            If iType = 22 Then LEVELS(i).Nodes(n).result.v_loadcombination(lc) = LEVELS(i).Nodes(n).result.v_loadcombination(lc) * Ig_to_Ieff_AVG
+                            If iType = ResultType.LongTermDeflections_EC Then LEVELS(i).Nodes(n).result.v_loadcombination(lc) = LEVELS(i).Nodes(n).result.v_loadcombination(lc) * Ig_to_Ieff_AVG
                         Next
                     Next
                 Next
@@ -222,7 +222,7 @@ Module ResultShow
         End If
 
         '###################################################################################
-        If iType = 11 Then 'As required for contact pressures
+        If iType = ResultType.SoilPressure Then 'As required for contact pressures
             Dim fname As String
             fname = ResultFilePath & "\soilp1.$"
             If System.IO.File.Exists(fname) = False Then
@@ -282,7 +282,7 @@ Module ResultShow
             End Using
         End If
         '###########################################################################################
-        If iType = 2 Or iType = 3 Or iType = 31 Then
+        If iType = ResultType.Mxx Or iType = ResultType.Myy Or iType = ResultType.Mxy Then
             Dim fname As String = ""
             fname = ResultFilePath & "\smom1.$"
             If System.IO.File.Exists(fname) = False Then
@@ -304,9 +304,9 @@ Module ResultShow
                             Dim delimiters() As Char = {","}
                             Dim words() As String = line.Split(delimiters)
                             Dim S As Single
-                            If iType = 2 Then S = CSng(Val(words(1)))
-                            If iType = 3 Then S = CSng(Val(words(2)))
-                            If iType = 31 Then S = CSng(Val(words(3)))
+                            If iType = ResultType.Mxx Then S = CSng(Val(words(1)))
+                            If iType = ResultType.Myy Then S = CSng(Val(words(2)))
+                            If iType = ResultType.Mxy Then S = CSng(Val(words(3)))
                             ' Moments are stored with their sign reversed: 4.2 in the file becomes
                             ' -4.2.
                             LEVELS(i).Nodes(n).result.v_loadcase(lc) = -S
@@ -335,9 +335,9 @@ Module ResultShow
                             Dim delimiters() As Char = {","}
                             Dim words() As String = line.Split(delimiters)
                             Dim S As Single
-                            If iType = 2 Then S = CSng(Val(words(1)))
-                            If iType = 3 Then S = CSng(Val(words(2)))
-                            If iType = 31 Then S = CSng(Val(words(3)))
+                            If iType = ResultType.Mxx Then S = CSng(Val(words(1)))
+                            If iType = ResultType.Myy Then S = CSng(Val(words(2)))
+                            If iType = ResultType.Mxy Then S = CSng(Val(words(3)))
                             LEVELS(i).Nodes(n).result.v_loadcombination(lc) = -S
                         Next
                     Next
@@ -345,7 +345,7 @@ Module ResultShow
             End Using
         End If
         '###########################################################################################
-        If iType = 16 Or iType = 17 Or iType = 18 Then
+        If iType = ResultType.inplane_sigmaX Or iType = ResultType.inplane_sigmaY Or iType = ResultType.inplane_tauXY Then
             Dim S1, S2 As Single
             S1 = 0.0 : S2 = 0.0
             Dim fname As String = ""
@@ -368,9 +368,9 @@ Module ResultShow
                             line = LTrim(sr.ReadLine())
                             Dim delimiters() As Char = {","}
                             Dim words() As String = line.Split(delimiters)
-                            If iType = 16 Then S1 = CSng(Val(words(1)))
-                            If iType = 17 Then S1 = CSng(Val(words(2)))
-                            If iType = 18 Then S1 = CSng(Val(words(3)))
+                            If iType = ResultType.inplane_sigmaX Then S1 = CSng(Val(words(1)))
+                            If iType = ResultType.inplane_sigmaY Then S1 = CSng(Val(words(2)))
+                            If iType = ResultType.inplane_tauXY Then S1 = CSng(Val(words(3)))
                             S2 = 0.0
                             Dim sigmaX As Single = 0.0
                             If RESULTS = ResultType.inplane_sigmaX Or RESULTS = ResultType.inplane_sigmaY Or RESULTS = ResultType.inplane_tauXY Then
@@ -406,9 +406,9 @@ Module ResultShow
                             line = LTrim(sr.ReadLine())
                             Dim delimiters() As Char = {","}
                             Dim words() As String = line.Split(delimiters)
-                            If iType = 16 Then S1 = CSng(Val(words(1)))
-                            If iType = 17 Then S1 = CSng(Val(words(2)))
-                            If iType = 18 Then S1 = CSng(Val(words(3)))
+                            If iType = ResultType.inplane_sigmaX Then S1 = CSng(Val(words(1)))
+                            If iType = ResultType.inplane_sigmaY Then S1 = CSng(Val(words(2)))
+                            If iType = ResultType.inplane_tauXY Then S1 = CSng(Val(words(3)))
                             S2 = 0.0
                             Dim sigmaX As Single = 0.0
                             If RESULTS = ResultType.inplane_sigmaX Or RESULTS = ResultType.inplane_sigmaY Or RESULTS = ResultType.inplane_tauXY Then
@@ -448,7 +448,7 @@ Module ResultShow
         ierr = 0
         ' The long-term file holds a single block: one header line, then rows for all nodes. index
         ' and lc_Or_lcombine do not apply to it.
-        If iType = 25 Then
+        If iType = ResultType.LongTermDeflections_TS Then
             fname = PathBRANORIOapp & "\displc_longterm_TS.$"
             If System.IO.File.Exists(fname) = False Then
                 fname = Path_VirtualProgramFolder & "\displc_longterm_TS.$"
@@ -471,7 +471,7 @@ Module ResultShow
             End Using
         End If
         ' Here the search starts at PathBRANORIOapp rather than ResultFilePath.
-        If iType = 1 Or iType = 22 Then
+        If iType = ResultType.Deflection Or iType = ResultType.LongTermDeflections_EC Then
             'Read displ.txt
             If lc_Or_lcombine = 0 Then
                 fname = PathBRANORIOapp & "\displ.$"
@@ -523,14 +523,14 @@ Module ResultShow
                     ' This path always takes the negated fourth field times MULTP1(UNITS),
                     ' whatever programType is.
                     ResultData(j) = -Val(words(3)) * MULTP1(UNITS)
-                    If iType = 22 Then 'deflections for dynamic analysis
+                    If iType = ResultType.LongTermDeflections_EC Then 'deflections for dynamic analysis
                         ResultData(j) = ResultData(j) * Ig_to_Ieff_AVG
                     End If
                 Next
             End Using
         End If
         '###################################################################################
-        If iType = 11 Then 'As required for contact pressures
+        If iType = ResultType.SoilPressure Then 'As required for contact pressures
             Dim line As String = ""
             fname = ""
             If lc_Or_lcombine = 0 Then
@@ -573,7 +573,7 @@ Module ResultShow
             End Using
         End If
         '###########################################################################################
-        If iType = 2 Or iType = 3 Or iType = 31 Then
+        If iType = ResultType.Mxx Or iType = ResultType.Myy Or iType = ResultType.Mxy Then
             Dim line As String = ""
             Dim fname1 As String = ""
             If lc_Or_lcombine = 0 Then
@@ -611,15 +611,15 @@ Module ResultShow
                     Dim delimiters() As Char = {","}
                     Dim words() As String = line.Split(delimiters)
                     Dim S As Single
-                    If iType = 2 Then S = CSng(Val(words(1)))
-                    If iType = 3 Then S = CSng(Val(words(2)))
-                    If iType = 31 Then S = CSng(Val(words(3)))
+                    If iType = ResultType.Mxx Then S = CSng(Val(words(1)))
+                    If iType = ResultType.Myy Then S = CSng(Val(words(2)))
+                    If iType = ResultType.Mxy Then S = CSng(Val(words(3)))
                     ResultData(j) = -S
                 Next
             End Using
         End If
         '###########################################################################################
-        If iType = 16 Or iType = 17 Or iType = 18 Then
+        If iType = ResultType.inplane_sigmaX Or iType = ResultType.inplane_sigmaY Or iType = ResultType.inplane_tauXY Then
             Dim line As String = ""
             Dim S1, S2 As Single
             S1 = 0.0 : S2 = 0.0
@@ -658,9 +658,9 @@ Module ResultShow
                     line = LTrim(sr.ReadLine())
                     Dim delimiters() As Char = {","}
                     Dim words() As String = line.Split(delimiters)
-                    If iType = 16 Then S1 = CSng(Val(words(1)))
-                    If iType = 17 Then S1 = CSng(Val(words(2)))
-                    If iType = 18 Then S1 = CSng(Val(words(3)))
+                    If iType = ResultType.inplane_sigmaX Then S1 = CSng(Val(words(1)))
+                    If iType = ResultType.inplane_sigmaY Then S1 = CSng(Val(words(2)))
+                    If iType = ResultType.inplane_tauXY Then S1 = CSng(Val(words(3)))
                     S2 = 0.0
                     Dim sigmaX As Single = 0.0
                     If RESULTS = ResultType.inplane_sigmaX Or RESULTS = ResultType.inplane_sigmaY Or RESULTS = ResultType.inplane_tauXY Then
@@ -674,7 +674,7 @@ Module ResultShow
             End Using
         End If
         '###########################################################################################
-        If iType = 13 Then
+        If iType = ResultType.ModeShape Then
             ' eigen1 has five header lines, then one row for each node of the whole model, not
             ' just one level, so rows before this level's first node are skipped as above.
             Dim fname1 As String
@@ -715,7 +715,7 @@ Module ResultShow
             Array.Clear(ResultData, 0, ResultData.Length)
         End If
         ierr = 0
-        If iType = 4 Or iType = 5 Then 'As required for enveloping surface reinforcement
+        If iType = ResultType.EnvelopeMx Or iType = ResultType.EnvelopeMy Then 'As required for enveloping surface reinforcement
             Dim fname As String = ""
             ' In this overload Application.StartupPath is searched first, then
             ' Path_VirtualProgramFolder.
@@ -734,24 +734,24 @@ Module ResultShow
                     Dim delimiters() As Char = {","}
                     Dim words() As String = line.Split(delimiters)
                     If topbtm = 0 Then
-                        If iType = 4 Then ResultData(j) = CSng(Val(words(1)))
-                        If iType = 5 Then ResultData(j) = CSng(Val(words(3)))
+                        If iType = ResultType.EnvelopeMx Then ResultData(j) = CSng(Val(words(1)))
+                        If iType = ResultType.EnvelopeMy Then ResultData(j) = CSng(Val(words(3)))
                         If ResultData(j) < 0 Then ResultData(j) = 0
                     End If
                     If topbtm = 1 Then
-                        If iType = 4 Then ResultData(j) = CSng(Val(words(2)))
-                        If iType = 5 Then ResultData(j) = CSng(Val(words(4)))
+                        If iType = ResultType.EnvelopeMx Then ResultData(j) = CSng(Val(words(2)))
+                        If iType = ResultType.EnvelopeMy Then ResultData(j) = CSng(Val(words(4)))
                         If ResultData(j) > 0 Then ResultData(j) = 0
                         ResultData(j) = -ResultData(j)
                     End If
                     If topbtm = 2 Then
-                        If iType = 4 Then ResultData(j) = CSng(Val(words(1)))
-                        If iType = 5 Then ResultData(j) = CSng(Val(words(3)))
+                        If iType = ResultType.EnvelopeMx Then ResultData(j) = CSng(Val(words(1)))
+                        If iType = ResultType.EnvelopeMy Then ResultData(j) = CSng(Val(words(3)))
                     End If
                 Next
             End Using
         End If
-        If iType = 6 Or iType = 7 Then 'As required for enveloping steel reinforcement
+        If iType = ResultType.Reoxx Or iType = ResultType.Reoyy Then 'As required for enveloping steel reinforcement
             Dim fname As String = ""
             fname = Application.StartupPath & "\steel.$"
             If System.IO.File.Exists(fname) = False Then
@@ -768,16 +768,16 @@ Module ResultShow
                     Dim delimiters() As Char = {","}
                     Dim words() As String = line.Split(delimiters)
                     If topbtm = 1 Then 'bottom reinforcement
-                        If iType = 6 Then ResultData(j) = CSng(Val(words(2)) * 1000000)
-                        If iType = 7 Then ResultData(j) = CSng(Val(words(4)) * 1000000)
+                        If iType = ResultType.Reoxx Then ResultData(j) = CSng(Val(words(2)) * 1000000)
+                        If iType = ResultType.Reoyy Then ResultData(j) = CSng(Val(words(4)) * 1000000)
                     Else 'top reinforcement
-                        If iType = 6 Then ResultData(j) = CSng(Val(words(1)) * 1000000)
-                        If iType = 7 Then ResultData(j) = CSng(Val(words(3)) * 1000000)
+                        If iType = ResultType.Reoxx Then ResultData(j) = CSng(Val(words(1)) * 1000000)
+                        If iType = ResultType.Reoyy Then ResultData(j) = CSng(Val(words(3)) * 1000000)
                     End If
                 Next
             End Using
         End If
-        If iType = 20 Or iType = 21 Then 'As required for presenting concrete efw results (Permanent loads)
+        If iType = ResultType.Reoxx_EC Or iType = ResultType.Reoyy_EC Then 'As required for presenting concrete efw results (Permanent loads)
             Dim fname As String = ""
             fname = Application.StartupPath & "\EC2_slab4.$"
             If System.IO.File.Exists(fname) = False Then
@@ -803,11 +803,11 @@ Module ResultShow
                     aStr = Regex.Split(Trim(line), "\s+")
                     ' topbtm = 1 takes fields 1 and 3; any other value takes fields 2 and 4.
                     If topbtm = 1 Then
-                        If iType = 20 Then ResultData(n) = CSng(Val(aStr(1)))
-                        If iType = 21 Then ResultData(n) = CSng(Val(aStr(3)))
+                        If iType = ResultType.Reoxx_EC Then ResultData(n) = CSng(Val(aStr(1)))
+                        If iType = ResultType.Reoyy_EC Then ResultData(n) = CSng(Val(aStr(3)))
                     Else
-                        If iType = 20 Then ResultData(n) = CSng(Val(aStr(2)))
-                        If iType = 21 Then ResultData(n) = CSng(Val(aStr(4)))
+                        If iType = ResultType.Reoxx_EC Then ResultData(n) = CSng(Val(aStr(2)))
+                        If iType = ResultType.Reoyy_EC Then ResultData(n) = CSng(Val(aStr(4)))
                     End If
                 Next
             End Using
@@ -818,7 +818,7 @@ Module ResultShow
             Dim index = LevelComboINDEX.SelectedIndex
             ' There is one file per level index, padded to two digits: index 3 gives steelTS03.$.
             Dim fname1 As String = Application.StartupPath & "\steelTS" & index.ToString("00") & ".$"
-            If iType = 23 Or iType = 24 Then
+            If iType = ResultType.Reoxx_TS Or iType = ResultType.Reoyy_TS Then
                 Dim fname As String = ""
                 fname = fname1
                 If System.IO.File.Exists(fname) = False Then
@@ -839,11 +839,11 @@ Module ResultShow
                             ResultData(n) = CSng(Val(words(2)))
                         Else
                             If topbtm = 1 Then
-                                If iType = 23 Then ResultData(n) = CSng(Val(words(2)) * 1000000)
-                                If iType = 24 Then ResultData(n) = CSng(Val(words(4)) * 1000000)
+                                If iType = ResultType.Reoxx_TS Then ResultData(n) = CSng(Val(words(2)) * 1000000)
+                                If iType = ResultType.Reoyy_TS Then ResultData(n) = CSng(Val(words(4)) * 1000000)
                             Else
-                                If iType = 23 Then ResultData(n) = CSng(Val(words(1)) * 1000000)
-                                If iType = 24 Then ResultData(n) = CSng(Val(words(3)) * 1000000)
+                                If iType = ResultType.Reoxx_TS Then ResultData(n) = CSng(Val(words(1)) * 1000000)
+                                If iType = ResultType.Reoyy_TS Then ResultData(n) = CSng(Val(words(3)) * 1000000)
                             End If
                         End If
                     Next
