@@ -294,7 +294,7 @@ Partial Module FileIO
             POINTLOADS(i).label = rec(0)
             POINTLOADS(i).LevelINDEX = CInt(rec(1))
             POINTLOADS(i).x = CSng(rec(2)) : POINTLOADS(i).y = CSng(rec(3))
-            POINTLOADS(i).magnitute = CSng(rec(4))
+            POINTLOADS(i).magnitude = CSng(rec(4))
             POINTLOADS(i).loadcase = CInt(rec(5))
         Next
 
@@ -308,7 +308,7 @@ Partial Module FileIO
             LINELOADS(i).LevelINDEX = CInt(rec(1))
             LINELOADS(i).x1 = CSng(rec(2)) : LINELOADS(i).y1 = CSng(rec(3))
             LINELOADS(i).x2 = CSng(rec(4)) : LINELOADS(i).y2 = CSng(rec(5))
-            LINELOADS(i).magnitute = CSng(rec(6))
+            LINELOADS(i).magnitude = CSng(rec(6))
             LINELOADS(i).loadcase = CInt(rec(7))
         Next
 
@@ -320,7 +320,7 @@ Partial Module FileIO
             rec = Fields(records(i - 1))
             HLOADS(i).LevelINDEX = CInt(rec(0))
             HLOADS(i).x = CSng(rec(1)) : HLOADS(i).y = CSng(rec(2))
-            HLOADS(i).magnitute = CSng(rec(3))
+            HLOADS(i).magnitude = CSng(rec(3))
             HLOADS(i).loadcase = CInt(rec(4))
             HLOADS(i).direction = CInt(rec(5))
         Next
@@ -333,7 +333,7 @@ Partial Module FileIO
             rec = Fields(records(i - 1))
             AREALOADS(i).label = rec(0)
             AREALOADS(i).LevelINDEX = CInt(rec(1))
-            AREALOADS(i).magnitute = CSng(rec(2))
+            AREALOADS(i).magnitude = CSng(rec(2))
             AREALOADS(i).loadcase = CInt(rec(3))
             AREALOADS(i).ncorner = ReadCorners(rec, 4, AREALOADS(i).x, AREALOADS(i).y)
         Next

@@ -9,9 +9,9 @@ Partial Class Form_EyeShot3D
     Dim Xn_GL() As Single, Yn_GL() As Single, Zn_GL() As Single
     Dim ModeShape(,) As Single
     Dim maxXYZ As Single
-    ' The amplitude swings between -maxAplitudePeak and +maxAplitudePeak; maxAplitude is the
+    ' The amplitude swings between -maxAmplitudePeak and +maxAmplitudePeak; maxAmplitude is the
     ' current frame's.
-    Dim maxAplitudePeak As Single, maxAplitude As Single, modePhase As Single
+    Dim maxAmplitudePeak As Single, maxAmplitude As Single, modePhase As Single
     ' Build animation: the chosen level range, restored when Build is unticked, and the level
     ' built up to so far (-1 before the first tick).
     Dim buildFrom As Integer, buildTo As Integer, buildLevel As Integer
@@ -96,14 +96,14 @@ Partial Class Form_EyeShot3D
     ''' </summary>
     Private Function NextModeShapeFrame() As Boolean
         modePhase = modePhase + AnimationSpeed * Math.PI / 16
-        maxAplitude = maxAplitudePeak * Math.Sin(modePhase)
+        maxAmplitude = maxAmplitudePeak * Math.Sin(modePhase)
         ClearModeShapeFrame()
         HideModelBlocks()
         Dim imessage_error As String = "mode shape"
-        plot_slabs_modeshape(Xn_GL, Yn_GL, Zn_GL, ModeShape, maxXYZ, maxAplitude, imessage_error)
+        plot_slabs_modeshape(Xn_GL, Yn_GL, Zn_GL, ModeShape, maxXYZ, maxAmplitude, imessage_error)
         If imessage_error <> "" Then Return False
         imessage_error = "mode shape"
-        plot_columns_modeshape(Xn_GL, Yn_GL, Zn_GL, ModeShape, maxXYZ, maxAplitude, imessage_error)
+        plot_columns_modeshape(Xn_GL, Yn_GL, Zn_GL, ModeShape, maxXYZ, maxAmplitude, imessage_error)
         If imessage_error <> "" Then Return False
         update_color(18)
         update_visibility(18)
@@ -170,7 +170,7 @@ Partial Class Form_EyeShot3D
         Catch ex As Exception
             Return False
         End Try
-        maxAplitudePeak = 0.1 * Math.Max(Xn_GL.Skip(1).Max() - Xn_GL.Skip(1).Min(), Math.Max(Yn_GL.Skip(1).Max() - Yn_GL.Skip(1).Min(), Zn_GL.Skip(1).Max() - Zn_GL.Skip(1).Min()))
+        maxAmplitudePeak = 0.1 * Math.Max(Xn_GL.Skip(1).Max() - Xn_GL.Skip(1).Min(), Math.Max(Yn_GL.Skip(1).Max() - Yn_GL.Skip(1).Min(), Zn_GL.Skip(1).Max() - Zn_GL.Skip(1).Min()))
         Return True
     End Function
 

@@ -249,7 +249,7 @@ Partial Friend Class Form_EyeShot3D
     ''' triangles meeting at the crossing are drawn instead of one quad. The shape is then turned by
     ''' angle (radians) about the member axis.
     ''' </summary>
-    Public Sub PlotColumnWallInteralForceDiagram(ByVal v_btm As Point3D, ByVal v_top As Point3D, _
+    Public Sub PlotColumnWallInternalForceDiagram(ByVal v_btm As Point3D, ByVal v_top As Point3D, _
                                                   ByVal p_btm As Point3D, ByVal p_top As Point3D, _
                                                  ByVal color1 As Color, ByVal angle As Single, ByVal valuebtm As Single, ByVal valuetop As Single, ByVal unitstring As String)
 

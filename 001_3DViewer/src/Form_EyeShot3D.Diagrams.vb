@@ -166,7 +166,7 @@ Partial Class Form_EyeShot3D
 #Region "Force diagrams"
 
     ''' <summary>
-    ''' One PlotColumnWallInteralForceDiagram call per member and ticked force: the value line is
+    ''' One PlotColumnWallInternalForceDiagram call per member and ticked force: the value line is
     ''' the axis offset by value × scale, the largest value taking InputTrackBar2 × DiagramWidthStep.
     ''' </summary>
     Private Sub PlotForceDiagrams()
@@ -181,7 +181,7 @@ Partial Class Form_EyeShot3D
             Dim r As Vector3D = DiagramDirection(d.btm, d.top)
             Dim v_btm As New Point3D(d.btm.X + r.X * d.valueBtm * scale, d.btm.Y + r.Y * d.valueBtm * scale, d.btm.Z)
             Dim v_top As New Point3D(d.top.X + r.X * d.valueTop * scale, d.top.Y + r.Y * d.valueTop * scale, d.top.Z)
-            PlotColumnWallInteralForceDiagram(v_btm, v_top, d.btm, d.top, d.color1, d.angle, d.valueBtm, d.valueTop, d.unit)
+            PlotColumnWallInternalForceDiagram(v_btm, v_top, d.btm, d.top, d.color1, d.angle, d.valueBtm, d.valueTop, d.unit)
         Next
     End Sub
 

@@ -26,10 +26,10 @@ Partial Class Form_EyeShot3D
         max_PP_length = max_dim / 20 : min_PP_length = max_PP_length / 4
         max_AL_length = max_PP_length : min_AL_length = min_PP_length
 
-        MagnitudeRange(NPOINTLOAD, Function(i) POINTLOADS(i).magnitute, min_PL_mag, max_PL_mag)
-        MagnitudeRange(NLINELOAD, Function(i) LINELOADS(i).magnitute, min_LL_mag, max_LL_mag)
-        MagnitudeRange(NHLOAD, Function(i) Math.Abs(HLOADS(i).magnitute), min_HL_mag, max_HL_mag)
-        MagnitudeRange(NAREALOAD, Function(i) Math.Abs(AREALOADS(i).magnitute), min_AL_mag, max_AL_mag)
+        MagnitudeRange(NPOINTLOAD, Function(i) POINTLOADS(i).magnitude, min_PL_mag, max_PL_mag)
+        MagnitudeRange(NLINELOAD, Function(i) LINELOADS(i).magnitude, min_LL_mag, max_LL_mag)
+        MagnitudeRange(NHLOAD, Function(i) Math.Abs(HLOADS(i).magnitude), min_HL_mag, max_HL_mag)
+        MagnitudeRange(NAREALOAD, Function(i) Math.Abs(AREALOADS(i).magnitude), min_AL_mag, max_AL_mag)
         Dim pressures As List(Of Integer()) = PressureLoads()
         MagnitudeRange(pressures.Count, Function(i) Math.Abs(SlabPressure(pressures(i - 1))), min_PP_mag, max_PP_mag)
     End Sub
@@ -128,7 +128,7 @@ Partial Class Form_EyeShot3D
             Dim shaft, dd, zz As Single
             get_pointload_dd_zz(i, shaft, dd, zz)
             Dim load As PointLoad_Structure = POINTLOADS(i)
-            m_PL_label(i) = LoadLabel(load.x, load.y, zz, load.magnitute, load.LevelINDEX, load.loadcase, PL_color)
+            m_PL_label(i) = LoadLabel(load.x, load.y, zz, load.magnitude, load.LevelINDEX, load.loadcase, PL_color)
         Next
         error_message = ""
     End Sub
@@ -165,7 +165,7 @@ Partial Class Form_EyeShot3D
             Dim shaft, dd, zz, xc, yc As Single
             get_lineload_dd_zz(i, shaft, dd, zz)
             LINELOADS(i).GetMidPoint(xc, yc)
-            m_LL_label(i) = LoadLabel(xc, yc, zz, LINELOADS(i).magnitute, LINELOADS(i).LevelINDEX, LINELOADS(i).loadcase, LL_color)
+            m_LL_label(i) = LoadLabel(xc, yc, zz, LINELOADS(i).magnitude, LINELOADS(i).LevelINDEX, LINELOADS(i).loadcase, LL_color)
         Next
         error_message = ""
     End Sub
@@ -176,8 +176,8 @@ Partial Class Form_EyeShot3D
     ''' </summary>
     Private Sub LateralArrow(ByVal i As Integer, ByVal minDim As Single, ByRef tail As Point3D, ByRef tip As Point3D)
         Dim load As HLoad_Structure = HLOADS(i)
-        Dim length As Single = ScaledLength(Math.Abs(load.magnitute), min_HL_mag, max_HL_mag, minDim / 8, minDim / 4)
-        If load.magnitute < 0 Then length = -length
+        Dim length As Single = ScaledLength(Math.Abs(load.magnitude), min_HL_mag, max_HL_mag, minDim / 8, minDim / 4)
+        If load.magnitude < 0 Then length = -length
         Dim z As Single = LevelElevation(load.LevelINDEX)
         tip = New Point3D(load.x, load.y, z)
         If load.direction = 0 Then tail = New Point3D(load.x - length, load.y, z) Else tail = New Point3D(load.x, load.y - length, z)
@@ -204,7 +204,7 @@ Partial Class Form_EyeShot3D
             error_message = "Lateral load label " & i
             Dim tail As Point3D = Nothing, tip As Point3D = Nothing
             LateralArrow(i, min_dim, tail, tip)
-            m_HL_label(i) = LoadLabel(tail.X, tail.Y, tail.Z, HLOADS(i).magnitute, HLOADS(i).LevelINDEX, HLOADS(i).loadcase, HL_color)
+            m_HL_label(i) = LoadLabel(tail.X, tail.Y, tail.Z, HLOADS(i).magnitude, HLOADS(i).LevelINDEX, HLOADS(i).loadcase, HL_color)
         Next
         error_message = ""
     End Sub
@@ -287,7 +287,7 @@ Partial Class Form_EyeShot3D
             If outline.Count < 3 Then Continue For
             Dim z As Single = LevelElevation(load.LevelINDEX)
             b_AL(i) = LoadBlock(load.LevelINDEX, load.loadcase)
-            b_AL(i).Entities.Add(Prism(outline, z, z + ScaledLength(Math.Abs(load.magnitute), min_AL_mag, max_AL_mag, min_AL_length, maxLength)))
+            b_AL(i).Entities.Add(Prism(outline, z, z + ScaledLength(Math.Abs(load.magnitude), min_AL_mag, max_AL_mag, min_AL_length, maxLength)))
             AddBlock("AreaLoad " & i, b_AL(i))
         Next
         error_message = ""
@@ -302,8 +302,8 @@ Partial Class Form_EyeShot3D
             If outline.Count < 3 Then Continue For
             Dim xc, yc As Single
             Centroid(outline, xc, yc)
-            Dim z As Single = LevelElevation(load.LevelINDEX) + ScaledLength(Math.Abs(load.magnitute), min_AL_mag, max_AL_mag, min_AL_length, max_AL_length)
-            m_AL_label(i) = LoadLabel(xc, yc, z, load.magnitute, load.LevelINDEX, load.loadcase, PP_color)
+            Dim z As Single = LevelElevation(load.LevelINDEX) + ScaledLength(Math.Abs(load.magnitude), min_AL_mag, max_AL_mag, min_AL_length, max_AL_length)
+            m_AL_label(i) = LoadLabel(xc, yc, z, load.magnitude, load.LevelINDEX, load.loadcase, PP_color)
         Next
         error_message = ""
     End Sub

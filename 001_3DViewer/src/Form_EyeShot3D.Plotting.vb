@@ -316,7 +316,7 @@ Partial Class Form_EyeShot3D
         ' and lengths 1 to 3, a load of 5 gives 3 - 5 * 2 / 10 = 2. If all magnitudes are equal,
         ' the division is skipped to avoid dividing by zero.
         If Not max_PL_mag = min_PL_mag Then
-            PL_length = max_PL_length - (max_PL_mag - General.POINTLOADS(i).magnitute) * (max_PL_length - min_PL_length) / (max_PL_mag - min_PL_mag)
+            PL_length = max_PL_length - (max_PL_mag - General.POINTLOADS(i).magnitude) * (max_PL_length - min_PL_length) / (max_PL_mag - min_PL_mag)
         Else
             PL_length = min_PL_length
         End If
@@ -343,7 +343,7 @@ Partial Class Form_EyeShot3D
 
 
         If Not max_LL_mag = min_LL_mag Then
-            LL_length = max_LL_length - (max_LL_mag - General.LINELOADS(i).magnitute) * (max_LL_length - min_LL_length) / (max_LL_mag - min_LL_mag)
+            LL_length = max_LL_length - (max_LL_mag - General.LINELOADS(i).magnitude) * (max_LL_length - min_LL_length) / (max_LL_mag - min_LL_mag)
         Else
             ' Unlike point loads, equal line load magnitudes take the maximum length, not the
             ' minimum.

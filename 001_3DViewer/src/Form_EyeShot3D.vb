@@ -437,7 +437,7 @@ Partial Friend Class Form_EyeShot3D
     ''' Handlers for receiveMsg bind through WithEvents, and setting the field to Nothing detaches
     ''' them.
     ''' </summary>
-    Dim WithEvents receiveMsg As MessageRealy
+    Dim WithEvents receiveMsg As MessageRelay
 
     Dim pointList As List(Of Single)
 

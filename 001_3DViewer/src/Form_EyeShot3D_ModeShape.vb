@@ -9,13 +9,13 @@ Partial Class Form_EyeShot3D
 
     ''' <summary>
     ''' Draws one deformed surface per slab panel, or per closed geometry line group when Mesh2009
-    ''' is set. Each node moves by its mode displacement scaled by maxAplitude / maxXYZ. Example: x
-    ''' = 10, displacement 0.02, maxXYZ 0.04 and maxAplitude 2 give 10 + 0.02 / 0.04 * 2 = 11, so a
-    ''' displacement equal to maxXYZ moves the node by exactly maxAplitude. b_slab_modeshape must
+    ''' is set. Each node moves by its mode displacement scaled by maxAmplitude / maxXYZ. Example: x
+    ''' = 10, displacement 0.02, maxXYZ 0.04 and maxAmplitude 2 give 10 + 0.02 / 0.04 * 2 = 11, so a
+    ''' displacement equal to maxXYZ moves the node by exactly maxAmplitude. b_slab_modeshape must
     ''' already hold at least NSLAB or NGeometryLineGroup + 1 entries, because it is never resized
     ''' here.
     ''' </summary>
-    Sub plot_slabs_modeshape(ByVal Xn_GL() As Single, ByVal Yn_GL() As Single, ByVal Zn_GL() As Single, ByVal ModeShape(,) As Single, ByVal maxXYZ As Single, ByVal maxAplitude As Single, ByRef imessage_error As String)
+    Sub plot_slabs_modeshape(ByVal Xn_GL() As Single, ByVal Yn_GL() As Single, ByVal Zn_GL() As Single, ByVal ModeShape(,) As Single, ByVal maxXYZ As Single, ByVal maxAmplitude As Single, ByRef imessage_error As String)
         Dim nOutput As StreamReader = Nothing
         Try
             Dim Slab_GL(,) As Object
@@ -112,9 +112,9 @@ Partial Class Form_EyeShot3D
                     ReDim ys_r(ncorner - 1)
                     ReDim zs_r(ncorner - 1)
                     For j = 0 To ncorner - 1
-                        xs_r(j) = Xn_GL(Slab_GL(i, j + 1)) + ModeShape(Slab_GL(i, j + 1), 1) / maxXYZ * maxAplitude
-                        ys_r(j) = Yn_GL(Slab_GL(i, j + 1)) + ModeShape(Slab_GL(i, j + 1), 2) / maxXYZ * maxAplitude
-                        zs_r(j) = Zn_GL(Slab_GL(i, j + 1)) + ModeShape(Slab_GL(i, j + 1), 3) / maxXYZ * maxAplitude
+                        xs_r(j) = Xn_GL(Slab_GL(i, j + 1)) + ModeShape(Slab_GL(i, j + 1), 1) / maxXYZ * maxAmplitude
+                        ys_r(j) = Yn_GL(Slab_GL(i, j + 1)) + ModeShape(Slab_GL(i, j + 1), 2) / maxXYZ * maxAmplitude
+                        zs_r(j) = Zn_GL(Slab_GL(i, j + 1)) + ModeShape(Slab_GL(i, j + 1), 3) / maxXYZ * maxAmplitude
                         ' The outline is kept flat at z = 0 so it can be triangulated on the XY
                         ' plane; the deformed z is put back after meshing.
                         pO.Vertices(j) = New Point3D(xs_r(j), ys_r(j), 0)
@@ -240,9 +240,9 @@ Partial Class Form_EyeShot3D
                             Dim zs_r() As Single
                             ReDim zs_r(ncorner - 1)
                             For j = 0 To ncorner - 1
-                                xs_r(j) = Xn_GL(GL_GL(i).nInteger(j + 1)) + ModeShape(GL_GL(i).nInteger(j + 1), 1) / maxXYZ * maxAplitude
-                                ys_r(j) = Yn_GL(GL_GL(i).nInteger(j + 1)) + ModeShape(GL_GL(i).nInteger(j + 1), 2) / maxXYZ * maxAplitude
-                                zs_r(j) = Zn_GL(GL_GL(i).nInteger(j + 1)) + ModeShape(GL_GL(i).nInteger(j + 1), 3) / maxXYZ * maxAplitude
+                                xs_r(j) = Xn_GL(GL_GL(i).nInteger(j + 1)) + ModeShape(GL_GL(i).nInteger(j + 1), 1) / maxXYZ * maxAmplitude
+                                ys_r(j) = Yn_GL(GL_GL(i).nInteger(j + 1)) + ModeShape(GL_GL(i).nInteger(j + 1), 2) / maxXYZ * maxAmplitude
+                                zs_r(j) = Zn_GL(GL_GL(i).nInteger(j + 1)) + ModeShape(GL_GL(i).nInteger(j + 1), 3) / maxXYZ * maxAmplitude
                                 ' A point at the origin (all three coordinates zero) is replaced
                                 ' by the previous point, but only from the third corner on; corners
                                 ' 0 and 1 are kept as computed.
@@ -353,7 +353,7 @@ go_next:
     ''' Draws each column as one line between its two deformed end nodes. b_col_modeshape must
     ''' already hold at least NCOL + 1 entries, because it is never resized here.
     ''' </summary>
-    Sub plot_columns_modeshape(ByVal Xn_GL() As Single, ByVal Yn_GL() As Single, ByVal Zn_GL() As Single, ByVal ModeShape(,) As Single, ByVal maxXYZ As Single, ByVal maxAplitude As Single, ByRef imessage_error As String)
+    Sub plot_columns_modeshape(ByVal Xn_GL() As Single, ByVal Yn_GL() As Single, ByVal Zn_GL() As Single, ByVal ModeShape(,) As Single, ByVal maxXYZ As Single, ByVal maxAmplitude As Single, ByRef imessage_error As String)
         Dim nOutput As StreamReader = Nothing
         Try
             Dim line, txt As String
@@ -396,12 +396,12 @@ go_next:
                 b_col_modeshape(i).levelIndex = COLUMNS(i).LevelINDEX
                 ' Errors are caught per column, so a bad node index drops only that column.
                 Try
-                    xs = Xn_GL(Col_GL(i, 1)) + ModeShape(Col_GL(i, 1), 1) / maxXYZ * maxAplitude
-                    ys = Yn_GL(Col_GL(i, 1)) + ModeShape(Col_GL(i, 1), 2) / maxXYZ * maxAplitude
-                    zs = Zn_GL(Col_GL(i, 1)) + ModeShape(Col_GL(i, 1), 3) / maxXYZ * maxAplitude
-                    xe = Xn_GL(Col_GL(i, 2)) + ModeShape(Col_GL(i, 2), 1) / maxXYZ * maxAplitude
-                    ye = Yn_GL(Col_GL(i, 2)) + ModeShape(Col_GL(i, 2), 2) / maxXYZ * maxAplitude
-                    ze = Zn_GL(Col_GL(i, 2)) + ModeShape(Col_GL(i, 2), 3) / maxXYZ * maxAplitude
+                    xs = Xn_GL(Col_GL(i, 1)) + ModeShape(Col_GL(i, 1), 1) / maxXYZ * maxAmplitude
+                    ys = Yn_GL(Col_GL(i, 1)) + ModeShape(Col_GL(i, 1), 2) / maxXYZ * maxAmplitude
+                    zs = Zn_GL(Col_GL(i, 1)) + ModeShape(Col_GL(i, 1), 3) / maxXYZ * maxAmplitude
+                    xe = Xn_GL(Col_GL(i, 2)) + ModeShape(Col_GL(i, 2), 1) / maxXYZ * maxAmplitude
+                    ye = Yn_GL(Col_GL(i, 2)) + ModeShape(Col_GL(i, 2), 2) / maxXYZ * maxAmplitude
+                    ze = Zn_GL(Col_GL(i, 2)) + ModeShape(Col_GL(i, 2), 3) / maxXYZ * maxAmplitude
                     Dim line1 As New Line(xs, ys, zs, xe, ye, ze)
 
                     b_col_modeshape(i).Entities.Add(line1)

@@ -520,7 +520,7 @@ Partial Module General
         Dim R_lcase() As ReactionbyType_structure
 
         Dim R_lcomb() As ReactionbyType_structure
-        Dim Design_Eurocode As WallDesignStructrue_Eurocode 'for each combination
+        Dim Design_Eurocode As WallDesignStructure_Eurocode 'for each combination
         Dim Design_TS_TDY As WallDesignStructure_TDY
 
         Dim NSegArea As Integer
@@ -727,7 +727,7 @@ Partial Module General
         Dim InternalForce_lcomb() As InternalForce_structure
 
 
-        Dim Design_Eurocode As ColumnDesignStructrue_Eurocode
+        Dim Design_Eurocode As ColumnDesignStructure_Eurocode
 
         Dim topInSlab As Boolean
         Dim btmInSlab As Boolean
@@ -882,13 +882,13 @@ Partial Module General
         Dim y1 As Single
         Dim x2 As Single
         Dim y2 As Single
-        Dim magnitute As Single
+        Dim magnitude As Single
         Dim loadcase As Basic_Load_Cases
         Dim tagged As Integer
         Dim LevelINDEX As Integer
         Dim loadtype As LineLoadType
-        Dim magnitute1 As Single
-        Dim magnitute2 As Single
+        Dim magnitude1 As Single
+        Dim magnitude2 As Single
 
         Dim end1Extended As Integer
         Dim end1OriginalX As Single
@@ -909,9 +909,9 @@ Partial Module General
             yc = (y1 + y2) / 2
         End Sub
         Function Weight() As Single
-            ' Only magnitute is used. magnitute1, magnitute2 and loadtype do not enter the total.
-            ' Example: length 4 and magnitute 5 give 20.
-            Return length() * magnitute
+            ' Only magnitude is used. magnitude1, magnitude2 and loadtype do not enter the total.
+            ' Example: length 4 and magnitude 5 give 20.
+            Return length() * magnitude
         End Function
     End Structure
 #End Region

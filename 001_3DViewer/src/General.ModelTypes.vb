@@ -681,7 +681,7 @@ Partial Module General
         ''' over the polygon area is returned. A 100 x 100 cell at the centroid adds 10000 * 20000/12,
         ''' about 10000 * 1667.
         ''' </summary>
-        Sub GetRyrationAboutCentroidalZAxis(ByRef Rz_mass As Single)
+        Sub GetGyrationAboutCentroidalZAxis(ByRef Rz_mass As Single)
             Dim num As Integer = 50
             Dim k1, k2, cellArea, xx, yy As Single
             Dim KK1, KK2 As Integer
@@ -755,7 +755,7 @@ Partial Module General
         Dim y() As Single
         Dim xc As Single
         Dim yc As Single
-        Dim magnitute As Single
+        Dim magnitude As Single
         Dim loadcase As Basic_Load_Cases
         Dim FontHwd As Integer
         Dim LevelINDEX As Integer

@@ -850,7 +850,7 @@ Partial Module General
         Dim x As Single
         Dim y As Single
         Dim z As Single
-        Dim magnitute As Single
+        Dim magnitude As Single
         Dim loadcase As Basic_Load_Cases
         Dim LevelINDEX As Integer
         Dim type As Integer
@@ -863,7 +863,7 @@ Partial Module General
     ''' </summary>
     Friend Structure LineLoad_Structure_Last
         Dim isAvailable As Boolean
-        Dim magnitute As Single
+        Dim magnitude As Single
         Dim loadcase As Basic_Load_Cases
     End Structure
 
@@ -1041,7 +1041,7 @@ Partial Module General
         Dim tie_fyk As Single
     End Structure
     'Structure for Top and Bottom Item of a Column
-    Friend Structure ColumnDesignStructrue_Eurocode
+    Friend Structure ColumnDesignStructure_Eurocode
         Dim ReoTop As Single
         Dim ReoBtm As Single
 

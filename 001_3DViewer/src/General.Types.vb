@@ -165,7 +165,7 @@ Partial Module General
         Dim label As String
         Dim x As Single
         Dim y As Single
-        Dim magnitute As Single
+        Dim magnitude As Single
         Dim loadcase As Basic_Load_Cases
 
         Dim tagged As Integer
@@ -177,7 +177,7 @@ Partial Module General
         Dim label As String
         Dim x As Single
         Dim y As Single
-        Dim magnitute As Single
+        Dim magnitude As Single
         Dim loadcase As Basic_Load_Cases
         Dim direction As Moment_Direction
         Dim tagged As Integer
@@ -203,13 +203,13 @@ Partial Module General
     ''' </summary>
     Structure PointLoad_Structure_Last
         Dim isAvailable As Boolean
-        Dim magnitute As Single
+        Dim magnitude As Single
         Dim loadcase As Basic_Load_Cases
 
     End Structure
     Structure MomentLoad_Structure_Last
         Dim isAvailable As Boolean
-        Dim magnitute As Single
+        Dim magnitude As Single
         Dim loadcase As Basic_Load_Cases
         Dim direction As Moment_Direction
     End Structure
@@ -436,7 +436,7 @@ Partial Module General
         bottom
     End Enum
 
-    Structure WallDesignStructrue_Eurocode
+    Structure WallDesignStructure_Eurocode
         Dim ReoTop As Single
         Dim ReoBtm As Single
         Dim TotShearTop As Single

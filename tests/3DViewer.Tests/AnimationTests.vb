@@ -16,7 +16,7 @@ Public Class AnimationTests
 
         ' Mode 2, node 5 (-0.5, -0.5, 3), the first corner of GL1: x 0.5, y 0.15, z -0.025;
         ' maxXYZ 1 (the roof's x).
-        Dim a As Single = FormField(form, "maxAplitude")
+        Dim a As Single = FormField(form, "maxAmplitude")
         Assert.NotEqual(0.0!, a)
         Assert.Equal(1.0!, FormField(form, "maxXYZ"))
         Dim corner = CType(form.Viewport1.Blocks("Slab_ModeShape1").Entities(0), Mesh).Vertices(0)
@@ -58,9 +58,9 @@ Public Class AnimationTests
         Dim form = Sample.OpenForm()
         form.Check5.Checked = True
         Tick(form, "Timer1")
-        Dim a1 As Single = FormField(form, "maxAplitude")
+        Dim a1 As Single = FormField(form, "maxAmplitude")
         Tick(form, "Timer1")
-        Assert.NotEqual(a1, CSng(FormField(form, "maxAplitude")))
+        Assert.NotEqual(a1, CSng(FormField(form, "maxAmplitude")))
 
         ' One reference per mode-shape block, the building hidden, the mode shape shown.
         Dim refs = form.Viewport1.Entities.OfType(Of BlockReference)().Select(Function(r) r.BlockName).ToList()

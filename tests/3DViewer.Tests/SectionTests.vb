@@ -49,7 +49,7 @@ Public Class SectionTests
         outline.GetIxIy(ix, iy)
         Assert.Equal(4 * 2 ^ 3 / 12, ix, 3)
         Assert.Equal(2 * 4 ^ 3 / 12, iy, 3)
-        outline.GetRyrationAboutCentroidalZAxis(rz)
+        outline.GetGyrationAboutCentroidalZAxis(rz)
         Assert.Equal(Math.Sqrt((4 ^ 2 + 2 ^ 2) / 12), rz, 3)
     End Sub
 End Class
