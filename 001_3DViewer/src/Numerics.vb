@@ -222,7 +222,7 @@ Module Numerics
     Public Sub Node_bw_2Points_CurvedTendon(iTnd As Integer, dis As Single, ByRef xout As Single, ByRef yout As Single)
         'determine the xy-coor. of a point on a curved tendon at distance dis from the start point
         Dim x11, y11, x22, y22 As Single
-        Dim dd, p1, p2, q1, q2, r2, a As Single
+        Dim dd, p1, xa, ya, xb, yb, a As Single
 
         x11 = Val(TENDONS(iTnd).x1)
         y11 = Val(TENDONS(iTnd).y1)
@@ -237,14 +237,14 @@ Module Numerics
         ' beyond the total length, leaves xout and yout unchanged.
         For i = 1 To TENDONS(iTnd).ncorner - 1
             p1 = 0
-            p2 = TENDONS(iTnd).x(i)
-            q1 = TENDONS(iTnd).y(i)
-            q2 = TENDONS(iTnd).x(i + 1)
-            r2 = TENDONS(iTnd).y(i + 1)
+            xa = TENDONS(iTnd).x(i)
+            ya = TENDONS(iTnd).y(i)
+            xb = TENDONS(iTnd).x(i + 1)
+            yb = TENDONS(iTnd).y(i + 1)
 
-            a = get_distance_two_points(p2, q1, q2, r2)
+            a = get_distance_two_points(xa, ya, xb, yb)
             If (dis >= dd And (dis < (dd + a) Or Math.Abs(dis - dd - a) <= ZERO)) Then
-                node_bw_2points(p2, q1, q2, r2, dis - dd, xout, yout)
+                node_bw_2points(xa, ya, xb, yb, dis - dd, xout, yout)
                 Exit Sub
 
             Else
@@ -256,7 +256,7 @@ Module Numerics
     Public Sub Node_bw_2Points_CurvedTendonY(iTnd As Integer, dis As Single, dV As Single, ByRef xout As Single, ByRef yout As Single)
         'determine the xy-coor. of a point on a curved tendon at distance dis from the start point with vertical distance dV
         Dim x11, y11, x22, y22 As Single
-        Dim dd, p1, p2, q1, q2, r2, a As Single
+        Dim dd, p1, xa, ya, xb, yb, a As Single
 
         x11 = Val(TENDONS(iTnd).x1)
         y11 = Val(TENDONS(iTnd).y1)
@@ -268,15 +268,15 @@ Module Numerics
         ' Same walk as above, with the point then moved dV to the left of the direction of travel.
         For i = 1 To TENDONS(iTnd).ncorner - 1
             p1 = 0
-            p2 = TENDONS(iTnd).x(i)
-            q1 = TENDONS(iTnd).y(i)
-            q2 = TENDONS(iTnd).x(i + 1)
-            r2 = TENDONS(iTnd).y(i + 1)
+            xa = TENDONS(iTnd).x(i)
+            ya = TENDONS(iTnd).y(i)
+            xb = TENDONS(iTnd).x(i + 1)
+            yb = TENDONS(iTnd).y(i + 1)
 
 
-            a = get_distance_two_points(p2, q1, q2, r2)
+            a = get_distance_two_points(xa, ya, xb, yb)
             If (dis >= dd And (dis < (dd + a) Or Math.Abs(dis - dd - a) <= ZERO)) Then
-                node_bw_2pointsY(p2, q1, q2, r2, dis - dd, dV, xout, yout)
+                node_bw_2pointsY(xa, ya, xb, yb, dis - dd, dV, xout, yout)
                 Exit Sub
 
             Else
@@ -310,23 +310,23 @@ Module Numerics
     ''' </summary>
     Public Sub column_angle(Gx, Gy, a2, b2, Angle, ByRef xx1, ByRef yy1, ByRef xx2, ByRef yy2, ByRef xx3, ByRef yy3, ByRef xx4, ByRef yy4)
 
-        Dim w19, H10, H20 As Single
-        w19 = Angle * Math.PI / 180
+        Dim angleRad, halfA, halfB As Single
+        angleRad = Angle * Math.PI / 180
 
-        H10 = a2 / 2
-        H20 = b2 / 2
+        halfA = a2 / 2
+        halfB = b2 / 2
 
-        xx1 = Gx + H10 * Math.Cos(w19) - H20 * Math.Sin(w19)
-        yy1 = Gy + H10 * Math.Sin(w19) + H20 * Math.Cos(w19)
+        xx1 = Gx + halfA * Math.Cos(angleRad) - halfB * Math.Sin(angleRad)
+        yy1 = Gy + halfA * Math.Sin(angleRad) + halfB * Math.Cos(angleRad)
 
-        xx2 = Gx - H10 * Math.Cos(w19) - H20 * Math.Sin(w19)
-        yy2 = Gy - H10 * Math.Sin(w19) + H20 * Math.Cos(w19)
+        xx2 = Gx - halfA * Math.Cos(angleRad) - halfB * Math.Sin(angleRad)
+        yy2 = Gy - halfA * Math.Sin(angleRad) + halfB * Math.Cos(angleRad)
 
-        xx3 = Gx - H10 * Math.Cos(w19) + H20 * Math.Sin(w19)
-        yy3 = Gy - H10 * Math.Sin(w19) - H20 * Math.Cos(w19)
+        xx3 = Gx - halfA * Math.Cos(angleRad) + halfB * Math.Sin(angleRad)
+        yy3 = Gy - halfA * Math.Sin(angleRad) - halfB * Math.Cos(angleRad)
 
-        xx4 = Gx + H10 * Math.Cos(w19) + H20 * Math.Sin(w19)
-        yy4 = Gy + H10 * Math.Sin(w19) - H20 * Math.Cos(w19)
+        xx4 = Gx + halfA * Math.Cos(angleRad) + halfB * Math.Sin(angleRad)
+        yy4 = Gy + halfA * Math.Sin(angleRad) - halfB * Math.Cos(angleRad)
 
 
     End Sub
@@ -342,7 +342,7 @@ Module Numerics
     Public Sub get_Wall_Points(x1, y1, x2, y2, tt, subN_width, subN_height, ByRef Nwp, ByRef WP, ByRef cellA)
         'Nwp as number of whole walls
         Dim wt As Single
-        Dim hh, Cx, Cy, tv, sinv, cosv, dx, dy, idx, idy As Single
+        Dim hh, Cx, Cy, xLocal, yLocal, dx, dy, idx As Single
         Dim dx1, dy1, i, k0, j, k1, k3, k4 As Integer
 
         hh = get_distance_two_points(x1, y1, x2, y2)
@@ -397,14 +397,12 @@ Module Numerics
 
         Nwp = 4 * k0
         For k1 = 1 To Nwp
-            sinv = WP(k1, 1)
-            cosv = WP(k1, 2)
+            xLocal = WP(k1, 1)
+            yLocal = WP(k1, 2)
 
 
-            tv = RotateX(sinv, cosv, wt, Cx, Cy)
-            idy = RotateY(sinv, cosv, wt, Cx, Cy)
-            WP(k1, 1) = tv
-            WP(k1, 2) = idy
+            WP(k1, 1) = RotateX(xLocal, yLocal, wt, Cx, Cy)
+            WP(k1, 2) = RotateY(xLocal, yLocal, wt, Cx, Cy)
 
         Next k1
 
@@ -1711,7 +1709,7 @@ last2:      Next ilst
 
         Dim L1, L2, L3, L4, L As Single
         Dim s1, s2, s3, s4, sum As Single
-        Dim ly1, ly2, ly3, ly4, lx1, lx2, lx3, lx4 As Single
+        Dim xCross, yCross, ly3, ly4, lx1, lx2, lx3, lx4 As Single
         Dim S As Integer
 
         Dim j, k As Integer
@@ -1744,23 +1742,23 @@ last2:      Next ilst
         L = get_distance_two_points(x1, y1, x2, y2)
         L3 = get_distance_two_points(x3, y3, x4, y4)
 
-        Section_Dll(x1, y1, x2, y2, x3, y3, x4, y4, S, ly1, ly2)
+        Section_Dll(x1, y1, x2, y2, x3, y3, x4, y4, S, xCross, yCross)
 
         If S = 1 Then
             isec = 1
-            x_sec = ly1
-            y_sec = ly2
+            x_sec = xCross
+            y_sec = yCross
         End If
 
 
         ' A crossing at an end point, which Section_Dll excludes, is accepted here when the point
         ' lies within ZERO of both segments by the distance-sum test.
-        If S = 0 And (ly1 <> -1 Or ly2 <> -1) Then
+        If S = 0 And (xCross <> -1 Or yCross <> -1) Then
 
-            s1 = get_distance_two_points(x1, y1, ly1, ly2)
-            s2 = get_distance_two_points(x2, y2, ly1, ly2)
-            s3 = get_distance_two_points(x3, y3, ly1, ly2)
-            s4 = get_distance_two_points(x4, y4, ly1, ly2)
+            s1 = get_distance_two_points(x1, y1, xCross, yCross)
+            s2 = get_distance_two_points(x2, y2, xCross, yCross)
+            s3 = get_distance_two_points(x3, y3, xCross, yCross)
+            s4 = get_distance_two_points(x4, y4, xCross, yCross)
 
             j = 0
             If Math.Abs(s1 + s2 - L) <= ZERO Then j = 1
@@ -1768,14 +1766,14 @@ last2:      Next ilst
             If Math.Abs(s3 + s4 - L3) <= ZERO Then k = 1
             If (j = 1 And k = 1) Then
                 isec = 1
-                x_sec = ly1
-                y_sec = ly2
+                x_sec = xCross
+                y_sec = yCross
             End If
         End If
 
         ' Section_Dll leaves (-1,-1) for parallel lines. The blocks below report an end point the
         ' two segments share.
-        If (isec = 0 And ly1 = -1 And ly2 = -1) Then
+        If (isec = 0 And xCross = -1 And yCross = -1) Then
             If (Math.Abs(x1 - x3) <= ZERO And Math.Abs(y1 - y3) <= ZERO) Then
                 sum = get_distance_two_points(x2, y2, x3, y3)
                 s1 = get_distance_two_points(x2, y2, x4, y4)
@@ -1905,18 +1903,18 @@ last2:      Next ilst
     Public Function ATan3(ByVal opp As Single, ByVal adj As Single) As Double
         'Calculate the arc tangent of opp / adj.  Result is between -Pi and Pi radians.
         Dim res As Double
-        Dim aCircle As Single = Math.PI
+        Dim halfCircle As Single = Math.PI
         Dim tmp As Single
         If Math.Abs(adj) < 0.0001 Then
             ' Avoid divide by 0.  ArcTan(infinity) = 90 degrees
-            res = aCircle / 2
+            res = halfCircle / 2
         Else
             res = Math.Abs(Math.Atan(opp / adj))
-            If (adj < 0) Then res = aCircle - res
+            If (adj < 0) Then res = halfCircle - res
         End If
 
         If (opp < 0) Then res = -res
-        tmp = res * 180 / aCircle
+        tmp = res * 180 / halfCircle
         ATan3 = res
         Exit Function
     End Function
@@ -2004,10 +2002,9 @@ last2:      Next ilst
 
             Dim k As Integer = -1
             For i As Integer = 0 To qt - 1
-                Dim xtemp As Single = q(i).X
                 ' The strict < keeps points with equal x in arrival order; their y order is fixed
                 ' in the next loop.
-                If x1 < xtemp Then
+                If x1 < q(i).X Then
 
                     k = i
                     Exit For
@@ -2582,23 +2579,19 @@ Last_1:
         xsec0 = -1
         ysec0 = -1
 
-        Dim z1, z2, den, apart, k1, k2, xsec, ysec As Single
-        z1 = x1
+        Dim den, apart, k1, k2, xsec, ysec As Single
         Dim x21 As Single = (x2 - x1)
         Dim y21 As Single = (y2 - y1)
-        z2 = y1
         Dim x43 As Single = (x4 - x3)
         Dim y43 As Single = (y4 - y3)
-        Dim x31 As Single = (x3)
-        Dim y31 As Single = (y3)
 
         If (x21 * y43 - y21 * x43) <> 0 Then
-            k2 = ((x31 - z1) * y43 - (y31 - z2) * x43) / (x21 * y43 - y21 * x43)
-            k1 = ((x31 - z1) * y21 - (y31 - z2) * x21) / (x21 * y43 - y21 * x43) 'the equation of sec point
+            k2 = ((x3 - x1) * y43 - (y3 - y1) * x43) / (x21 * y43 - y21 * x43)
+            k1 = ((x3 - x1) * y21 - (y3 - y1) * x21) / (x21 * y43 - y21 * x43) 'the equation of sec point
 
 
-            xsec = z1 + k2 * x21
-            ysec = z2 + k2 * y21
+            xsec = x1 + k2 * x21
+            ysec = y1 + k2 * y21
 
             If k2 > 0.0 And k2 < 1.0 And k1 > 0.0 And k1 < 1.0 Then
                 isec = 1
