@@ -223,9 +223,9 @@ Partial Module General
 
             Dim item As New Drawing.PointF
             Dim xc, yc, xg, yg As Single
-            Dim ATOT, SX, SY, xcccc, ycccc As Single
-            xcccc = 0.0#
-            ycccc = 0.0#
+            Dim ATOT, SX, SY, xmid, ymid As Single
+            xmid = 0.0#
+            ymid = 0.0#
             For iwall = 1 To WallList.Count
                 Dim iobj As Integer
                 iobj = WallList(iwall - 1)
@@ -237,11 +237,11 @@ Partial Module General
                 y1 = WALLS(iobj).y1
                 x2 = WALLS(iobj).x2
                 y2 = WALLS(iobj).y2
-                xcccc = (WALLS(iobj).x1 + WALLS(iobj).x2) / 2
-                ycccc = (WALLS(iobj).y1 + WALLS(iobj).y2) / 2
+                xmid = (WALLS(iobj).x1 + WALLS(iobj).x2) / 2
+                ymid = (WALLS(iobj).y1 + WALLS(iobj).y2) / 2
                 ' First moment of the full wall is length times thickness times its midpoint.
-                xg = WALLS(iobj).length * WALLS(iobj).thickness * xcccc
-                yg = WALLS(iobj).length * WALLS(iobj).thickness * ycccc
+                xg = WALLS(iobj).length * WALLS(iobj).thickness * xmid
+                yg = WALLS(iobj).length * WALLS(iobj).thickness * ymid
 
                 'remove doors and windows
                 If WALLS(iobj).hasDoorWindow Then
@@ -302,7 +302,7 @@ Partial Module General
             '#######################################################################
             '################# add doors/openings in height--24/08/2016
             Dim icord As Single
-            Dim mord As Integer
+            Dim ipoint As Integer
             Dim xw1, yw1, xwm, ywm As Single
             Dim Ixyc(,) As Object
             'type of layers=20
@@ -313,7 +313,7 @@ Partial Module General
             ReDim Ixyc(2000, 2)
             Nlayer = 20
             Mlayer = 100
-            Dim thickness As Single
+            Dim cellArea As Single
             For iwall = 1 To WallList.Count
                 Dim iobj As Integer
                 iobj = WallList(iwall - 1)
@@ -329,14 +329,14 @@ Partial Module General
                 ds = (WALLS(iobj).thickness) / UNITS_SECT_FACTOR
                 If UNITS_LENGTH = "mm" Then wd = wd / 1000
 
-                Call get_Wall_Points(xw1, yw1, x2, y2, ds, Nlayer, Mlayer, icord, Ixyc, thickness)
-                For mord = 1 To icord
-                    ' Each sample point is weighted by the thickness returned from
+                Call get_Wall_Points(xw1, yw1, x2, y2, ds, Nlayer, Mlayer, icord, Ixyc, cellArea)
+                For ipoint = 1 To icord
+                    ' Each sample point is weighted by the cell area returned from
                     ' get_Wall_Points. Imx sums squared x-offsets from the centroid, and Imy sums
                     ' squared y-offsets.
-                    Imx = Imx + ((xc - Ixyc(mord, 1)) ^ 2) * thickness
-                    Imy = Imy + ((yc - Ixyc(mord, 2)) ^ 2) * thickness
-                    Ixy = Ixy - (Ixyc(mord, 1) - xc) * (Ixyc(mord, 2) - yc) * thickness
+                    Imx = Imx + ((xc - Ixyc(ipoint, 1)) ^ 2) * cellArea
+                    Imy = Imy + ((yc - Ixyc(ipoint, 2)) ^ 2) * cellArea
+                    Ixy = Ixy - (Ixyc(ipoint, 1) - xc) * (Ixyc(ipoint, 2) - yc) * cellArea
                 Next
 
                 If WALLS(iobj).hasDoorWindow Then
@@ -403,7 +403,7 @@ Partial Module General
             Mlayer = 100
             Dim ds As Single
             Dim icord As Single
-            Dim kort As Integer
+            Dim ipoint As Integer
 
             ' Storey height comes from ilevelComboindex here, not from the wall's own LevelINDEX
             ' as in getLength.
@@ -414,13 +414,13 @@ Partial Module General
                 If WALLS(iwall).DoorWindows(idoor).y0 < level_height * 0.05 Then
                     node_bw_2points(x1, y1, x2, y2, WALLS(iwall).DoorWindows(idoor).x0, xdoor, ydoor)
                     node_bw_2points(x1, y1, x2, y2, WALLS(iwall).DoorWindows(idoor).x0 + WALLS(iwall).DoorWindows(idoor).width, xdoor_, ydoor_)
-                    Dim thickness As Single
-                    Call get_Wall_Points(xdoor, ydoor, xdoor_, ydoor_, ds, Nlayer, Mlayer, icord, Ixyc, thickness)
-                    For kort = 1 To icord
-                        Ix1 = Ix1 - ((cx - Ixyc(kort, 1)) ^ 2) * thickness
-                        Iy1 = Iy1 - ((cy - Ixyc(kort, 2)) ^ 2) * thickness
+                    Dim cellArea As Single
+                    Call get_Wall_Points(xdoor, ydoor, xdoor_, ydoor_, ds, Nlayer, Mlayer, icord, Ixyc, cellArea)
+                    For ipoint = 1 To icord
+                        Ix1 = Ix1 - ((cx - Ixyc(ipoint, 1)) ^ 2) * cellArea
+                        Iy1 = Iy1 - ((cy - Ixyc(ipoint, 2)) ^ 2) * cellArea
                         ' Callers that pass a literal for Ixy1 drop this product term.
-                        Ixy1 = Ixy1 + (Ixyc(kort, 1) - cx) * (Ixyc(kort, 2) - cy) * thickness
+                        Ixy1 = Ixy1 + (Ixyc(ipoint, 1) - cx) * (Ixyc(ipoint, 2) - cy) * cellArea
                     Next
                 End If
             Next
@@ -564,7 +564,7 @@ Partial Module General
             Dim ds As Single
             Dim thickness As Single
 
-            Dim nimpro As Integer
+            Dim ipoint As Integer
             Dim jcord As Single
 
             Dim Ixyc(,) As Object
@@ -589,15 +589,15 @@ Partial Module General
                 x2_new = walltobeCalculate(iwall).x2
                 y2_new = walltobeCalculate(iwall).y2
                 ds = WALLS(iobj).thickness / UNITS_SECT_FACTOR
-                Dim thickness1 As Single
-                Call get_Wall_Points(x1_new, y1_new, x2_new, y2_new, ds, Nlayer, Mlayer, jcord, Ixyc, thickness1)
+                Dim cellArea As Single
+                Call get_Wall_Points(x1_new, y1_new, x2_new, y2_new, ds, Nlayer, Mlayer, jcord, Ixyc, cellArea)
                 '----------------------------------------------------------------------------
                 Ix1_new = 0
                 Iy1_new = 0
                 '----------------------------------------------------------------------------
-                For nimpro = 1 To jcord
-                    Ix1_new = Ix1_new + ((x0 - Ixyc(nimpro, 1)) ^ 2) * thickness1
-                    Iy1_new = Iy1_new + ((y0 - Ixyc(nimpro, 2)) ^ 2) * thickness1
+                For ipoint = 1 To jcord
+                    Ix1_new = Ix1_new + ((x0 - Ixyc(ipoint, 1)) ^ 2) * cellArea
+                    Iy1_new = Iy1_new + ((y0 - Ixyc(ipoint, 2)) ^ 2) * cellArea
                 Next
                 Ix1 = Ix1 + Ix1_new
                 Iy1 = Iy1 + Iy1_new

@@ -464,15 +464,13 @@ Partial Module General
                 ReDim .y(4)
                 Dim xNode1, xNode2, xNode3, xNode4 As Single
                 Dim yNode1, yNode2, yNode3, yNode4 As Single
-                Dim iedgeDist As Single
                 Dim lengthDuct As Single
-                iedgeDist = iedgeD
                 lengthDuct = Me.length
 
-                node_bw_2pointsY(x1, y1, x2, y2, -iedgeDist, iedgeDist, xNode1, yNode1)
-                node_bw_2pointsY(x1, y1, x2, y2, lengthDuct, iedgeDist, xNode2, yNode2)
-                node_bw_2pointsY(x1, y1, x2, y2, lengthDuct, -iedgeDist, xNode3, yNode3)
-                node_bw_2pointsY(x1, y1, x2, y2, -iedgeDist, -iedgeDist, xNode4, yNode4)
+                node_bw_2pointsY(x1, y1, x2, y2, -iedgeD, iedgeD, xNode1, yNode1)
+                node_bw_2pointsY(x1, y1, x2, y2, lengthDuct, iedgeD, xNode2, yNode2)
+                node_bw_2pointsY(x1, y1, x2, y2, lengthDuct, -iedgeD, xNode3, yNode3)
+                node_bw_2pointsY(x1, y1, x2, y2, -iedgeD, -iedgeD, xNode4, yNode4)
                 .x(1) = xNode1
                 .y(1) = yNode1
                 .x(2) = xNode2
@@ -741,8 +739,7 @@ Partial Module General
             Else
                 Node_bw_2Points_CurvedTendon(itendon, c1_X, xx, yy)
             End If
-            X = xx
-            Return X
+            Return xx
         End Function
         Function Y(ByVal itendon As Integer) As Single
             Dim xx, yy As Single
@@ -751,8 +748,7 @@ Partial Module General
             Else
                 Node_bw_2Points_CurvedTendon(itendon, c1_X, xx, yy)
             End If
-            Y = yy
-            Return Y
+            Return yy
         End Function
         ''' <summary>
         ''' The 0.1 tolerance is in the same units as the plan coordinates. A point farther away
