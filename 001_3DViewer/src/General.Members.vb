@@ -43,30 +43,30 @@ Partial Module General
 
         Function GetMaterialLabel() As String
             Dim n As Integer
-            Dim string1 As String = ""
+            Dim materialLabel As String = ""
             For n = 1 To NSlab_Type
                 If Slabs_Type(n).TypeNo = type Then
-                    string1 = Slabs_Type(n).GetMaterialLabel()
+                    materialLabel = Slabs_Type(n).GetMaterialLabel()
                     Exit For
                 End If
             Next n
 
-            Return string1
+            Return materialLabel
         End Function
         ''' <summary>
         ''' Returns an empty string when no slab type matches type.
         ''' </summary>
         Function GetStructureLabel() As String
             Dim n As Integer
-            Dim string1 As String = ""
+            Dim structureLabel As String = ""
             For n = 1 To NSlab_Type
                 If Slabs_Type(n).TypeNo = type Then
-                    string1 = Slabs_Type(n).GetStructureLabel()
+                    structureLabel = Slabs_Type(n).GetStructureLabel()
                     Exit For
                 End If
             Next n
 
-            Return string1
+            Return structureLabel
         End Function
         Sub Get_Centroid(ByRef xc As Single, ByRef yc As Single)
             Dim i As Integer
@@ -107,11 +107,9 @@ Partial Module General
         ''' </summary>
         Function GetArea() As Single
             Dim i As Integer
-            Dim ielement As Integer
             GetArea = 0
             For i = 1 To nelement
-                ielement = elemNo(i)
-                GetArea += AreaTriangleElmAbs(ielement)
+                GetArea += AreaTriangleElmAbs(elemNo(i))
             Next i
         End Function
 
@@ -127,19 +125,19 @@ Partial Module General
             Dim structureTypeNo As Integer = Slabs_Type(i).StructureTypeNo
 
             Dim Teff As Single = 0
-            Dim Wbeam As Single
+            Dim unitWeight As Single
 
             ' Only the flat types and No_Set take the material weight. Any other rib type leaves
-            ' Wbeam at 0, so the weight comes out 0.
+            ' unitWeight at 0, so the weight comes out 0.
             isFlatSlab = SlabStructureTypes(structureTypeNo).DirectionRibType = SlabDirectionRibTypes.TwoWay_Flat Or _
                 SlabStructureTypes(structureTypeNo).DirectionRibType = SlabDirectionRibTypes.OneWay_Flat Or _
                 SlabStructureTypes(structureTypeNo).DirectionRibType = SlabDirectionRibTypes.No_Set
 
             If isFlatSlab = True Then
-                Wbeam = BuildingMaterialTypes(materialTypeNo).Weight
+                unitWeight = BuildingMaterialTypes(materialTypeNo).Weight
             ElseIf SlabStructureTypes(structureTypeNo).DirectionRibType = SlabDirectionRibTypes.OneWay_Ribbed Or _
                     SlabStructureTypes(structureTypeNo).DirectionRibType = SlabDirectionRibTypes.TwoWay_Ribbed Then
-                Wbeam = SlabStructureTypes(structureTypeNo).weight
+                unitWeight = SlabStructureTypes(structureTypeNo).weight
                 Teff = SlabStructureTypes(structureTypeNo).Teff
             End If
             Dim Tinc As Single = Me.thickness
@@ -148,8 +146,8 @@ Partial Module General
             If Teff > 0 Then Tinc = Teff
 
             ' This uses the stored area field, not GetArea(), so area must be filled in before
-            ' Weight is called. Example: area 20, Tinc 0.2, Wbeam 25 gives 100.
-            Weight = Me.area * Tinc * Wbeam
+            ' Weight is called. Example: area 20, Tinc 0.2, unitWeight 25 gives 100.
+            Weight = Me.area * Tinc * unitWeight
         End Function
 
     End Structure
@@ -177,15 +175,15 @@ Partial Module General
 
         Function GetMaterialLabel() As String
             Dim n As Integer
-            Dim string1 As String = ""
+            Dim materialLabel As String = ""
             For n = 1 To NSlab_Type
                 If Slabs_Type(n).TypeNo = type Then
-                    string1 = Slabs_Type(n).GetMaterialLabel()
+                    materialLabel = Slabs_Type(n).GetMaterialLabel()
                     Exit For
                 End If
             Next n
 
-            Return string1
+            Return materialLabel
         End Function
         Sub Get_Centroid(ByRef xc As Single, ByRef yc As Single)
             Dim i As Integer
@@ -196,7 +194,7 @@ Partial Module General
             Next i
             ' Nothing is passed for the area outputs because only the centroid is wanted. The xy
             ' array is 1-based with row 0 unused.
-            AreaPolygon(CShort(ncorner), xy, 0, Nothing, Nothing, xc, yc)
+            AreaPolygon(ncorner, xy, 0, Nothing, Nothing, xc, yc)
         End Sub
 
         Function Area() As Single
@@ -209,7 +207,7 @@ Partial Module General
             Dim xc, yc As Single
             ' Area, the function's own return variable, is passed so the polygon area is written
             ' into it.
-            AreaPolygon(CShort(ncorner), xy, 0, Area, 0, xc, yc)
+            AreaPolygon(ncorner, xy, 0, Area, 0, xc, yc)
         End Function
 
         Function Weight() As Single
@@ -224,25 +222,25 @@ Partial Module General
             Dim structureTypeNo As Integer = Slabs_Type(i).structureTypeNo
 
             Dim Teff As Single = 0
-            Dim Wbeam As Single
+            Dim unitWeight As Single
 
             isFlatSlab = SlabStructureTypes(structureTypeNo).DirectionRibType = SlabDirectionRibTypes.TwoWay_Flat Or _
                 SlabStructureTypes(structureTypeNo).DirectionRibType = SlabDirectionRibTypes.OneWay_Flat Or _
                 SlabStructureTypes(structureTypeNo).DirectionRibType = SlabDirectionRibTypes.No_Set
 
             If isFlatSlab = True Then
-                Wbeam = BuildingMaterialTypes(materialTypeNo).Weight
+                unitWeight = BuildingMaterialTypes(materialTypeNo).Weight
             ElseIf SlabStructureTypes(structureTypeNo).DirectionRibType = SlabDirectionRibTypes.OneWay_Ribbed Or _
                     SlabStructureTypes(structureTypeNo).DirectionRibType = SlabDirectionRibTypes.TwoWay_Ribbed Then
-                Wbeam = SlabStructureTypes(structureTypeNo).weight
+                unitWeight = SlabStructureTypes(structureTypeNo).weight
                 Teff = SlabStructureTypes(structureTypeNo).Teff
             End If
             Dim Tinc As Single = Me.thickness
             If Teff > 0 Then Tinc = Teff
 
-            ' Example: Area() 20, Tinc 0.2, Wbeam 25 gives 100. Unlike the mesh group, the area is
+            ' Example: Area() 20, Tinc 0.2, unitWeight 25 gives 100. Unlike the mesh group, the area is
             ' recomputed from the corners on every call.
-            Weight = Me.Area() * Tinc * Wbeam
+            Weight = Me.Area() * Tinc * unitWeight
         End Function
 
 
@@ -287,15 +285,15 @@ Partial Module General
 
         Function GetMaterialLabel() As String
             Dim n As Integer
-            Dim string1 As String = ""
+            Dim materialLabel As String = ""
             For n = 1 To NBeam_Type
                 If Beams_Type(n).TypeNo = type Then
-                    string1 = Beams_Type(n).GetMaterialLabel()
+                    materialLabel = Beams_Type(n).GetMaterialLabel()
                     Exit For
                 End If
             Next n
 
-            Return string1
+            Return materialLabel
         End Function
 
         Function length() As Single
@@ -382,24 +380,24 @@ Partial Module General
         ''' bottom tests need an exact 0.
         ''' </summary>
         Function IsEdgeWindowOrDoor() As Boolean
-            Dim myO As Boolean = False
+            Dim isEdge As Boolean = False
 
             If y0 = 0 Then
-                myO = True
+                isEdge = True
 
             Else
                 ' HostWallNumber must index WALLS. The wall length is measured along the wall, so
                 ' x0 and width are along-wall distances.
                 If WALLS(HostWallNumber).length - (x0 + width) < ZERO Then
-                    myO = True
+                    isEdge = True
 
                 Else
                     ' Height() with no argument reads the stored height and does not overwrite it.
                     If WALLS(HostWallNumber).Height - (y0 + height) < zero Then
-                        myO = True
+                        isEdge = True
 
                     Else
-                        If x0 = 0 Then myO = True
+                        If x0 = 0 Then isEdge = True
 
                     End If
 
@@ -407,7 +405,7 @@ Partial Module General
 
             End If
 
-            Return myO
+            Return isEdge
         End Function
 
         ''Only apply for window
@@ -572,16 +570,15 @@ Partial Module General
             bounDaryPolygon.ncorner = 4
             ReDim bounDaryPolygon.x(4)
             ReDim bounDaryPolygon.y(4)
-            Dim edgeD As Single = iedgeD
             Dim wallLength As Single = length()
 
-            node_bw_2pointsY(x1, y1, x2, y2, -edgeD, edgeD, bounDaryPolygon.x(1), bounDaryPolygon.y(1))
-            node_bw_2pointsY(x1, y1, x2, y2, wallLength + edgeD, edgeD, bounDaryPolygon.x(2), bounDaryPolygon.y(2))
-            node_bw_2pointsY(x1, y1, x2, y2, wallLength + edgeD, -edgeD, bounDaryPolygon.x(3), bounDaryPolygon.y(3))
-            node_bw_2pointsY(x1, y1, x2, y2, -edgeD, -edgeD, bounDaryPolygon.x(4), bounDaryPolygon.y(4))
+            node_bw_2pointsY(x1, y1, x2, y2, -iedgeD, iedgeD, bounDaryPolygon.x(1), bounDaryPolygon.y(1))
+            node_bw_2pointsY(x1, y1, x2, y2, wallLength + iedgeD, iedgeD, bounDaryPolygon.x(2), bounDaryPolygon.y(2))
+            node_bw_2pointsY(x1, y1, x2, y2, wallLength + iedgeD, -iedgeD, bounDaryPolygon.x(3), bounDaryPolygon.y(3))
+            node_bw_2pointsY(x1, y1, x2, y2, -iedgeD, -iedgeD, bounDaryPolygon.x(4), bounDaryPolygon.y(4))
 
             ' The box is tested with PointInside on the four corners built above, whose extent is
-            ' set by the ±edgeD offsets and by -edgeD and wallLength + edgeD along the wall.
+            ' set by the ±iedgeD offsets and by -iedgeD and wallLength + iedgeD along the wall.
             If bounDaryPolygon.PointInside(x0, y0, 1) Then
                 myOutput = True
             End If
@@ -590,15 +587,15 @@ Partial Module General
         End Function
         Function GetMaterialLabel() As String
             Dim n As Integer
-            Dim string1 As String = ""
+            Dim materialLabel As String = ""
             For n = 1 To NWall_Type
                 If Walls_Type(n).TypeNo = type Then
-                    string1 = Walls_Type(n).GetMaterialLabel()
+                    materialLabel = Walls_Type(n).GetMaterialLabel()
                     Exit For
                 End If
             Next n
 
-            Return string1
+            Return materialLabel
         End Function
         Function get_Segment() As Segment
             Dim seg0 As Segment
@@ -642,15 +639,15 @@ Partial Module General
             yc = (y1 + y2) / 2
         End Sub
         Function volume() As Single
-            Dim LongTemp As Single = 0
+            Dim planArea As Single = 0
             ' The middle part uses the wall thickness, and the two end parts use t1 and t2 over
             ' lengths L1 and L2. Example: length 5, L1 1, t1 0.3, L2 0, thickness 0.2 gives 0.8 +
             ' 0.3 = 1.1, which times height 3 is 3.3.
-            LongTemp = LongTemp + (length() - L1 - L2) * thickness
-            LongTemp = LongTemp + L1 * t1
-            LongTemp = LongTemp + L2 * t2
+            planArea = planArea + (length() - L1 - L2) * thickness
+            planArea = planArea + L1 * t1
+            planArea = planArea + L2 * t2
             ' Height(0) only reads the stored height and never overwrites Height_file_open.
-            Return LongTemp * Height(0)
+            Return planArea * Height(0)
         End Function
         Function Weight() As Single
             Dim i As Integer
@@ -760,15 +757,15 @@ Partial Module General
 
         Function GetMaterialLabel() As String
             Dim n As Integer
-            Dim string1 As String = ""
+            Dim materialLabel As String = ""
             For n = 1 To NColumn_Type
                 If Columns_Type(n).TypeNo = type Then
-                    string1 = Columns_Type(n).GetMaterialLabel()
+                    materialLabel = Columns_Type(n).GetMaterialLabel()
                     Exit For
                 End If
             Next n
 
-            Return string1
+            Return materialLabel
         End Function
 
         Sub GetRectangularCornerCoordinates()
@@ -786,38 +783,38 @@ Partial Module General
         End Sub
 
         Function volume() As Single
-            Dim itemp As Single
+            Dim columnVolume As Single
             ' Any shape other than Rectangular, Circular or Complex gives 0.
             If Shape = Shape.Rectangular Then
-                itemp = A * B * Height(0)
+                columnVolume = A * B * Height(0)
             End If
             If Shape = Shape.Circular Then
                 ' A is used as the diameter. Example: A 0.4 gives Pi * 0.04 = 0.1257, then times
                 ' the height.
-                itemp = (Pi * (A / 2) ^ 2) * Height(0)
+                columnVolume = (Pi * (A / 2) ^ 2) * Height(0)
             End If
             If Shape = Shape.Complex Then
                 ' A complex section uses only the first curve in CurveArray. CurveArray must hold
                 ' at least one curve.
-                itemp = CurveArray(1).GetArea * Height(0)
+                columnVolume = CurveArray(1).GetArea * Height(0)
             End If
 
-            Return itemp
+            Return columnVolume
         End Function
 
         Function Area() As Single
-            Dim itemp As Single
+            Dim sectionArea As Single
             If Shape = Shape.Rectangular Then
-                itemp = A * B
+                sectionArea = A * B
             End If
             If Shape = Shape.Circular Then
-                itemp = (Pi * (A / 2) ^ 2)
+                sectionArea = (Pi * (A / 2) ^ 2)
             End If
             If Shape = Shape.Complex Then
-                itemp = CurveArray(1).GetArea
+                sectionArea = CurveArray(1).GetArea
             End If
 
-            Area = itemp
+            Area = sectionArea
         End Function
 
         Function Weight() As Single
@@ -859,7 +856,7 @@ Partial Module General
             Dim xc, yc As Single
             ' Area, the function's return variable, is passed so the zone area is written into it.
             ' xc and yc are computed but thrown away.
-            AreaPolygon(CShort(ncorner), xy, 0, Area, 0, xc, yc)
+            AreaPolygon(ncorner, xy, 0, Area, 0, xc, yc)
         End Function
         Sub Get_Centroid(ByRef xc As Single, ByRef yc As Single)
             Dim i As Integer
@@ -869,7 +866,7 @@ Partial Module General
                 xy(i, 2) = y(i)
             Next i
             ' Nothing is passed for the area outputs because only the centroid is wanted.
-            AreaPolygon(CShort(ncorner), xy, 0, Nothing, Nothing, xc, yc)
+            AreaPolygon(ncorner, xy, 0, Nothing, Nothing, xc, yc)
         End Sub
     End Structure
     ''' <summary>

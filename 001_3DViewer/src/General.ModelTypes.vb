@@ -180,12 +180,12 @@ Partial Module General
             xmax = Single.MinValue
             ymax = Single.MinValue
 
-            Dim zone_index As Integer = 0
+            Dim ierr As Integer = 0
 
             If Mesh2009 = False Then
-                Call GetSlabsBoundary(ID, xmin, ymin, xmax, ymax, zone_index)
+                Call GetSlabsBoundary(ID, xmin, ymin, xmax, ymax, ierr)
             Else
-                Call GetGeometryLineGroupsBoundary(ID, xmin, ymin, xmax, ymax, zone_index)
+                Call GetGeometryLineGroupsBoundary(ID, xmin, ymin, xmax, ymax, ierr)
             End If
 
         End Sub
@@ -216,15 +216,13 @@ Partial Module General
             dmin3 = 1.0E+30
             dmin4 = 1.0E+30
 
-            Dim point_image As Integer, index1 As Integer, index0 As Integer, index2 As Integer
+            Dim onLine1 As Integer, onLine2 As Integer, onLine3 As Integer, onLine4 As Integer
             Dim NEAR_POINTX As Single, NEAR_POINTy As Single
             Dim P1 As PointF, P2 As PointF, PP1 As PointF, PP2 As PointF
 
-            Dim ZERO As Single = 0.0F
-
             '(1). check #1 point
-            Call node_bw_2points(Line1.P0.X, Line1.P0.Y, Line1.P1.X, Line1.P1.Y, Line1.distance + ZERO, P1.X, P1.Y)
-            Call node_bw_2points(Line1.P1.X, Line1.P1.Y, Line1.P0.X, Line1.P0.Y, Line1.distance + ZERO, P2.X, P2.Y)
+            Call node_bw_2points(Line1.P0.X, Line1.P0.Y, Line1.P1.X, Line1.P1.Y, Line1.distance, P1.X, P1.Y)
+            Call node_bw_2points(Line1.P1.X, Line1.P1.Y, Line1.P0.X, Line1.P0.Y, Line1.distance, P2.X, P2.Y)
 
             PP1.X = Line1.P0.X
             PP1.Y = Line1.P0.Y
@@ -234,7 +232,7 @@ Partial Module General
 
             '===================================================================
 
-            Call closest_point_to_line(Line2.P0.X, Line2.P0.Y, PP1.X, PP1.Y, PP2.X, PP2.Y, NEAR_POINTX, NEAR_POINTy, distance1, point_image)
+            Call closest_point_to_line(Line2.P0.X, Line2.P0.Y, PP1.X, PP1.Y, PP2.X, PP2.Y, NEAR_POINTX, NEAR_POINTy, distance1, onLine1)
             ' The first gap also becomes the bound of the second test, so distance ends as the
             ' smaller gap from Line2's ends to Line1.
             If distance1 < dmin1 Then
@@ -242,7 +240,7 @@ Partial Module General
                 dmin2 = distance1
             End If
             '(2). check #2 point
-            Call closest_point_to_line(Line2.P1.X, Line2.P1.Y, PP1.X, PP1.Y, PP2.X, PP2.Y, NEAR_POINTX, NEAR_POINTy, distance1, index1)
+            Call closest_point_to_line(Line2.P1.X, Line2.P1.Y, PP1.X, PP1.Y, PP2.X, PP2.Y, NEAR_POINTX, NEAR_POINTy, distance1, onLine2)
             If distance1 < dmin2 Then
                 distance = distance1
             End If
@@ -255,22 +253,22 @@ Partial Module General
             PP2.Y = Line2.P1.Y
 
             '(3). check #1 point
-            Call closest_point_to_line(Line1.P0.X, Line1.P0.Y, PP1.X, PP1.Y, PP2.X, PP2.Y, NEAR_POINTX, NEAR_POINTy, distance1, index0)
+            Call closest_point_to_line(Line1.P0.X, Line1.P0.Y, PP1.X, PP1.Y, PP2.X, PP2.Y, NEAR_POINTX, NEAR_POINTy, distance1, onLine3)
             '(4). check #2 point
-            Call closest_point_to_line(Line1.P1.X, Line1.P1.Y, PP1.X, PP1.Y, PP2.X, PP2.Y, NEAR_POINTX, NEAR_POINTy, distance1, index2)
+            Call closest_point_to_line(Line1.P1.X, Line1.P1.Y, PP1.X, PP1.Y, PP2.X, PP2.Y, NEAR_POINTX, NEAR_POINTy, distance1, onLine4)
 
             ' Forces zero only when all four projections return flag 0. Steps (3) and (4) are run
             ' just for their flags.
-            If point_image = 0 And index1 = 0 And index0 = 0 And index2 = 0 Then distance = 0.0F
+            If onLine1 = 0 And onLine2 = 0 And onLine3 = 0 And onLine4 = 0 Then distance = 0.0F
         End Sub
 
         Sub GetCenterLine()
             'obtain the mid-line of the two parallel line
-            Dim theta As Single, P_insect_X, P_insect_y As Single
+            Dim midLineLength As Single, P_intersect_X, P_intersect_y As Single
             Dim L1 As Single, L2 As Single
             L1 = get_distance_two_points(Line1.P0.X, Line1.P0.Y, Line1.P1.X, Line1.P1.Y)
             L2 = get_distance_two_points(Line2.P0.X, Line2.P0.Y, Line2.P1.X, Line2.P1.Y)
-            ' Both lengths are rounded to two decimals, as theta is later, so the range test
+            ' Both lengths are rounded to two decimals, as midLineLength is later, so the range test
             ' tolerates float noise.
             L1 = Math.Round(L1, 2)
             L2 = Math.Round(L2, 2)
@@ -285,11 +283,11 @@ Partial Module General
 
             'check whether two line insect----------------------
             Dim index As Integer = 0
-            Call IntersectionPNT_twoLines(Line1.P0.X, Line1.P0.Y, Line2.P0.X, Line2.P0.Y, Line1.P1.X, Line1.P1.Y, Line2.P1.X, Line2.P1.Y, index, P_insect_X, P_insect_y)
+            Call IntersectionPNT_twoLines(Line1.P0.X, Line1.P0.Y, Line2.P0.X, Line2.P0.Y, Line1.P1.X, Line1.P1.Y, Line2.P1.X, Line2.P1.Y, index, P_intersect_X, P_intersect_y)
             ' On a reported hit (index 1, or index 0 with neither coordinate at the -1 marker),
             ' ends are paired crosswise, Line1.P0 with Line2.P1, and LineCentre is always set. A
             ' real intersection at X = -1 or Y = -1 reads as no hit.
-            If index = 1 Or (index = 0 And P_insect_X <> -1 And P_insect_y <> -1) Then
+            If index = 1 Or (index = 0 And P_intersect_X <> -1 And P_intersect_y <> -1) Then
                 P0x = (Line1.P0.X + Line2.P1.X) / 2
                 P0y = (Line1.P0.Y + Line2.P1.Y) / 2
                 P1x = (Line1.P1.X + Line2.P0.X) / 2
@@ -306,22 +304,22 @@ Partial Module General
                 LineCentreSideLength1 = get_distance_two_points(Line1.P0.X, Line1.P0.Y, Line2.P0.X, Line2.P0.Y)
                 LineCentreSideLength2 = get_distance_two_points(Line1.P1.X, Line1.P1.Y, Line2.P1.X, Line2.P1.Y)
 
-                ' theta holds the length of the straight midpoint line, not an angle. LineCentre
+                ' midLineLength holds the length of the straight midpoint line. LineCentre
                 ' is set only when that length lies between L1 and L2, otherwise it keeps its
                 ' previous value. E.g. L1 = 3000, L2 = 2000: a midpoint line of 2500 is kept, one
                 ' of 3200 is not.
-                theta = get_distance_two_points(P0x, P0y, P1x, P1y)
-                theta = Math.Round(theta, 2)
+                midLineLength = get_distance_two_points(P0x, P0y, P1x, P1y)
+                midLineLength = Math.Round(midLineLength, 2)
 
                 If L1 >= L2 Then
-                    If theta <= L1 And theta >= L2 Then
+                    If midLineLength <= L1 And midLineLength >= L2 Then
                         flag = 1
                         LineCentre.P0.X = P0x
                         LineCentre.P0.Y = P0y
                         LineCentre.P1.X = P1x
                         LineCentre.P1.Y = P1y
                     ElseIf L1 = L2 Then
-                        If theta = L1 Then
+                        If midLineLength = L1 Then
                             flag = 1
                             LineCentre.P0.X = P0x
                             LineCentre.P0.Y = P0y
@@ -334,7 +332,7 @@ Partial Module General
 
                     End If
                 Else
-                    If theta >= L1 And theta <= L2 Then
+                    If midLineLength >= L1 And midLineLength <= L2 Then
                         flag = 1
                         LineCentre.P0.X = P0x
                         LineCentre.P0.Y = P0y
@@ -558,11 +556,11 @@ Partial Module General
         Dim FootingShapeNumber As Integer
 
         ''' <summary>
-        ''' Returns True only when point_index comes back 0 and InOutFlag is set; any other
-        ''' point_index gives False. includeEdge is passed through unchanged.
+        ''' Returns True only when ierr comes back 0 and InOutFlag is set; any other
+        ''' ierr gives False. includeEdge is passed through unchanged.
         ''' </summary>
         Function PointInside(ByVal x0 As Single, ByVal y0 As Single, Optional ByVal includeEdge As Integer = 1) As Boolean
-            Dim WGCYChk As Boolean = False
+            Dim isInside As Boolean = False
             Dim xyz_vertices(,) As Single
             ' Row 0 stays unused to match the 1-based corner arrays.
             ReDim xyz_vertices(Me.ncorner, 2)
@@ -573,11 +571,11 @@ Partial Module General
             Next k7
 
             Dim InOutFlag As Boolean = False
-            Dim group_index As Integer = 0
-            Dim point_index As Integer = 0
-            Call CheckPointInsideClosedPolygon(x0, y0, Me.ncorner, xyz_vertices, InOutFlag, group_index, point_index, includeEdge)
-            If point_index = 0 Then WGCYChk = InOutFlag
-            Return WGCYChk
+            Dim onedge As Integer = 0
+            Dim ierr As Integer = 0
+            Call CheckPointInsideClosedPolygon(x0, y0, Me.ncorner, xyz_vertices, InOutFlag, onedge, ierr, includeEdge)
+            If ierr = 0 Then isInside = InOutFlag
+            Return isInside
         End Function
 
         Sub GetCentroid(ByRef xc1 As Single, ByRef yc1 As Single)
@@ -641,7 +639,7 @@ Partial Module General
             'Note: For non-rectangular shape, such as L shaped, interla corner point should be avoided
             Dim num As Integer = 20
             Dim k1, k2, cellArea, xx, yy As Single
-            Dim KK1, KK2 As Integer
+            Dim onedge, ierr As Integer
             ' Refreshes the xc, yc and boundary fields before the grid is built. A zero-width or
             ' zero-height box gives zero cellArea and zero results.
             Call GetCentroid(xc, yc)
@@ -656,15 +654,15 @@ Partial Module General
                     'Find a point that's insde the convex shape
                     xx = xmin + (i - 1) * k1 + k1 / 2
                     yy = ymin + (j - 1) * k2 + k2 / 2
-                    Dim bln1 As Boolean = False
+                    Dim isInside As Boolean = False
                     Dim xyz(,) As Single
                     ReDim xyz(Me.ncorner, 2)
                     For ii = 1 To ncorner
                         xyz(ii, 1) = x(ii)
                         xyz(ii, 2) = y(ii)
                     Next ii
-                    Call CheckPointInsideClosedPolygon(xx, yy, Me.ncorner, xyz, bln1, KK1, KK2, 1)
-                    If bln1 = True Then
+                    Call CheckPointInsideClosedPolygon(xx, yy, Me.ncorner, xyz, isInside, onedge, ierr, 1)
+                    If isInside = True Then
                         Dim Ix1 As Single, Iy1 As Single
                         Ix1 = k1 * k2 ^ 3 / 12 + cellArea * Math.Abs(yc - yy) ^ 2
                         Iy1 = k2 * k1 ^ 3 / 12 + cellArea * Math.Abs(xc - xx) ^ 2
@@ -684,7 +682,7 @@ Partial Module General
         Sub GetGyrationAboutCentroidalZAxis(ByRef Rz_mass As Single)
             Dim num As Integer = 50
             Dim k1, k2, cellArea, xx, yy As Single
-            Dim KK1, KK2 As Integer
+            Dim onedge, ierr As Integer
             Call GetCentroid(xc, yc)
             Call GetBoundary(xmin, ymin, xmax, ymax)
             cellArea = ((xmax - xmin) / num) * ((ymax - ymin) / num)
@@ -695,15 +693,15 @@ Partial Module General
                 For j = 1 To num
                     xx = xmin + (i - 1) * k1 + k1 / 2
                     yy = ymin + (j - 1) * k2 + k2 / 2
-                    Dim bln1 As Boolean = False
+                    Dim isInside As Boolean = False
                     Dim xyz(,) As Single
                     ReDim xyz(ncorner, 2)
                     For ii = 1 To ncorner
                         xyz(ii, 1) = x(ii)
                         xyz(ii, 2) = y(ii)
                     Next
-                    Call CheckPointInsideClosedPolygon(xx, yy, Me.ncorner, xyz, bln1, KK1, KK2, 1)
-                    If bln1 = True Then
+                    Call CheckPointInsideClosedPolygon(xx, yy, Me.ncorner, xyz, isInside, onedge, ierr, 1)
+                    If isInside = True Then
                         Dim R1 As Single
                         R1 = k1 * k2 * ((k1 ^ 2 + k2 ^ 2) / 12 + get_distance_two_points(xx, yy, xc, yc) ^ 2)
                         Rz_mass = Rz_mass + R1
@@ -718,20 +716,20 @@ Partial Module General
                                                        ByVal x1 As Single, ByVal y1 As Single, ByVal x2 As Single, ByVal y2 As Single) _
                                                        As Boolean
 
-            Dim KK1, KK2 As Integer
+            Dim slabAtEnd1, slabAtEnd2 As Integer
             Dim r As Boolean = False
             Dim newx1, newx2, newy1, newy2 As Single
 
             Call getParallelLine(0.8, x1, y1, x2, y2, x0, y0, 0, newx1, newy1, newx2, newy2)
 
             'check whether either end of the parallel line is out side the slab
-            KK1 = 0
-            ' KK1 and KK2 are reset before each call. The result is True only when both ends of
+            slabAtEnd1 = 0
+            ' slabAtEnd1 and slabAtEnd2 are reset before each call. The result is True only when both ends of
             ' the offset line leave their flag at 0.
-            Call PointInsideSlabOneLevel(ilevel, newx1, newy1, KK1)
-            KK2 = 0
-            Call PointInsideSlabOneLevel(ilevel, newx2, newy2, KK2)
-            If KK1 = 0 And KK2 = 0 Then r = True
+            Call PointInsideSlabOneLevel(ilevel, newx1, newy1, slabAtEnd1)
+            slabAtEnd2 = 0
+            Call PointInsideSlabOneLevel(ilevel, newx2, newy2, slabAtEnd2)
+            If slabAtEnd1 = 0 And slabAtEnd2 = 0 Then r = True
             Return r
         End Function
 
@@ -902,7 +900,7 @@ Partial Module General
         ''' </summary>
         Function isMasterNode(ByVal x1 As Single, ByVal y1 As Single) As Integer
             ' check if the point exist alreay, if it does, return index 
-            Dim iChk As Integer = 0
+            Dim matchIndex As Integer = 0
             Dim ip As Integer
             Dim px As Single
             Dim Py As Single
@@ -912,11 +910,11 @@ Partial Module General
                 Py = Me.y(ip)
                 dis = get_distance_two_points(px, Py, x1, y1)
                 If dis <= ZERO Then
-                    iChk = ip
+                    matchIndex = ip
                     Exit For
                 End If
             Next ip
-            Return iChk
+            Return matchIndex
         End Function
 
     End Structure
