@@ -86,14 +86,14 @@ Partial Module Module1
                 If Mesh2009 = True Then
                     Call GetGeometryLineGroupsBoundary(level - 1, Xb1_MINMAX, Yb1_MINMAX, Xb2_MINMAX, Yb2_MINMAX, n)
                 End If
-                Dim known_cord1 As Single
-                Dim known_cord2 As Single
-                Dim closest_cord1 As Single
-                Dim closest_cord2 As Single
-                Dim third_cord1 As Single
-                Dim third_cord2 As Single
-                Dim fourth_cord1 As Single
-                Dim fourth_cord2 As Single
+                Dim corner1_x As Single
+                Dim corner1_y As Single
+                Dim corner2_x As Single
+                Dim corner2_y As Single
+                Dim corner3_x As Single
+                Dim corner3_y As Single
+                Dim corner4_x As Single
+                Dim corner4_y As Single
                 Dim number_c As Integer = 0
                 Dim pt_known As Single(,) = New Single(10000, 2) {}
 
@@ -114,19 +114,19 @@ Partial Module Module1
                 pt_known(4, 1) = Xb1_MINMAX
                 pt_known(4, 2) = Yb2_MINMAX
 
-                Call closest_node_horiz_disp(level - 1, pt_known, known_cord1, known_cord2, closest_cord1, closest_cord2, third_cord1, third_cord2, fourth_cord1, fourth_cord2)
+                Call closest_node_horiz_disp(level - 1, pt_known, corner1_x, corner1_y, corner2_x, corner2_y, corner3_x, corner3_y, corner4_x, corner4_y)
 
-                pt_known(1, 1) = known_cord1
-                pt_known(1, 2) = known_cord2
+                pt_known(1, 1) = corner1_x
+                pt_known(1, 2) = corner1_y
 
-                pt_known(2, 1) = closest_cord1
-                pt_known(2, 2) = closest_cord2
+                pt_known(2, 1) = corner2_x
+                pt_known(2, 2) = corner2_y
 
-                pt_known(3, 1) = third_cord1
-                pt_known(3, 2) = third_cord2
+                pt_known(3, 1) = corner3_x
+                pt_known(3, 2) = corner3_y
 
-                pt_known(4, 1) = fourth_cord1
-                pt_known(4, 2) = fourth_cord2
+                pt_known(4, 1) = corner4_x
+                pt_known(4, 2) = corner4_y
 
 
                 Dim yazi1x(number_c, 2) As Single
@@ -436,12 +436,12 @@ Partial Module Module1
         For ilevel = 1 To NLEVEL()
             slab_alani = 0
             kiris_alani = 0
-            For slabpresentt = 1 To NSlabMeshGroup
-                If SlabMeshGroups(slabpresentt).LevelINDEX = ilevel Then
-                    If SlabMeshGroups(slabpresentt).thickness > 0 Then
-                        slab_alani = slab_alani + SlabMeshGroups(slabpresentt).area
+            For imeshgroup = 1 To NSlabMeshGroup
+                If SlabMeshGroups(imeshgroup).LevelINDEX = ilevel Then
+                    If SlabMeshGroups(imeshgroup).thickness > 0 Then
+                        slab_alani = slab_alani + SlabMeshGroups(imeshgroup).area
                     Else
-                        kiris_alani = kiris_alani + SlabMeshGroups(slabpresentt).area
+                        kiris_alani = kiris_alani + SlabMeshGroups(imeshgroup).area
                     End If
                 End If
             Next
