@@ -53,13 +53,13 @@ Partial Module Module1
         If General.RUNNING = 0 Then
             ' Both modes show the message and return ierr = 1 before pointset1 is touched.
             If ll <= General.ZERO * 10 Then
-                Dim s As DialogResult = MsgBox("ERROR:  Profile.", MsgBoxStyle.Critical, "Error")
+                MsgBox("ERROR:  Profile.", MsgBoxStyle.Critical, "Error")
                 ierr = 1
                 Exit Sub
             End If
         Else
             If ll <= General.ZERO * 10 Then
-                Dim s As DialogResult = MsgBox("ERROR:  Profile.", MsgBoxStyle.Critical, "Error")
+                MsgBox("ERROR:  Profile.", MsgBoxStyle.Critical, "Error")
                 ierr = 1
                 Exit Sub
 
@@ -73,8 +73,8 @@ Partial Module Module1
         RMIN = General.MIN_TENDON_R   'Minimum Radius, All Cases
 
 
-        Dim eccent_b, eccent_t, eccent_m, hdiff, curvature, cffa, cffb, cffc, cffd, dist, span, slope, rdrop, xx, yy As Single
-        Dim hh, pnts, spacing, lim As Single
+        Dim eccent_b, eccent_t, eccent_m, hdiff, curvature, cffa, cffb, cffc, cffd, dist, span, rdropHeight, rdrop, xx, yy As Single
+        Dim pnts, spacing, lim As Single
         Dim cnt As Integer
         Dim points As Integer
 
@@ -225,7 +225,7 @@ Partial Module Module1
                     If General.RUNNING = 0 Then
                         ' RMIN is shown divided by 1000 and rounded to one decimal. For example,
                         ' 5062.5 shows as 5.1.
-                        Dim s As DialogResult = MsgBox("Radius error R:  " & Format((RMIN / 1000), "0.0"), MsgBoxStyle.Critical, "Error")
+                        MsgBox("Radius error R:  " & Format((RMIN / 1000), "0.0"), MsgBoxStyle.Critical, "Error")
                     End If
                     ierr = 10
                     Exit Sub
@@ -234,7 +234,7 @@ Partial Module Module1
                 ' Unlike the hard stop above, this path sets ierr to 10 and still fills the
                 ' points. With RUNNING <> 0, a lowered RMIN leaves ierr unchanged.
                 If ((RMIN < General.MIN_TENDON_R) And General.RUNNING = 0) Then
-                    Dim s As DialogResult = MsgBox("WARNING:  Radius: " & Format((RMIN / 1000), "0.0"), MsgBoxStyle.Critical, "Error")
+                    MsgBox("WARNING:  Radius: " & Format((RMIN / 1000), "0.0"), MsgBoxStyle.Critical, "Error")
                     ierr = 10
                 End If
 
@@ -245,9 +245,9 @@ Partial Module Module1
                 ' curvature*x^2 is a parabola whose radius at its vertex is RMIN.
                 curvature = 1 / (2 * RMIN)
 
-                ' slope holds a height, not a gradient. It is the parabola's value at lim = rdrop,
+                ' rdropHeight is the parabola's value at lim = rdrop,
                 ' on the ×1000 scale.
-                slope = cffc * rdrop ^ 2 + yy * 1000
+                rdropHeight = cffc * rdrop ^ 2 + yy * 1000
                 ' (dist - rdrop) divides cffd next. A zero value here, or a zero cffb, returns
                 ' ierr 1.
                 If Val(cffb) = 0 Or Val(dist - rdrop) = 0 Then
@@ -256,10 +256,10 @@ Partial Module Module1
                 End If
 
                 ' Establish slope of line connecting R=Radius points
-                cffd = (hright - curvature * (dist - rdrop) ^ 2 - slope) / (dist - rdrop)
+                cffd = (hright - curvature * (dist - rdrop) ^ 2 - rdropHeight) / (dist - rdrop)
 
                 ' cffd is chosen so that the end curve hright - curvature*(dist-x)^2 -
-                ' cffd*(dist-x) equals slope at x = rdrop and hright at x = dist. This makes the
+                ' cffd*(dist-x) equals rdropHeight at x = rdrop and hright at x = dist. This makes the
                 ' two pieces meet.
                 pnts = dist / (subpnt + 1) ' Number of points on span between h/2 and end
 
@@ -277,8 +277,7 @@ Partial Module Module1
                         pointset1(subpnt + cnt + 1, 3) = 2 * cffc * 1000 'slope
                     Else
                         pointset1(subpnt + cnt + 1, 1) = pointset1(subpnt + cnt, 1) + pnts / 1000 ' List the parabolic points
-                        hh = lim
-                        pointset1(subpnt + cnt + 1, 2) = (hright - curvature * (dist - hh) ^ 2 - cffd * (dist - hh)) / 1000.0
+                        pointset1(subpnt + cnt + 1, 2) = (hright - curvature * (dist - lim) ^ 2 - cffd * (dist - lim)) / 1000.0
                         ' The value is -1000/RMIN for every row on the end curve.
                         pointset1(subpnt + cnt + 1, 3) = -2 * curvature * 1000 ' List the parabolic slopes
                     End If
@@ -398,14 +397,14 @@ Partial Module Module1
                 End If
                 If (rdrop > 0.8 * dist) Then
                     If General.RUNNING = 0 Then
-                        Dim s As DialogResult = MsgBox("Radius error R:  " & Format((RMIN / 1000), "0.0"), MsgBoxStyle.Critical, "Error")
+                        MsgBox("Radius error R:  " & Format((RMIN / 1000), "0.0"), MsgBoxStyle.Critical, "Error")
                     End If
                     ierr = 10
                     Exit Sub
                 End If
 
                 If ((RMIN < General.MIN_TENDON_R) And General.RUNNING = 0) Then
-                    Dim s As DialogResult = MsgBox("WARNING:  Radius: " & Format((RMIN / 1000), "0.0"), MsgBoxStyle.Critical, "Error")
+                    MsgBox("WARNING:  Radius: " & Format((RMIN / 1000), "0.0"), MsgBoxStyle.Critical, "Error")
                     ierr = 10
                 End If
 
@@ -424,11 +423,11 @@ Partial Module Module1
                 '==========================================================================================
                 '   ESTABLISH LOW POINT DEFLECTION POINTSET ((1, 2))
                 '==========================================================================================
-                slope = cffc * (rdrop - dist) ^ 2 + yy * 1000
-                ' cffd makes hleft - curvature*x^2 - cffd*x equal slope, the parabola's height at
+                rdropHeight = cffc * (rdrop - dist) ^ 2 + yy * 1000
+                ' cffd makes hleft - curvature*x^2 - cffd*x equal rdropHeight, the parabola's height at
                 ' rdrop, when x = rdrop. The end curve then joins the parabola and starts at hleft
                 ' at x = 0.
-                cffd = (hleft - curvature * rdrop ^ 2 - slope) / rdrop
+                cffd = (hleft - curvature * rdrop ^ 2 - rdropHeight) / rdrop
 
                 pnts = dist / (subpnt + 1) ' Number of points on span between h/2 and lowpoint
                 pointset1(1, 3) = 0.0
@@ -445,8 +444,7 @@ Partial Module Module1
                         pointset1(1 + cnt, 3) = -2 * curvature * 1000  ' List the parabolic slopes
                     Else
                         pointset1(1 + cnt, 1) = pointset1(cnt, 1) + pnts / 1000  ' List the parabolic points
-                        hh = lim
-                        pointset1(1 + cnt, 2) = (cffc * (hh - dist) ^ 2 + yy * 1000) / 1000.0
+                        pointset1(1 + cnt, 2) = (cffc * (lim - dist) ^ 2 + yy * 1000) / 1000.0
                         pointset1(1 + cnt, 3) = 2 * cffc * 1000  ' List the parabolic slopes
                     End If
                 Next cnt
@@ -636,7 +634,7 @@ Partial Module Module1
                 End If
                 If (rdrop > 0.8 * dist) Then
                     If General.RUNNING = 0 Then
-                        Dim s As DialogResult = MsgBox("Radius error R:  " & Format((RMIN / 1000), "0.0"), MsgBoxStyle.Critical, "Error")
+                        MsgBox("Radius error R:  " & Format((RMIN / 1000), "0.0"), MsgBoxStyle.Critical, "Error")
                     End If
                     ierr = 10
                     Exit Sub
@@ -644,14 +642,14 @@ Partial Module Module1
                 End If
 
                 If ((RMIN < General.MIN_TENDON_R) And General.RUNNING = 0) Then
-                    Dim s As DialogResult = MsgBox("WARNING:  Radius: " & Format((RMIN / 1000), "0.0"), MsgBoxStyle.Critical, "Error")
+                    MsgBox("WARNING:  Radius: " & Format((RMIN / 1000), "0.0"), MsgBoxStyle.Critical, "Error")
                     ierr = 10
                 End If
 
                 curvature = 1 / (2 * RMIN)
 
                 cffc = cffa / (dist ^ 2 - 2 * RMIN * cffa)
-                slope = cffc * (rdrop - dist) ^ 2 + yy * 1000
+                rdropHeight = cffc * (rdrop - dist) ^ 2 + yy * 1000
 
                 If Val(rdrop) = 0 Then
                     ierr = 1
@@ -659,7 +657,7 @@ Partial Module Module1
                 End If
 
                 ' This is the same construction as the left segment of Case 3.
-                cffd = (hleft - curvature * rdrop ^ 2 - slope) / rdrop
+                cffd = (hleft - curvature * rdrop ^ 2 - rdropHeight) / rdrop
 
                 ' Set up constants for parabolic area portions of pointset array"""
                 pnts = dist / (subpnt + 1) ' Number of points on span between h/2 and lowpoint
@@ -674,8 +672,7 @@ Partial Module Module1
                         pointset1(1 + cnt, 3) = -2 * curvature * 1000  ' List the parabolic slopes
                     Else
                         pointset1(1 + cnt, 1) = pointset1(cnt, 1) + pnts / 1000  ' List the parabolic points
-                        hh = lim
-                        pointset1(1 + cnt, 2) = (cffc * (hh - dist) ^ 2 + yy * 1000) / 1000.0
+                        pointset1(1 + cnt, 2) = (cffc * (lim - dist) ^ 2 + yy * 1000) / 1000.0
                         pointset1(1 + cnt, 3) = 2 * cffc * 1000
                     End If
                 Next cnt
@@ -802,14 +799,14 @@ Partial Module Module1
                 End If
                 If (rdrop <= 0.2 * dist) Then
                     If General.RUNNING = 0 Then
-                        Dim s As DialogResult = MsgBox("Radius error R:  " & Format((RMIN / 1000), "0.0"), MsgBoxStyle.Critical, "Error")
+                        MsgBox("Radius error R:  " & Format((RMIN / 1000), "0.0"), MsgBoxStyle.Critical, "Error")
                     End If
                     ierr = 10
                     Exit Sub
                 End If
 
                 If ((RMIN < General.MIN_TENDON_R) And General.RUNNING = 0) Then
-                    Dim s As DialogResult = MsgBox("WARNING:  Radius: " & Format((RMIN / 1000), "0.0"), MsgBoxStyle.Critical, "Error")
+                    MsgBox("WARNING:  Radius: " & Format((RMIN / 1000), "0.0"), MsgBoxStyle.Critical, "Error")
                     ierr = 10
                 End If
 
@@ -818,10 +815,10 @@ Partial Module Module1
                 '
                 cffc = cffb / (dist ^ 2 - 2 * RMIN * cffb)
                 curvature = 1 / (2 * RMIN)
-                slope = cffc * rdrop ^ 2 + yy * 1000
+                rdropHeight = cffc * rdrop ^ 2 + yy * 1000
                 ' Establish slope of line connecting R=Radius points
                 If Val(dist - rdrop) <> 0 Then
-                    cffd = (hright - curvature * (dist - rdrop) ^ 2 - slope) / (dist - rdrop)
+                    cffd = (hright - curvature * (dist - rdrop) ^ 2 - rdropHeight) / (dist - rdrop)
                 Else
                     ' When dist equals rdrop, cffd falls back to 0 here, whereas Case 2 and Case
                     ' Else return ierr 1.
@@ -841,8 +838,7 @@ Partial Module Module1
                         pointset1(1 + cnt, 3) = 2 * cffc * 1000  ' List the parabolic slopes
                     Else
                         pointset1(1 + cnt, 1) = xx + lim / 1000  ' List the parabolic points
-                        hh = lim
-                        pointset1(1 + cnt, 2) = (hright - curvature * (dist - hh) ^ 2 - cffd * (dist - hh)) / 1000.0
+                        pointset1(1 + cnt, 2) = (hright - curvature * (dist - lim) ^ 2 - cffd * (dist - lim)) / 1000.0
                         pointset1(1 + cnt, 3) = -2 * curvature * 1000  ' List the parabolic slopes
                     End If
                 Next cnt
@@ -1037,7 +1033,7 @@ Partial Module Module1
                 End If
                 If (rdrop > 0.8 * dist) Then
                     If General.RUNNING = 0 Then
-                        Dim s As DialogResult = MsgBox("Radius error R:  " & Format((RMIN / 1000), "0.0"), MsgBoxStyle.Critical, "Error")
+                        MsgBox("Radius error R:  " & Format((RMIN / 1000), "0.0"), MsgBoxStyle.Critical, "Error")
                     End If
                     ierr = 10
                     Exit Sub
@@ -1045,7 +1041,7 @@ Partial Module Module1
 
                 ' A left-side warning leaves ierr at 10 while the right side is still computed.
                 If ((RMIN < General.MIN_TENDON_R) And General.RUNNING = 0) Then
-                    Dim s As DialogResult = MsgBox("WARNING:  Radius: " & Format((RMIN / 1000), "0.0"), MsgBoxStyle.Critical, "Error")
+                    MsgBox("WARNING:  Radius: " & Format((RMIN / 1000), "0.0"), MsgBoxStyle.Critical, "Error")
                     ierr = 10
                 End If
 
@@ -1058,8 +1054,8 @@ Partial Module Module1
                 '++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
                 '    ESTABLISH LOW POINT DEFLECTION POINTSET ((1, 2))
                 '++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
-                slope = cffc * (rdrop - dist) ^ 2 + yy * 1000
-                cffd = (hleft - curvature * rdrop ^ 2 - slope) / rdrop
+                rdropHeight = cffc * (rdrop - dist) ^ 2 + yy * 1000
+                cffd = (hleft - curvature * rdrop ^ 2 - rdropHeight) / rdrop
 
 
                 pointset1(1, 3) = 0.0
@@ -1073,8 +1069,7 @@ Partial Module Module1
                         pointset1(1 + cnt, 3) = -2 * curvature * 1000  ' List the parabolic slopes
                     Else
                         pointset1(1 + cnt, 1) = pointset1(cnt, 1) + pnts / 1000  ' List the parabolic points
-                        hh = lim
-                        pointset1(1 + cnt, 2) = (cffc * (hh - dist) ^ 2 + yy * 1000) / 1000.0
+                        pointset1(1 + cnt, 2) = (cffc * (lim - dist) ^ 2 + yy * 1000) / 1000.0
                         pointset1(1 + cnt, 3) = 2 * cffc * 1000  ' List the parabolic slopes
                     End If
                 Next cnt
@@ -1142,14 +1137,14 @@ Partial Module Module1
                 End If
                 If (rdrop <= 0.2 * dist) Then
                     If General.RUNNING = 0 Then
-                        Dim s As DialogResult = MsgBox("Radius error R:  " & Format((RMIN / 1000), "0.0"), MsgBoxStyle.Critical, "Error")
+                        MsgBox("Radius error R:  " & Format((RMIN / 1000), "0.0"), MsgBoxStyle.Critical, "Error")
                     End If
                     ierr = 10
                     Exit Sub
                 End If
 
                 If ((RMIN < General.MIN_TENDON_R) And General.RUNNING = 0) Then
-                    Dim s As DialogResult = MsgBox("WARNING:  Radius: " & Format((RMIN / 1000), "0.0"), MsgBoxStyle.Critical, "Error")
+                    MsgBox("WARNING:  Radius: " & Format((RMIN / 1000), "0.0"), MsgBoxStyle.Critical, "Error")
                     ierr = 10
                 End If
 
@@ -1159,7 +1154,7 @@ Partial Module Module1
                 cffc = cffb / (dist ^ 2 - 2 * RMIN * cffb)
                 curvature = 1 / (2 * RMIN)
 
-                slope = cffc * rdrop ^ 2 + yy * 1000
+                rdropHeight = cffc * rdrop ^ 2 + yy * 1000
 
                 If Val(cffb) = 0 Then
                     ierr = 1
@@ -1172,7 +1167,7 @@ Partial Module Module1
                 End If
 
                 ' Establish slope of line connecting R=Radius points
-                cffd = (hright - curvature * (dist - rdrop) ^ 2 - slope) / (dist - rdrop)
+                cffd = (hright - curvature * (dist - rdrop) ^ 2 - rdropHeight) / (dist - rdrop)
 
                 ' Steps are measured from the known point, as in Case 2.
                 pnts = dist / (subpnt + 1) ' Number of points on span between h/2 and end
@@ -1188,8 +1183,7 @@ Partial Module Module1
                         pointset1(subpnt + cnt + 1, 3) = 2 * cffc * 1000 'slope
                     Else
                         pointset1(subpnt + cnt + 1, 1) = pointset1(subpnt + cnt, 1) + pnts / 1000 ' List the parabolic points
-                        hh = lim
-                        pointset1(subpnt + cnt + 1, 2) = (hright - curvature * (dist - hh) ^ 2 - cffd * (dist - hh)) / 1000.0
+                        pointset1(subpnt + cnt + 1, 2) = (hright - curvature * (dist - lim) ^ 2 - cffd * (dist - lim)) / 1000.0
                         pointset1(subpnt + cnt + 1, 3) = -2 * curvature * 1000 ' List the parabolic slopes
                     End If
                 Next cnt

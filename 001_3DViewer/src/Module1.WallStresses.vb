@@ -47,23 +47,23 @@ Partial Module Module1
             Try
                 Dim FILE_NAME As String = PathBRANORIOapp & "\" & "w08f.$"
                 objReader = New System.IO.StreamReader(FILE_NAME)
-                Dim temp() As String
-                Dim nNode As Integer = 0
+                Dim tokens() As String
+                Dim iWall As Integer = 0
 
                 Do
-                    temp = Regex.Split(Trim(objReader.ReadLine()), "\s+")
+                    tokens = Regex.Split(Trim(objReader.ReadLine()), "\s+")
                     If objReader.EndOfStream Then Exit Do
                     ' Only a six-token line is taken as a wall header. Tokens 0, 2, 3, 4 and 5
                     ' give the load number, wall index, internal vertex count and the element
                     ' sizes along the wall and up it. The vertex lines after a header are consumed
                     ' by the inner loop.
-                    If temp.Length = 6 Then
+                    If tokens.Length = 6 Then
                         Form_EyeShot3D.ProgressBar1.Refresh()
-                        nload_input = Val(temp(0))
-                        nNode = Val(temp(2))
+                        nload_input = Val(tokens(0))
+                        iWall = Val(tokens(2))
                         ' Only walls listed here get edge points and averaging later on.
-                        If Not Walls_read.Contains(nNode) Then
-                            Walls_read.Add(nNode)
+                        If Not Walls_read.Contains(iWall) Then
+                            Walls_read.Add(iWall)
                         End If
                         iload = iload + 1
                         ' The first header with a load number above Nloads ends reading of this
@@ -77,66 +77,66 @@ Partial Module Module1
                         Dim nwalls_to_read As Integer = 0
                         ''If the number of final divisions is not modeled and defined by the user
                         ''Verify the elements created during the reading of internal forces
-                        If Val(temp(3)) > 0 Then
+                        If Val(tokens(3)) > 0 Then
                             Dim Xdivisions, Ydivisions, numberfinitevert As Integer
                             ''Redefine the wall by setting the dimensions of the FINITE_ELEMENTS
-                            Xdivisions = Round(Walls(nNode).length() / Val(temp(4))) + 2
+                            Xdivisions = Round(Walls(iWall).length() / Val(tokens(4))) + 2
 
-                            Ydivisions = Round((Walls(nNode).Height(0) / Val(temp(5)))) + 2
+                            Ydivisions = Round((Walls(iWall).Height(0) / Val(tokens(5)))) + 2
                             numberfinitevert = Xdivisions * Ydivisions
                             ' Sizes are only reset when the header gives internal vertices. ReDim
                             ' Preserve keeps values stored for earlier load cases. The upper bound
                             ' equals the count, so entries run from 1 to the count.
-                            Walls(nNode).nInternalVertices = Val(temp(3))
-                            Walls(nNode).n_vertices = numberfinitevert
-                            ReDim Preserve Walls(nNode).InternalVertices(Walls(nNode).nInternalVertices)
-                            ReDim Preserve Walls(nNode).Vertices(numberfinitevert)
-                            Walls(nNode).dx_FE_size = CSng(Val(temp(4)))
-                            Walls(nNode).dy_FE_size = CSng(Val(temp(5)))
+                            Walls(iWall).nInternalVertices = Val(tokens(3))
+                            Walls(iWall).n_vertices = numberfinitevert
+                            ReDim Preserve Walls(iWall).InternalVertices(Walls(iWall).nInternalVertices)
+                            ReDim Preserve Walls(iWall).Vertices(numberfinitevert)
+                            Walls(iWall).dx_FE_size = CSng(Val(tokens(4)))
+                            Walls(iWall).dy_FE_size = CSng(Val(tokens(5)))
                         End If
-                        For ivert As Integer = 1 To Walls(nNode).n_vertices
+                        For ivert As Integer = 1 To Walls(iWall).n_vertices
                             ' Stress arrays are made only once per vertex, so a wall seen again
                             ' for another load case keeps its earlier results.
-                            If Walls(nNode).Vertices(ivert).sigma1 Is Nothing Then
-                                ReDim Walls(nNode).Vertices(ivert).sigma1(LCASE_MAX)
-                                ReDim Walls(nNode).Vertices(ivert).sigma2(LCASE_MAX)
-                                ReDim Walls(nNode).Vertices(ivert).angle(LCASE_MAX)
-                                ReDim Walls(nNode).Vertices(ivert).sigmax(LCASE_MAX)
-                                ReDim Walls(nNode).Vertices(ivert).sigmay(LCASE_MAX)
-                                ReDim Walls(nNode).Vertices(ivert).taoxy(LCASE_MAX)
-                                Walls(nNode).Vertices(ivert).isBorderNode = False
+                            If Walls(iWall).Vertices(ivert).sigma1 Is Nothing Then
+                                ReDim Walls(iWall).Vertices(ivert).sigma1(LCASE_MAX)
+                                ReDim Walls(iWall).Vertices(ivert).sigma2(LCASE_MAX)
+                                ReDim Walls(iWall).Vertices(ivert).angle(LCASE_MAX)
+                                ReDim Walls(iWall).Vertices(ivert).sigmax(LCASE_MAX)
+                                ReDim Walls(iWall).Vertices(ivert).sigmay(LCASE_MAX)
+                                ReDim Walls(iWall).Vertices(ivert).taoxy(LCASE_MAX)
+                                Walls(iWall).Vertices(ivert).isBorderNode = False
                             End If
                         Next
-                        For ivert As Integer = 1 To Walls(nNode).nInternalVertices
-                            If Walls(nNode).InternalVertices(ivert).sigma1 Is Nothing Then
-                                ReDim Walls(nNode).InternalVertices(ivert).sigma1(LCASE_MAX)
-                                ReDim Walls(nNode).InternalVertices(ivert).sigma2(LCASE_MAX)
-                                ReDim Walls(nNode).InternalVertices(ivert).angle(LCASE_MAX)
-                                ReDim Walls(nNode).InternalVertices(ivert).sigmax(LCASE_MAX)
-                                ReDim Walls(nNode).InternalVertices(ivert).sigmay(LCASE_MAX)
-                                ReDim Walls(nNode).InternalVertices(ivert).taoxy(LCASE_MAX)
+                        For ivert As Integer = 1 To Walls(iWall).nInternalVertices
+                            If Walls(iWall).InternalVertices(ivert).sigma1 Is Nothing Then
+                                ReDim Walls(iWall).InternalVertices(ivert).sigma1(LCASE_MAX)
+                                ReDim Walls(iWall).InternalVertices(ivert).sigma2(LCASE_MAX)
+                                ReDim Walls(iWall).InternalVertices(ivert).angle(LCASE_MAX)
+                                ReDim Walls(iWall).InternalVertices(ivert).sigmax(LCASE_MAX)
+                                ReDim Walls(iWall).InternalVertices(ivert).sigmay(LCASE_MAX)
+                                ReDim Walls(iWall).InternalVertices(ivert).taoxy(LCASE_MAX)
                             End If
                         Next
                         Dim tx2, sx2, alfa2 As Single
-                        For ivert As Integer = 1 To Walls(nNode).nInternalVertices
+                        For ivert As Integer = 1 To Walls(iWall).nInternalVertices
                             ' Each internal vertex takes two lines. The first holds its position:
                             ' token 1 is the distance along the wall, token 2 the height above its
                             ' level. The second holds sigma1, sigma2 and the angle in degrees.
-                            temp = Regex.Split(Trim(objReader.ReadLine()), "\s+")
-                            Walls(nNode).InternalVertices(ivert).dx = Val(temp(1))
-                            Walls(nNode).InternalVertices(ivert).dy = Val(temp(2))
+                            tokens = Regex.Split(Trim(objReader.ReadLine()), "\s+")
+                            Walls(iWall).InternalVertices(ivert).dx = Val(tokens(1))
+                            Walls(iWall).InternalVertices(ivert).dy = Val(tokens(2))
                             Dim x As Single = 0
                             Dim y As Single = 0
-                            node_bw_2points(Walls(nNode).x1, Walls(nNode).y1, Walls(nNode).x2, Walls(nNode).y2, Walls(nNode).InternalVertices(ivert).dx, x, y)
-                            Walls(nNode).InternalVertices(ivert).X = x
-                            Walls(nNode).InternalVertices(ivert).Y = y
+                            node_bw_2points(Walls(iWall).x1, Walls(iWall).y1, Walls(iWall).x2, Walls(iWall).y2, Walls(iWall).InternalVertices(ivert).dx, x, y)
+                            Walls(iWall).InternalVertices(ivert).X = x
+                            Walls(iWall).InternalVertices(ivert).Y = y
                             ' Elevation comes from LEVELS counted from the other end, at NLEVEL
                             ' minus the wall's LevelINDEX.
-                            Walls(nNode).InternalVertices(ivert).Z = Walls(nNode).InternalVertices(ivert).dy + LEVELS(NLEVEL - Walls(nNode).LevelINDEX).Elevation
-                            temp = Regex.Split(Trim(objReader.ReadLine()), "\s+")
-                            Walls(nNode).InternalVertices(ivert).sigma1(nload_input) = Val(temp(0))
-                            Walls(nNode).InternalVertices(ivert).sigma2(nload_input) = Val(temp(1))
-                            Walls(nNode).InternalVertices(ivert).angle(nload_input) = Val(temp(2))
+                            Walls(iWall).InternalVertices(ivert).Z = Walls(iWall).InternalVertices(ivert).dy + LEVELS(NLEVEL - Walls(iWall).LevelINDEX).Elevation
+                            tokens = Regex.Split(Trim(objReader.ReadLine()), "\s+")
+                            Walls(iWall).InternalVertices(ivert).sigma1(nload_input) = Val(tokens(0))
+                            Walls(iWall).InternalVertices(ivert).sigma2(nload_input) = Val(tokens(1))
+                            Walls(iWall).InternalVertices(ivert).angle(nload_input) = Val(tokens(2))
                             tx2 = 0
                             sx2 = 0
                             alfa2 = 0
@@ -145,19 +145,19 @@ Partial Module Module1
                             ' 1000 and rounded to three decimals. Example: sigma1 2000, sigma2
                             ' -1000, angle 30 give sx2 500 and tx2 1500, so sigmax 1.25, sigmay
                             ' -0.25 and taoxy 1.299.
-                            tx2 = (Walls(nNode).InternalVertices(ivert).sigma1(nload_input) - Walls(nNode).InternalVertices(ivert).sigma2(nload_input)) / 2
-                            sx2 = (Walls(nNode).InternalVertices(ivert).sigma1(nload_input) + Walls(nNode).InternalVertices(ivert).sigma2(nload_input)) / 2
-                            alfa2 = Walls(nNode).InternalVertices(ivert).angle(nload_input) * Math.PI / 180
-                            Walls(nNode).InternalVertices(ivert).sigmax(nload_input) = Round(((sx2 + tx2 * Cos(2 * alfa2)) / 1000), 3)
-                            Walls(nNode).InternalVertices(ivert).sigmay(nload_input) = Round(((sx2 - tx2 * Cos(2 * alfa2)) / 1000), 3)
-                            Walls(nNode).InternalVertices(ivert).taoxy(nload_input) = Round((tx2 * Sin(2 * alfa2) / 1000), 3)
+                            tx2 = (Walls(iWall).InternalVertices(ivert).sigma1(nload_input) - Walls(iWall).InternalVertices(ivert).sigma2(nload_input)) / 2
+                            sx2 = (Walls(iWall).InternalVertices(ivert).sigma1(nload_input) + Walls(iWall).InternalVertices(ivert).sigma2(nload_input)) / 2
+                            alfa2 = Walls(iWall).InternalVertices(ivert).angle(nload_input) * Math.PI / 180
+                            Walls(iWall).InternalVertices(ivert).sigmax(nload_input) = Round(((sx2 + tx2 * Cos(2 * alfa2)) / 1000), 3)
+                            Walls(iWall).InternalVertices(ivert).sigmay(nload_input) = Round(((sx2 - tx2 * Cos(2 * alfa2)) / 1000), 3)
+                            Walls(iWall).InternalVertices(ivert).taoxy(nload_input) = Round((tx2 * Sin(2 * alfa2) / 1000), 3)
 
                             ' The three derived components are stored with the opposite sign, so
                             ' the example above ends as -1.25, 0.25 and -1.299. sigma1, sigma2 and
                             ' angle keep the file's sign.
-                            Walls(nNode).InternalVertices(ivert).sigmax(nload_input) *= -1
-                            Walls(nNode).InternalVertices(ivert).sigmay(nload_input) *= -1
-                            Walls(nNode).InternalVertices(ivert).taoxy(nload_input) *= -1
+                            Walls(iWall).InternalVertices(ivert).sigmax(nload_input) *= -1
+                            Walls(iWall).InternalVertices(ivert).sigmay(nload_input) *= -1
+                            Walls(iWall).InternalVertices(ivert).taoxy(nload_input) *= -1
                         Next
                     End If
                 Loop Until objReader.EndOfStream
@@ -182,8 +182,8 @@ Partial Module Module1
                 Dim FILE_NAME As String = PathBRANORIOapp & "\" & "w09f.$"
                 objReader = New System.IO.StreamReader(FILE_NAME)
                 Dim words() As String
-                Dim temp() As String
-                Dim nNode As Integer = 0
+                Dim tokens() As String
+                Dim iWall As Integer = 0
                 Do
                     words = Regex.Split(Trim(objReader.ReadLine()), "\s+")
                     If objReader.EndOfStream Then Exit Do
@@ -193,7 +193,7 @@ Partial Module Module1
                         ' above Ncombinations does not stop reading; it only skips the progress
                         ' update.
                         ncomb_input = Val(words(1))
-                        nNode = Val(words(2))
+                        iWall = Val(words(2))
                         icomb = icomb + 1
                         If ncomb_input <= Ncombinations Then
                             ProgressBarUpdate(ncomb_input, Ncombinations, Form_EyeShot3D.ProgressBar1)
@@ -201,53 +201,53 @@ Partial Module Module1
                         ' Combination reading never resizes walls. Vertex counts and positions
                         ' come from the load-case file, so both files must list the same vertices
                         ' per wall or the line pairs go out of step.
-                        For ivert As Integer = 1 To Walls(nNode).nInternalVertices
-                            If Walls(nNode).InternalVertices(ivert).sigma1_comb Is Nothing Then
-                                ReDim Walls(nNode).InternalVertices(ivert).sigma1_comb(LCASE_MAX)
-                                ReDim Walls(nNode).InternalVertices(ivert).sigma2_comb(LCASE_MAX)
-                                ReDim Walls(nNode).InternalVertices(ivert).angle_comb(LCASE_MAX)
-                                ReDim Walls(nNode).InternalVertices(ivert).sigmax_comb(LCASE_MAX)
-                                ReDim Walls(nNode).InternalVertices(ivert).sigmay_comb(LCASE_MAX)
-                                ReDim Walls(nNode).InternalVertices(ivert).taoxy_comb(LCASE_MAX)
+                        For ivert As Integer = 1 To Walls(iWall).nInternalVertices
+                            If Walls(iWall).InternalVertices(ivert).sigma1_comb Is Nothing Then
+                                ReDim Walls(iWall).InternalVertices(ivert).sigma1_comb(LCASE_MAX)
+                                ReDim Walls(iWall).InternalVertices(ivert).sigma2_comb(LCASE_MAX)
+                                ReDim Walls(iWall).InternalVertices(ivert).angle_comb(LCASE_MAX)
+                                ReDim Walls(iWall).InternalVertices(ivert).sigmax_comb(LCASE_MAX)
+                                ReDim Walls(iWall).InternalVertices(ivert).sigmay_comb(LCASE_MAX)
+                                ReDim Walls(iWall).InternalVertices(ivert).taoxy_comb(LCASE_MAX)
                             End If
                         Next
 
-                        For ivert As Integer = 1 To Walls(nNode).n_vertices
-                            If Walls(nNode).Vertices(ivert).sigma1_comb Is Nothing Then
-                                ReDim Walls(nNode).Vertices(ivert).sigma1_comb(LCASE_MAX)
-                                ReDim Walls(nNode).Vertices(ivert).sigma2_comb(LCASE_MAX)
-                                ReDim Walls(nNode).Vertices(ivert).angle_comb(LCASE_MAX)
-                                ReDim Walls(nNode).Vertices(ivert).sigmax_comb(LCASE_MAX)
-                                ReDim Walls(nNode).Vertices(ivert).sigmay_comb(LCASE_MAX)
-                                ReDim Walls(nNode).Vertices(ivert).taoxy_comb(LCASE_MAX)
+                        For ivert As Integer = 1 To Walls(iWall).n_vertices
+                            If Walls(iWall).Vertices(ivert).sigma1_comb Is Nothing Then
+                                ReDim Walls(iWall).Vertices(ivert).sigma1_comb(LCASE_MAX)
+                                ReDim Walls(iWall).Vertices(ivert).sigma2_comb(LCASE_MAX)
+                                ReDim Walls(iWall).Vertices(ivert).angle_comb(LCASE_MAX)
+                                ReDim Walls(iWall).Vertices(ivert).sigmax_comb(LCASE_MAX)
+                                ReDim Walls(iWall).Vertices(ivert).sigmay_comb(LCASE_MAX)
+                                ReDim Walls(iWall).Vertices(ivert).taoxy_comb(LCASE_MAX)
                             End If
                         Next
                         Dim tx2, sx2, alfa2 As Single
-                        For ivert As Integer = 1 To Walls(nNode).nInternalVertices
+                        For ivert As Integer = 1 To Walls(iWall).nInternalVertices
                             ' The position line is read and dropped, since positions were set
                             ' while reading load cases.
-                            temp = Regex.Split(Trim(objReader.ReadLine()), "\s+")
-                            temp = Regex.Split(Trim(objReader.ReadLine()), "\s+")
-                            Walls(nNode).InternalVertices(ivert).sigma1_comb(ncomb_input) = Val(temp(0))
-                            Walls(nNode).InternalVertices(ivert).sigma2_comb(ncomb_input) = Val(temp(1))
-                            Walls(nNode).InternalVertices(ivert).angle_comb(ncomb_input) = Val(temp(2))
+                            tokens = Regex.Split(Trim(objReader.ReadLine()), "\s+")
+                            tokens = Regex.Split(Trim(objReader.ReadLine()), "\s+")
+                            Walls(iWall).InternalVertices(ivert).sigma1_comb(ncomb_input) = Val(tokens(0))
+                            Walls(iWall).InternalVertices(ivert).sigma2_comb(ncomb_input) = Val(tokens(1))
+                            Walls(iWall).InternalVertices(ivert).angle_comb(ncomb_input) = Val(tokens(2))
                             tx2 = 0
                             sx2 = 0
                             alfa2 = 0
-                            tx2 = (Walls(nNode).InternalVertices(ivert).sigma1_comb(ncomb_input) - Walls(nNode).InternalVertices(ivert).sigma2_comb(ncomb_input)) / 2
-                            sx2 = (Walls(nNode).InternalVertices(ivert).sigma1_comb(ncomb_input) + Walls(nNode).InternalVertices(ivert).sigma2_comb(ncomb_input)) / 2
-                            alfa2 = Walls(nNode).InternalVertices(ivert).angle_comb(ncomb_input) * Math.PI / 180
-                            Walls(nNode).InternalVertices(ivert).sigmax_comb(ncomb_input) = Round(((sx2 + tx2 * Cos(2 * alfa2)) / 1000), 3)
-                            Walls(nNode).InternalVertices(ivert).sigmay_comb(ncomb_input) = Round(((sx2 - tx2 * Cos(2 * alfa2)) / 1000), 3)
-                            Walls(nNode).InternalVertices(ivert).taoxy_comb(ncomb_input) = Round((tx2 * Sin(2 * alfa2) / 1000), 3)
+                            tx2 = (Walls(iWall).InternalVertices(ivert).sigma1_comb(ncomb_input) - Walls(iWall).InternalVertices(ivert).sigma2_comb(ncomb_input)) / 2
+                            sx2 = (Walls(iWall).InternalVertices(ivert).sigma1_comb(ncomb_input) + Walls(iWall).InternalVertices(ivert).sigma2_comb(ncomb_input)) / 2
+                            alfa2 = Walls(iWall).InternalVertices(ivert).angle_comb(ncomb_input) * Math.PI / 180
+                            Walls(iWall).InternalVertices(ivert).sigmax_comb(ncomb_input) = Round(((sx2 + tx2 * Cos(2 * alfa2)) / 1000), 3)
+                            Walls(iWall).InternalVertices(ivert).sigmay_comb(ncomb_input) = Round(((sx2 - tx2 * Cos(2 * alfa2)) / 1000), 3)
+                            Walls(iWall).InternalVertices(ivert).taoxy_comb(ncomb_input) = Round((tx2 * Sin(2 * alfa2) / 1000), 3)
 
-                            Walls(nNode).InternalVertices(ivert).sigmax_comb(ncomb_input) *= -1
-                            Walls(nNode).InternalVertices(ivert).sigmay_comb(ncomb_input) *= -1
-                            Walls(nNode).InternalVertices(ivert).taoxy_comb(ncomb_input) *= -1
+                            Walls(iWall).InternalVertices(ivert).sigmax_comb(ncomb_input) *= -1
+                            Walls(iWall).InternalVertices(ivert).sigmay_comb(ncomb_input) *= -1
+                            Walls(iWall).InternalVertices(ivert).taoxy_comb(ncomb_input) *= -1
                         Next
                         ' Reading stops early once the last wall's block of the last combination
                         ' is read, whether the file lists its blocks by wall or by combination.
-                        If nNode = NWALL And ncomb_input = Ncombinations Then
+                        If iWall = NWALL And ncomb_input = Ncombinations Then
                             objReader.Close()
                             Exit Do
                         End If
@@ -506,8 +506,8 @@ Partial Module Module1
                 If Walls_read.Contains(iw) Then
                     ' The larger of the two element sizes is the rejection distance for the
                     ' searches below.
-                    Dim dx_FE_size As Single = Walls(iw).dx_FE_size
-                    If Walls(iw).dy_FE_size > dx_FE_size Then dx_FE_size = Walls(iw).dy_FE_size
+                    Dim max_FE_size As Single = Walls(iw).dx_FE_size
+                    If Walls(iw).dy_FE_size > max_FE_size Then max_FE_size = Walls(iw).dy_FE_size
                     For iel As Integer = 1 To Walls(iw).n_vertices
                         If Walls(iw).Vertices(iel).isBorderNode Then
                             Dim x1, y1, z1 As Single
@@ -530,7 +530,7 @@ Partial Module Module1
                                         ' skipped before the elevation test. A match needs both
                                         ' the plan distance and the elevation difference within
                                         ' ZERO, and the first such entry in the list wins.
-                                        If dist > dx_FE_size Then
+                                        If dist > max_FE_size Then
                                             Continue For
                                         ElseIf dist <= ZERO AndAlso Abs(z1 - z2) <= ZERO Then
                                             isect = i
@@ -549,7 +549,7 @@ Partial Module Module1
                                         y2 = listwall(i - 1).Y
                                         z2 = listwall(i - 1).Z
                                         dist = get_distance_two_points(x1, y1, x2, y2)
-                                        If dist > dx_FE_size Then
+                                        If dist > max_FE_size Then
                                             Continue For
                                         ElseIf dist <= ZERO AndAlso Abs(z1 - z2) <= ZERO Then
                                             isect = i
@@ -572,7 +572,7 @@ Partial Module Module1
                                         y3 = listwall(i - 1).Y
                                         z3 = listwall(i - 1).Z
                                         dist = get_distance_two_points(x1, y1, x3, y3)
-                                        If dist > dx_FE_size Then
+                                        If dist > max_FE_size Then
                                             Continue For
                                         ElseIf dist <= ZERO AndAlso Abs(z1 - z3) <= ZERO Then
                                             isect = i
@@ -659,8 +659,8 @@ Partial Module Module1
                 tot_elements = tot_elements + 1
                 ProgressBarUpdate(tot_elements, NWALL, Form_EyeShot3D.ProgressBar1)
                 If Walls_read.Contains(iw) Then
-                    Dim dx_FE_size As Single = Walls(iw).dx_FE_size
-                    If Walls(iw).dy_FE_size > dx_FE_size Then dx_FE_size = Walls(iw).dy_FE_size
+                    Dim max_FE_size As Single = Walls(iw).dx_FE_size
+                    If Walls(iw).dy_FE_size > max_FE_size Then max_FE_size = Walls(iw).dy_FE_size
                     For iel As Integer = 1 To Walls(iw).n_vertices
                         If Walls(iw).Vertices(iel).isBorderNode Then
                             Dim x1, y1, z1 As Single
@@ -677,7 +677,7 @@ Partial Module Module1
                                         y2 = listwall(i - 1).Y
                                         z2 = listwall(i - 1).Z
                                         dist = get_distance_two_points(x1, y1, x2, y2)
-                                        If dist > dx_FE_size Then
+                                        If dist > max_FE_size Then
                                             Continue For
                                         ElseIf dist <= ZERO AndAlso Abs(z1 - z2) <= ZERO Then
                                             isect = i
@@ -695,7 +695,7 @@ Partial Module Module1
                                         y2 = listwall(i - 1).Y
                                         z2 = listwall(i - 1).Z
                                         dist = get_distance_two_points(x1, y1, x2, y2)
-                                        If dist > dx_FE_size Then
+                                        If dist > max_FE_size Then
                                             Continue For
                                         ElseIf dist <= ZERO AndAlso Abs(z1 - z2) <= ZERO Then
                                             isect = i
@@ -713,7 +713,7 @@ Partial Module Module1
                                         y3 = listwall(i - 1).Y
                                         z3 = listwall(i - 1).Z
                                         dist = get_distance_two_points(x1, y1, x3, y3)
-                                        If dist > dx_FE_size Then
+                                        If dist > max_FE_size Then
                                             Continue For
                                         ElseIf dist <= ZERO AndAlso Abs(z1 - z3) <= ZERO Then
                                             isect = i
