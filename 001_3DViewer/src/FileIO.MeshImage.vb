@@ -28,7 +28,7 @@ Partial Module FileIO
             ' Each section opens its own reader and scans from the top of the file. Sections may
             ' therefore appear in any order. Only the first line matching a header is used.
             Using sr As StreamReader = New StreamReader(PathBRANORIOapp & "\meshimage.$")
-                Dim Rafforzamento As Integer = 0
+                Dim found As Integer = 0
                 Do
                     ' Read the line from the file.
                     str = sr.ReadLine()
@@ -36,14 +36,14 @@ Partial Module FileIO
                     ' must match too. A section whose header is absent is skipped, and its arrays
                     ' keep their previous contents.
                     If (Trim(str) = "POINTLOADS") Then
-                        Rafforzamento = 1
+                        found = 1
                         Exit Do
                     End If
                     ' The header test runs before this check, so a header on the very last line is
                     ' still found.
                     If sr.EndOfStream Then Exit Do
                 Loop
-                If (Rafforzamento = 1) Then
+                If (found = 1) Then
                     str = sr.ReadLine
                     ' The count line goes straight into a numeric field. A non-numeric count
                     ' throws and sends the whole load to the outer Catch.
@@ -71,17 +71,17 @@ Partial Module FileIO
                 End If
             End Using
             Using sr As StreamReader = New StreamReader(PathBRANORIOapp & "\meshimage.$")
-                Dim Rafforzamento As Integer = 0
+                Dim found As Integer = 0
                 Do
                     ' Read the line from the file.
                     str = sr.ReadLine()
                     If (Trim(str) = "MOMENTLOADS") Then
-                        Rafforzamento = 1
+                        found = 1
                         Exit Do
                     End If
                     If sr.EndOfStream Then Exit Do
                 Loop
-                If (Rafforzamento = 1) Then
+                If (found = 1) Then
                     str = sr.ReadLine
                     MeshImage.nMOMENTLOAD = str
                     ReDim Preserve MeshImage.MOMENTLOADS(MeshImage.nMOMENTLOAD)
@@ -98,17 +98,17 @@ Partial Module FileIO
                 End If
             End Using
             Using sr As StreamReader = New StreamReader(PathBRANORIOapp & "\meshimage.$")
-                Dim Rafforzamento As Integer = 0
+                Dim found As Integer = 0
                 Do
                     ' Read the line from the file.
                     str = sr.ReadLine()
                     If (Trim(str) = "SLABS") Then
-                        Rafforzamento = 1
+                        found = 1
                         Exit Do
                     End If
                     If sr.EndOfStream Then Exit Do
                 Loop
-                If (Rafforzamento = 1) Then
+                If (found = 1) Then
                     ' The SLABS section is read into SLABS or into GeometryLineGroup depending on
                     ' Mesh2009. The line layout is the same either way.
                     If Not Mesh2009 Then
@@ -173,17 +173,17 @@ Partial Module FileIO
                 End If
             End Using
             Using sr As StreamReader = New StreamReader(PathBRANORIOapp & "\meshimage.$")
-                Dim Rafforzamento As Integer = 0
+                Dim found As Integer = 0
                 Do
                     ' Read the line from the file.
                     str = sr.ReadLine()
                     If (Trim(str) = "BEAMS") Then
-                        Rafforzamento = 1
+                        found = 1
                         Exit Do
                     End If
                     If sr.EndOfStream Then Exit Do
                 Loop
-                If (Rafforzamento = 1) Then
+                If (found = 1) Then
                     str = sr.ReadLine
                     MeshImage.nBEAM = str
                     ReDim Preserve MeshImage.BEAMS(MeshImage.nBEAM)
@@ -203,17 +203,17 @@ Partial Module FileIO
                 End If
             End Using
             Using sr As StreamReader = New StreamReader(PathBRANORIOapp & "\meshimage.$")
-                Dim Rafforzamento As Integer = 0
+                Dim found As Integer = 0
                 Do
                     ' Read the line from the file.
                     str = sr.ReadLine()
                     If (Trim(str) = "WALLS") Then
-                        Rafforzamento = 1
+                        found = 1
                         Exit Do
                     End If
                     If sr.EndOfStream Then Exit Do
                 Loop
-                If (Rafforzamento = 1) Then
+                If (found = 1) Then
                     str = sr.ReadLine
                     MeshImage.nWall = str
                     ReDim Preserve MeshImage.WALLS(MeshImage.nWall)
@@ -236,17 +236,17 @@ Partial Module FileIO
                 End If
             End Using
             Using sr As StreamReader = New StreamReader(PathBRANORIOapp & "\meshimage.$")
-                Dim Rafforzamento As Integer = 0
+                Dim found As Integer = 0
                 Do
                     ' Read the line from the file.
                     str = sr.ReadLine()
                     If (Trim(str) = "COLUMNS") Then
-                        Rafforzamento = 1
+                        found = 1
                         Exit Do
                     End If
                     If sr.EndOfStream Then Exit Do
                 Loop
-                If (Rafforzamento = 1) Then
+                If (found = 1) Then
                     str = sr.ReadLine
                     MeshImage.nCol = str
                     ReDim Preserve MeshImage.COLUMNS(MeshImage.nCol)
@@ -263,17 +263,17 @@ Partial Module FileIO
                 End If
             End Using
             Using sr As StreamReader = New StreamReader(PathBRANORIOapp & "\meshimage.$")
-                Dim Rafforzamento As Integer = 0
+                Dim found As Integer = 0
                 Do
                     ' Read the line from the file.
                     str = sr.ReadLine()
                     If (Trim(str) = "INC_COLUMNS") Then
-                        Rafforzamento = 1
+                        found = 1
                         Exit Do
                     End If
                     If sr.EndOfStream Then Exit Do
                 Loop
-                If (Rafforzamento = 1) Then
+                If (found = 1) Then
                     str = sr.ReadLine
                     MeshImage.NCOL_INCLINED = str
                     ReDim Preserve MeshImage.COLUMNS_INCLINED(MeshImage.NCOL_INCLINED)
@@ -294,17 +294,17 @@ Partial Module FileIO
                 End If
             End Using
             Using sr As StreamReader = New StreamReader(PathBRANORIOapp & "\meshimage.$")
-                Dim Rafforzamento As Integer = 0
+                Dim found As Integer = 0
                 Do
                     ' Read the line from the file.
                     str = sr.ReadLine()
                     If (Trim(str) = "PILES") Then
-                        Rafforzamento = 1
+                        found = 1
                         Exit Do
                     End If
                     If sr.EndOfStream Then Exit Do
                 Loop
-                If (Rafforzamento = 1) Then
+                If (found = 1) Then
                     str = sr.ReadLine
                     MeshImage.nPiles = str
                     ReDim Preserve MeshImage.PILES(MeshImage.nPiles)
@@ -321,17 +321,17 @@ Partial Module FileIO
                 End If
             End Using
             Using sr As StreamReader = New StreamReader(PathBRANORIOapp & "\meshimage.$")
-                Dim Rafforzamento As Integer = 0
+                Dim found As Integer = 0
                 Do
                     ' Read the line from the file.
                     str = sr.ReadLine()
                     If (Trim(str) = "BRACINGS") Then
-                        Rafforzamento = 1
+                        found = 1
                         Exit Do
                     End If
                     If sr.EndOfStream Then Exit Do
                 Loop
-                If (Rafforzamento = 1) Then
+                If (found = 1) Then
                     str = sr.ReadLine
                     MeshImage.nBracing = str
                     ReDim Preserve MeshImage.BRACINGS(MeshImage.nBracing)

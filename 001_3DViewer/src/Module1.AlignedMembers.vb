@@ -83,35 +83,35 @@ Partial Module Module1
         Try
             Const tolerance As Single = 0.00001
             Dim points(999, 4) As Single
-            Dim col As Integer
-            For col = 1 To 999
-                points(col, 1) = -1
-                points(col, 2) = -1
-                points(col, 3) = -1
-                points(col, 4) = -1
-            Next col
+            Dim iwall As Integer
+            For iwall = 1 To 999
+                points(iwall, 1) = -1
+                points(iwall, 2) = -1
+                points(iwall, 3) = -1
+                points(iwall, 4) = -1
+            Next iwall
 
             Dim tol As Single = 0.1
-            Dim actual_col, counter_col_NEW As Integer
+            Dim actual_wall, counter_wall_NEW As Integer
             Dim aligned() As Integer
             Dim naligned, naligned_NEW As Integer
             Dim test As Boolean
             Dim actual_x1, actual_y1, actual_x2, actual_y2 As Single
 
             naligned = 0
-            counter_col_NEW = 0
+            counter_wall_NEW = 0
 
             naligned_NEW = 0
             ReDim aligned(naligned_NEW)
 
-            For actual_col = 1 To Nwall_to_plot
-                actual_x1 = WALLS(walls_to_plot(actual_col)).x1
-                actual_y1 = WALLS(walls_to_plot(actual_col)).y1
-                actual_x2 = WALLS(walls_to_plot(actual_col)).x2
-                actual_y2 = WALLS(walls_to_plot(actual_col)).y2
-                counter_col_NEW = 0
-                For col = 1 To NWALL
-                    If Array.IndexOf(walls_to_plot, col, 1, Nwall_to_plot) < 0 And Array.IndexOf(aligned, col, 1, naligned_NEW) < 0 Then
+            For actual_wall = 1 To Nwall_to_plot
+                actual_x1 = WALLS(walls_to_plot(actual_wall)).x1
+                actual_y1 = WALLS(walls_to_plot(actual_wall)).y1
+                actual_x2 = WALLS(walls_to_plot(actual_wall)).x2
+                actual_y2 = WALLS(walls_to_plot(actual_wall)).y2
+                counter_wall_NEW = 0
+                For iwall = 1 To NWALL
+                    If Array.IndexOf(walls_to_plot, iwall, 1, Nwall_to_plot) < 0 And Array.IndexOf(aligned, iwall, 1, naligned_NEW) < 0 Then
                         Dim distance As Single
                         distance = get_distance_two_points(actual_x1, actual_y1, actual_x2, actual_y2)
                         Dim A2x, A2y, A1x, A1y As Single
@@ -120,41 +120,41 @@ Partial Module Module1
                         ' length plus tol.
                         node_bw_2points(actual_x2, actual_y2, actual_x1, actual_y1, distance + tol, A2x, A2y)
                         node_bw_2points(actual_x1, actual_y1, actual_x2, actual_y2, distance + tol, A1x, A1y)
-                        Dim polyline1 As General.Segment
-                        polyline1.P0.X = A2x
-                        polyline1.P0.Y = A2y
-                        polyline1.P1.X = A1x
-                        polyline1.P1.Y = A1y
-                        Dim polyline2 As General.Segment
-                        polyline2.P0.X = WALLS(col).x1
-                        polyline2.P0.Y = WALLS(col).y1
-                        polyline2.P1.X = WALLS(col).x2
-                        polyline2.P1.Y = WALLS(col).y2
+                        Dim segment1 As General.Segment
+                        segment1.P0.X = A2x
+                        segment1.P0.Y = A2y
+                        segment1.P1.X = A1x
+                        segment1.P1.Y = A1y
+                        Dim segment2 As General.Segment
+                        segment2.P0.X = WALLS(iwall).x1
+                        segment2.P0.Y = WALLS(iwall).y1
+                        segment2.P1.X = WALLS(iwall).x2
+                        segment2.P1.Y = WALLS(iwall).y2
 
                         Dim P_inters As PointF
                         Dim P_inters_2nd As PointF
 
-                        Dim nPiont As Integer
+                        Dim nPoint As Integer
 
-                        nPiont = intersect2D_Segments(polyline1, polyline2, P_inters, P_inters_2nd)
+                        nPoint = intersect2D_Segments(segment1, segment2, P_inters, P_inters_2nd)
 
-                        If nPiont = 2 Then
+                        If nPoint = 2 Then
                             naligned_NEW += 1
                             ReDim Preserve aligned(naligned_NEW)
-                            aligned(naligned_NEW) = col
+                            aligned(naligned_NEW) = iwall
                         End If
 
                     End If
-                Next col
-            Next actual_col
+                Next iwall
+            Next actual_wall
 
             test = naligned_NEW > 0
             If test = True Then
                 Nwall_to_plot = Nwall_to_plot + naligned_NEW
                 ReDim Preserve walls_to_plot(Nwall_to_plot)
-                For col = Nwall_to_plot - naligned_NEW + 1 To Nwall_to_plot
-                    walls_to_plot(col) = aligned(col - (Nwall_to_plot - naligned_NEW))
-                Next col
+                For iwall = Nwall_to_plot - naligned_NEW + 1 To Nwall_to_plot
+                    walls_to_plot(iwall) = aligned(iwall - (Nwall_to_plot - naligned_NEW))
+                Next iwall
             End If
 
         Catch ex As Exception

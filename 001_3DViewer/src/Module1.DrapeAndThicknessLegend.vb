@@ -427,32 +427,32 @@ Partial Module Module1
     ''' 0 or less get 0.
     ''' </summary>
     Sub GetModelSlabMeshGroupThicknesses()
-        Dim a As Single = 0
+        Dim thickness As Single = 0
         Dim found As Integer = 0
         tdif_UDL = New List(Of Single)
         For inx As Integer = 1 To NSlabMeshGroup
             found = 0
-            a = SlabMeshGroups(inx).thickness
-            Dim j As Integer = 1
-            Dim k As Boolean = False
-            isRibbedSlab(inx, j, k)
+            thickness = SlabMeshGroups(inx).thickness
+            Dim structureType As Integer = 1
+            Dim ribbed As Boolean = False
+            isRibbedSlab(inx, structureType, ribbed)
 
             ' 1111 is the value ColoringDGW shows as "Ribbed". A real thickness of 1111 would
             ' share its entry.
-            If k Then a = 1111    ' To identify the ribbed beam
+            If ribbed Then thickness = 1111    ' To identify the ribbed beam
 
-            If a > 0 Or a = 1111 Then
+            If thickness > 0 Or thickness = 1111 Then
                 For n As Integer = 1 To tdif_UDL.Count
                     ' This is an exact Single comparison, so thicknesses must match exactly to
                     ' share a colour.
-                    If tdif_UDL(n - 1) = a Then
+                    If tdif_UDL(n - 1) = thickness Then
                         SlabMeshGroups(inx).temValue = n
                         found = 1
                         Exit For
                     End If
                 Next
                 If found = 0 Then
-                    tdif_UDL.Add(a)
+                    tdif_UDL.Add(thickness)
                     ' temValue equals the legend row index i used in ColoringDGW, so a slab group
                     ' and its legend row pick the same palette colour.
                     SlabMeshGroups(inx).temValue = tdif_UDL.Count
@@ -465,11 +465,11 @@ Partial Module Module1
     End Sub
 
     ''' <summary>
-    ''' Rebuilds the legend grid with a header for isType and an empty swatch column. isType must
+    ''' Rebuilds the legend grid with a header for legendType and an empty swatch column. legendType must
     ''' hit one of the listed cases (0 to 15, 18 to 20), because the code after the Select reads
     ''' Columns(1).
     ''' </summary>
-    Sub DataGridViewSetup_ColoringTitle(ByVal isType As Integer)
+    Sub DataGridViewSetup_ColoringTitle(ByVal legendType As Integer)
 
         With Form_EyeShot3D.DataGridView1
             .Rows.Clear()
@@ -485,7 +485,7 @@ Partial Module Module1
             ' capacity.
             Select Case DCODE
                 Case DesignCode.AS3600
-                    Select Case isType
+                    Select Case legendType
                         Case 0
                             .Columns.Add("Col01", "Slab t (m)")
                         Case 1
@@ -528,7 +528,7 @@ Partial Module Module1
                     .Columns.Add("Col02", "")
 
                 Case Else
-                    Select Case isType
+                    Select Case legendType
                         Case 0
                             .Columns.Add("Col01", "Slab t")
                         Case 1
@@ -574,9 +574,9 @@ Partial Module Module1
             .Columns(0).ReadOnly = True
             .Columns(0).Resizable = DataGridViewTriState.False
             .Columns(0).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
-            Dim whitefont As New System.Drawing.Font(Form_EyeShot3D.DataGridView1.DefaultCellStyle.Font.FontFamily, 12, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Pixel)
-            .Columns(0).DefaultCellStyle.Font = New System.Drawing.Font(whitefont, FontStyle.Regular)
-            whitefont.Dispose()
+            Dim boldFont As New System.Drawing.Font(Form_EyeShot3D.DataGridView1.DefaultCellStyle.Font.FontFamily, 12, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Pixel)
+            .Columns(0).DefaultCellStyle.Font = New System.Drawing.Font(boldFont, FontStyle.Regular)
+            boldFont.Dispose()
 
             .Columns(0).DefaultCellStyle.BackColor = System.Drawing.Color.Cornsilk
             ' Programmatic lets ColoringDGW call Sort while header clicks do not sort.
@@ -587,25 +587,25 @@ Partial Module Module1
             .Columns(1).SortMode = DataGridViewColumnSortMode.NotSortable
             .Columns(1).Width = 30
 
-            Dim IsSize As New Size
+            Dim gridSize As New Size
             ' The width matches the two columns exactly because scroll bars are off.
-            IsSize.Width = .Columns(0).Width + .Columns(1).Width
-            .Size = IsSize
+            gridSize.Width = .Columns(0).Width + .Columns(1).Width
+            .Size = gridSize
 
             ' A close button left from an earlier setup (closed by unticking, not by the button)
             ' goes, so only one sits on the grid.
             For Each oldButton As Button In .Controls.OfType(Of Button)().ToArray()
                 oldButton.Dispose()
             Next
-            Dim b1 = New System.Windows.Forms.Button()
+            Dim closeButton = New System.Windows.Forms.Button()
             ' The close button sits on the swatch column header and matches its 30 px width.
-            b1.Location = New System.Drawing.Point(.Columns(0).Width, 0)
-            b1.Text = "X"
-            b1.Width = 30
-            Form_EyeShot3D.DataGridView1.Controls.Add(b1)
+            closeButton.Location = New System.Drawing.Point(.Columns(0).Width, 0)
+            closeButton.Text = "X"
+            closeButton.Width = 30
+            Form_EyeShot3D.DataGridView1.Controls.Add(closeButton)
 
             ' Add an event handler to the button.
-            AddHandler b1.Click, AddressOf close_DGV2
+            AddHandler closeButton.Click, AddressOf close_DGV2
 
         End With
     End Sub
@@ -669,11 +669,7 @@ Partial Module Module1
                 ' colorCode values are held in BGR order. FromArgb(Integer) reads them as RGB with
                 ' a zero alpha, so red and blue are swapped back here, and the three-argument
                 ' FromArgb makes the colour opaque.
-                Dim rr As Byte = rgb_C.B
-                Dim ll As Byte = rgb_C.G
-                Dim mm As Byte = rgb_C.R
-
-                row1.Cells(1).Style.BackColor = System.Drawing.Color.FromArgb(rr, ll, mm)
+                row1.Cells(1).Style.BackColor = System.Drawing.Color.FromArgb(rgb_C.B, rgb_C.G, rgb_C.R)
                 .Rows.Add(row1)
             Next
 
