@@ -19,7 +19,7 @@ Partial Module Module1
         Dim Ncp As Integer, p As Integer, Nbar As Integer
         Dim Nspan As Integer, Nbarperspan As Integer
         Dim Xb(,) As Single
-        Dim z1 As Single, z2 As Single, z3 As Single, z4 As Single
+        Dim z1 As Single, drapeLength As Single, nDrapePoints As Single, z4 As Single
         Dim Xbs(,) As Single, istart As Integer, iend As Integer
 
 
@@ -66,7 +66,7 @@ Partial Module Module1
             D0(1, 14) = TENDONS(k4).isFirstSpanSpecial
             D0(Ncp, 14) = TENDONS(k4).isLastSpanSpecial
 
-            Dim egde As Single, egde1 As Single
+            Dim edge As Single, edge1 As Single
             d = 0
 
             'every 100 mm
@@ -77,15 +77,15 @@ Partial Module Module1
                     (D0(1, 5) = 2 And D0(3, 5) = 5) Or
                     (D0(1, 5) = 3 And (D0(3, 5) = 1 And D0(2, 14) <> 4)) Then
 
-                    egde = D0(1, 4)
-                    egde1 = D0(3, 4)
+                    edge = D0(1, 4)
+                    edge1 = D0(3, 4)
                     z1 = D0(2, 4)
-                    z2 = D0(3, 1) - D0(1, 1)
+                    drapeLength = D0(3, 1) - D0(1, 1)
 
-                    ' With i = 10, z3 = 21 rows are taken from Xb.
-                    z3 = 2 * (i - 1) + 3
-                    ReDim Xb(z3, 3)
-                    plotdrape(2, egde, egde1, z1, z2, i, D0(2, 1) - D0(1, 1), D0(2, 4), Xb)
+                    ' With i = 10, nDrapePoints = 21 rows are taken from Xb.
+                    nDrapePoints = 2 * (i - 1) + 3
+                    ReDim Xb(nDrapePoints, 3)
+                    plotdrape(2, edge, edge1, z1, drapeLength, i, D0(2, 1) - D0(1, 1), D0(2, 4), Xb)
                     d = d + 1
                     ' The X values in Xb are offsets from the segment's first control point.
                     ' Adding that point's X puts them in member coordinates.
@@ -93,7 +93,7 @@ Partial Module Module1
                         Xb(i0, 1) = D0(1, 1) + Xb(i0, 1)
                         Xb(i0, 2) = Xb(i0, 2)
                     Next
-                    For i0 = 1 To z3
+                    For i0 = 1 To nDrapePoints
                         ' tend_detP is written from row 1 upward without being resized here, so
                         ' the caller must supply enough rows for every point gathered before the
                         ' duplicate removal.
@@ -108,21 +108,21 @@ Partial Module Module1
                     (D0(Ncp, 5) = 2 And D0(Ncp - 2, 5) = 5) Or
                     (D0(Ncp, 5) = 3 And (D0(Ncp - 2, 5) = 1 And D0(Ncp - 2, 14) <> 4)) Then
 
-                    egde = D0((Ncp - 2), 4)
-                    egde1 = D0(Ncp, 4)
+                    edge = D0((Ncp - 2), 4)
+                    edge1 = D0(Ncp, 4)
                     z1 = D0((Ncp - 1), 4)
-                    z2 = D0(Ncp, 1) - D0((Ncp - 2), 1)
+                    drapeLength = D0(Ncp, 1) - D0((Ncp - 2), 1)
 
-                    z3 = 2 * (i - 1) + 3
+                    nDrapePoints = 2 * (i - 1) + 3
                     z4 = D0((Ncp - 1), 1) - D0((Ncp - 2), 1)
-                    plotdrape(3, egde, egde1, z1, z2, i, z4, D0((Ncp - 1), 4), Xb)
+                    plotdrape(3, edge, edge1, z1, drapeLength, i, z4, D0((Ncp - 1), 4), Xb)
                     d = d + 1
                     For i0 = 1 To UBound(Xb, 1)
                         Xb(i0, 1) = D0((Ncp - 2), 1) + Xb(i0, 1)
                         Xb(i0, 2) = Xb(i0, 2)
                     Next
 
-                    For i0 = 1 To z3
+                    For i0 = 1 To nDrapePoints
                         Ntend_detP += 1
                         For i2 = 1 To 3
                             tend_detP(Ntend_detP, i2) = Xb(i0, i2)
@@ -136,22 +136,22 @@ Partial Module Module1
 
 
                     If D0(Ncp, 14) = 0 Then
-                        egde = D0(Ncp - 1, 4)
-                        egde1 = D0(Ncp, 4)
+                        edge = D0(Ncp - 1, 4)
+                        edge1 = D0(Ncp, 4)
                         z1 = 0
-                        ' The half-drape is the half of a symmetric drape z2 (twice the segment)
+                        ' The half-drape is the half of a symmetric drape drapeLength (twice the segment)
                         ' long, so its low point falls on the last control point.
-                        z2 = (D0(Ncp, 1) - D0(Ncp - 1, 1)) * 2
-                        z3 = i - 1 + 2
-                        ReDim Xb(z3, 3)
-                        plotdrape(4, egde, z1, egde1, z2, i, D0(Ncp, 1) - D0(Ncp - 1, 1), D0(Ncp, 4), Xb)
+                        drapeLength = (D0(Ncp, 1) - D0(Ncp - 1, 1)) * 2
+                        nDrapePoints = i - 1 + 2
+                        ReDim Xb(nDrapePoints, 3)
+                        plotdrape(4, edge, z1, edge1, drapeLength, i, D0(Ncp, 1) - D0(Ncp - 1, 1), D0(Ncp, 4), Xb)
                         d = d + 1
                         For i0 = 1 To UBound(Xb, 1)
                             Xb(i0, 1) = D0(Ncp - 1, 1) + Xb(i0, 1)
                             Xb(i0, 2) = Xb(i0, 2)
                         Next
 
-                        For i0 = 1 To z3
+                        For i0 = 1 To nDrapePoints
                             Ntend_detP = Ntend_detP + 1
                             For i2 = 1 To 3
                                 tend_detP(Ntend_detP, i2) = Xb(i0, i2)
@@ -166,23 +166,23 @@ Partial Module Module1
                     ' Start half-drape at the first support. It is drawn only when the first span
                     ' is not flagged special.
                     If D0(1, 14) = 0 Then
-                        egde = D0(2, 4)
-                        egde1 = D0(1, 4)
+                        edge = D0(2, 4)
+                        edge1 = D0(1, 4)
                         z1 = 0
                         ' As at the last support: a drape twice the segment long, its low point on
                         ' the first control point. The segment length goes in as xmin, so the xmin
                         ' plotdrape returns is not written back over the first point's X.
-                        z2 = (D0(2, 1) - D0(1, 1)) * 2
-                        z3 = i - 1 + 2
-                        ReDim Xb(z3, 3)
-                        plotdrape(5, z1, egde, egde1, z2, i, D0(2, 1) - D0(1, 1), D0(1, 4), Xb)
+                        drapeLength = (D0(2, 1) - D0(1, 1)) * 2
+                        nDrapePoints = i - 1 + 2
+                        ReDim Xb(nDrapePoints, 3)
+                        plotdrape(5, z1, edge, edge1, drapeLength, i, D0(2, 1) - D0(1, 1), D0(1, 4), Xb)
                         d = d + 1
                         For i0 = 1 To UBound(Xb, 1)
                             Xb(i0, 1) = D0(1, 1) + Xb(i0, 1)
                             Xb(i0, 2) = Xb(i0, 2)
                         Next
 
-                        For i0 = 1 To z3
+                        For i0 = 1 To nDrapePoints
                             Ntend_detP = Ntend_detP + 1
                             For i2 = 1 To 3
                                 tend_detP(Ntend_detP, i2) = Xb(i0, i2)
@@ -192,20 +192,20 @@ Partial Module Module1
                 End If
                 If (D0(1, 5) = 2 And D0(3, 5) = 2) Then
 
-                    egde = D0(1, 4)
-                    egde1 = D0(3, 4)
+                    edge = D0(1, 4)
+                    edge1 = D0(3, 4)
                     z1 = D0(2, 4)
-                    z2 = D0(3, 1) - D0(1, 1)
+                    drapeLength = D0(3, 1) - D0(1, 1)
 
-                    z3 = 2 * (i - 1) + 3
-                    ReDim Xb(z3, 3)
-                    plotdrape(6, egde, egde1, z1, z2, i, D0(2, 1) - D0(1, 1), D0(2, 4), Xb)
+                    nDrapePoints = 2 * (i - 1) + 3
+                    ReDim Xb(nDrapePoints, 3)
+                    plotdrape(6, edge, edge1, z1, drapeLength, i, D0(2, 1) - D0(1, 1), D0(2, 4), Xb)
                     d = d + 1
                     For i0 = 1 To UBound(Xb, 1)
                         Xb(i0, 1) = D0(1, 1) + Xb(i0, 1)
                         Xb(i0, 2) = Xb(i0, 2)
                     Next
-                    For i0 = 1 To z3
+                    For i0 = 1 To nDrapePoints
                         Ntend_detP += 1
                         For i2 = 1 To 3
                             tend_detP(Ntend_detP, i2) = Xb(i0, i2)
@@ -224,15 +224,15 @@ Partial Module Module1
                                 ' starts only where i1 has support info 1, 2 or 5 and the next
                                 ' point has support info 4.
                                 If (D0(i1, 5) = 1 Or D0(i1, 5) = 2 Or D0(i1, 5) = 5) And D0(i1 + 1, 5) = 4 Then
-                                    egde = D0(i1, 4)
-                                    egde1 = D0(i1 + 2, 4)
+                                    edge = D0(i1, 4)
+                                    edge1 = D0(i1 + 2, 4)
                                     z1 = D0(i1 + 1, 4)
-                                    z2 = D0(i1 + 2, 1) - D0(i1, 1)
+                                    drapeLength = D0(i1 + 2, 1) - D0(i1, 1)
                                     ' i4 stays 0 when no drape is placed here, so the copy loop
                                     ' below then writes nothing.
                                     i4 = 2 * (i - 1) + 3
                                     ReDim Xb(i4, 3)
-                                    plotdrape(1, egde, egde1, z1, z2, i, D0(i1 + 1, 1) - D0(i1, 1), D0(i1 + 1, 4), Xb)
+                                    plotdrape(1, edge, edge1, z1, drapeLength, i, D0(i1 + 1, 1) - D0(i1, 1), D0(i1 + 1, 4), Xb)
                                     d = d + 1
                                     For i0 = 1 To UBound(Xb, 1)
                                         Xb(i0, 1) = D0(i1, 1) + Xb(i0, 1)
