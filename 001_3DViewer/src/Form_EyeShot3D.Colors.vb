@@ -21,7 +21,7 @@ Partial Friend Class Form_EyeShot3D
         imessage_error = "update color"
         ' The third byte filled by ConvertColorToRGB is always passed as the blue component of
         ' Color.FromArgb(alpha, red, green, blue).
-        Dim a, R, G As Byte
+        Dim B, R, G As Byte
         Try
             ' Each block below has the same order: set the base colour, then the alpha for the
             ' floor range, then any special overrides, and the search highlight last. The last
@@ -43,11 +43,11 @@ Partial Friend Class Form_EyeShot3D
                                 ' The void and ribbed descriptions override the chosen mesh
                                 ' colour, even when CheckBox13 asks for per-group colours.
                                 If b_slabmeshgroup(i).Description = "void" Then
-                                    ConvertColorToRGB(slab_void_color, R, G, a)
+                                    ConvertColorToRGB(slab_void_color, R, G, B)
                                 ElseIf b_slabmeshgroup(i).Description = "ribbed" Then
-                                    ConvertColorToRGB(ribbed_slab_color, R, G, a)
+                                    ConvertColorToRGB(ribbed_slab_color, R, G, B)
                                 Else
-                                    ConvertColorToRGB(meshcolor, R, G, a)
+                                    ConvertColorToRGB(meshcolor, R, G, B)
                                 End If
 
                                 ' Combo2 is the inclusive lower floor and Combo3 the inclusive
@@ -57,12 +57,12 @@ Partial Friend Class Form_EyeShot3D
                                 ' as in range.
                                 If b_slabmeshgroup(i).levelIndex >= Combo2.SelectedIndex And _
                                   b_slabmeshgroup(i).levelIndex <= Combo3.SelectedIndex Then
-                                    b_slabmeshgroup(i).Entities(k).Color = Color.FromArgb(slab_transparent, R, G, a)
+                                    b_slabmeshgroup(i).Entities(k).Color = Color.FromArgb(slab_transparent, R, G, B)
                                     ' GroupIndex 888 entities turn opaque black only inside the
                                     ' floor range. Outside it they keep the faded slab colour.
                                     If b_slabmeshgroup(i).Entities(k).GroupIndex = 888 Then b_slabmeshgroup(i).Entities(k).Color = Color.Black
                                 Else
-                                    b_slabmeshgroup(i).Entities(k).Color = Color.FromArgb(building_transparent, R, G, a)
+                                    b_slabmeshgroup(i).Entities(k).Color = Color.FromArgb(building_transparent, R, G, B)
                                 End If
 
                                 ' A search hit needs a match on all three values: the element
@@ -86,13 +86,13 @@ Partial Friend Class Form_EyeShot3D
                             If Not IsNothing(b_geometrylinegroups(i)) Then
                                 For k As Integer = 0 To b_geometrylinegroups(i).Entities.Count - 1
                                     b_geometrylinegroups(i).Entities(k).ColorMethod = colorMethodType.byEntity
-                                    ConvertColorToRGB(slab_color, R, G, a)
+                                    ConvertColorToRGB(slab_color, R, G, B)
 
                                     If b_geometrylinegroups(i).levelIndex >= Combo2.SelectedIndex And _
                                        b_geometrylinegroups(i).levelIndex <= Combo3.SelectedIndex Then
-                                        b_geometrylinegroups(i).Entities(k).Color = Color.FromArgb(slab_transparent, R, G, a)
+                                        b_geometrylinegroups(i).Entities(k).Color = Color.FromArgb(slab_transparent, R, G, B)
                                     Else
-                                        b_geometrylinegroups(i).Entities(k).Color = Color.FromArgb(building_transparent, R, G, a)
+                                        b_geometrylinegroups(i).Entities(k).Color = Color.FromArgb(building_transparent, R, G, B)
                                     End If
 
                                     ' Replaces the alpha set above, so a found group is drawn
@@ -111,17 +111,17 @@ Partial Friend Class Form_EyeShot3D
                             For k As Integer = 0 To b_slab(i).Entities.Count - 1
                                 b_slab(i).Entities(k).ColorMethod = colorMethodType.byEntity
                                 If b_slab(i).Description = "ribbed" Then
-                                    ConvertColorToRGB(ribbed_slab_color, R, G, a)
+                                    ConvertColorToRGB(ribbed_slab_color, R, G, B)
                                 Else
-                                    ConvertColorToRGB(slab_color, R, G, a)
+                                    ConvertColorToRGB(slab_color, R, G, B)
                                 End If
 
                                 If b_slab(i).levelIndex >= Combo2.SelectedIndex And _
                                   b_slab(i).levelIndex <= Combo3.SelectedIndex Then
-                                    b_slab(i).Entities(k).Color = Color.FromArgb(slab_transparent, R, G, a)
+                                    b_slab(i).Entities(k).Color = Color.FromArgb(slab_transparent, R, G, B)
                                     If b_slab(i).Entities(k).GroupIndex = 888 Then b_slab(i).Entities(k).Color = Color.Black
                                 Else
-                                    b_slab(i).Entities(k).Color = Color.FromArgb(building_transparent, R, G, a)
+                                    b_slab(i).Entities(k).Color = Color.FromArgb(building_transparent, R, G, B)
                                 End If
 
                                 If i = General.iFindEyeShotNumber And General.iFindEyeshot = True And General.iFindtypeEyeshot = 0 Then
@@ -138,13 +138,13 @@ Partial Friend Class Form_EyeShot3D
                     If Not IsNothing(b_beam(i)) Then
                         For k As Integer = 0 To b_beam(i).Entities.Count - 1
                             b_beam(i).Entities(k).ColorMethod = colorMethodType.byEntity
-                            ConvertColorToRGB(beam_color, R, G, a)
+                            ConvertColorToRGB(beam_color, R, G, B)
 
                             If b_beam(i).levelIndex >= Combo2.SelectedIndex And _
                                 b_beam(i).levelIndex <= Combo3.SelectedIndex Then
-                                b_beam(i).Entities(k).Color = Color.FromArgb(beam_transparent, R, G, a)
+                                b_beam(i).Entities(k).Color = Color.FromArgb(beam_transparent, R, G, B)
                             Else
-                                b_beam(i).Entities(k).Color = Color.FromArgb(building_transparent, R, G, a)
+                                b_beam(i).Entities(k).Color = Color.FromArgb(building_transparent, R, G, B)
                             End If
 
                             If i = General.iFindEyeShotNumber And General.iFindEyeshot = True And General.iFindtypeEyeshot = 1 Then
@@ -163,16 +163,16 @@ Partial Friend Class Form_EyeShot3D
                             ' GroupIndex 999 marks the wall entities drawn in wall_void_color.
                             ' All others use wall_color.
                             If b_wall(i).Entities(k).GroupIndex = 999 Then  ' iba v pripade murov
-                                ConvertColorToRGB(wall_void_color, R, G, a)
+                                ConvertColorToRGB(wall_void_color, R, G, B)
                             Else
-                                ConvertColorToRGB(wall_color, R, G, a)
+                                ConvertColorToRGB(wall_color, R, G, B)
                             End If
 
                             If b_wall(i).levelIndex >= Combo2.SelectedIndex And _
                               b_wall(i).levelIndex <= Combo3.SelectedIndex Then
-                                b_wall(i).Entities(k).Color = Color.FromArgb(wall_transparent, R, G, a)
+                                b_wall(i).Entities(k).Color = Color.FromArgb(wall_transparent, R, G, B)
                             Else
-                                b_wall(i).Entities(k).Color = Color.FromArgb(building_transparent, R, G, a)
+                                b_wall(i).Entities(k).Color = Color.FromArgb(building_transparent, R, G, B)
                             End If
 
                             '==================================
@@ -182,7 +182,7 @@ Partial Friend Class Form_EyeShot3D
                                 ' Set to 1 once wall i is found in any core. The search depends
                                 ' only on i, so it gives the same result for every entity k of
                                 ' the wall.
-                                Dim index3 As Integer = 0
+                                Dim wall_in_core As Integer = 0
                                 ' Cores are numbered from 1 to nSWC. Their wall group lists are
                                 ' zero-based, which is why j - 1 is used below.
                                 For ii As Integer = 1 To General.nSWC
@@ -190,20 +190,20 @@ Partial Friend Class Form_EyeShot3D
                                         ' i is the wall's index in b_wall. The core's WallList
                                         ' must hold that same index for the match to work.
                                         If General.Wallgroups(General.SWC(ii).wallgrouplist(j - 1)).WallList.Contains(i) Then
-                                            index3 = 1
+                                            wall_in_core = 1
                                             Exit For
                                         End If
                                     Next j
                                     ' Stops at the first core that holds the wall, because one
                                     ' hit is enough.
-                                    If index3 = 1 Then Exit For
+                                    If wall_in_core = 1 Then Exit For
                                 Next ii
-                                If index3 = 1 Then
+                                If wall_in_core = 1 Then
                                     'ibaze tu nastav ciernu ak je i v jadre (wallindex)
-                                    ConvertColorToRGB(wall_core_color, R, G, a)
+                                    ConvertColorToRGB(wall_core_color, R, G, B)
                                     ' Core walls are forced opaque and ignore the floor range.
                                     ' Only the search highlight below can override them.
-                                    b_wall(i).Entities(k).Color = Color.FromArgb(255, R, G, a)
+                                    b_wall(i).Entities(k).Color = Color.FromArgb(255, R, G, B)
                                 End If
                             End If
 
@@ -223,13 +223,13 @@ Partial Friend Class Form_EyeShot3D
                     If Not IsNothing(b_col(i)) Then
                         For k As Integer = 0 To b_col(i).Entities.Count - 1
                             b_col(i).Entities(k).ColorMethod = colorMethodType.byEntity
-                            ConvertColorToRGB(column_color, R, G, a)
+                            ConvertColorToRGB(column_color, R, G, B)
 
                             If b_col(i).levelIndex >= Combo2.SelectedIndex And _
                               b_col(i).levelIndex <= Combo3.SelectedIndex Then
-                                b_col(i).Entities(k).Color = Color.FromArgb(column_transparent, R, G, a)
+                                b_col(i).Entities(k).Color = Color.FromArgb(column_transparent, R, G, B)
                             Else
-                                b_col(i).Entities(k).Color = Color.FromArgb(building_transparent, R, G, a)
+                                b_col(i).Entities(k).Color = Color.FromArgb(building_transparent, R, G, B)
                             End If
 
                             If i = General.iFindEyeShotNumber And General.iFindEyeshot = True And General.iFindtypeEyeshot = 3 Then
@@ -245,13 +245,13 @@ Partial Friend Class Form_EyeShot3D
                     If Not IsNothing(b_col_inc(i)) Then
                         For k As Integer = 0 To b_col_inc(i).Entities.Count - 1
                             b_col_inc(i).Entities(k).ColorMethod = colorMethodType.byEntity
-                            ConvertColorToRGB(columninclined_color, R, G, a)
+                            ConvertColorToRGB(columninclined_color, R, G, B)
 
                             If b_col_inc(i).levelIndex >= Combo2.SelectedIndex And _
                               b_col_inc(i).levelIndex <= Combo3.SelectedIndex Then
-                                b_col_inc(i).Entities(k).Color = Color.FromArgb(column_transparent, R, G, a)
+                                b_col_inc(i).Entities(k).Color = Color.FromArgb(column_transparent, R, G, B)
                             Else
-                                b_col_inc(i).Entities(k).Color = Color.FromArgb(building_transparent, R, G, a)
+                                b_col_inc(i).Entities(k).Color = Color.FromArgb(building_transparent, R, G, B)
                             End If
 
                             If i = General.iFindEyeShotNumber And General.iFindEyeshot = True And General.iFindtypeEyeshot = 4 Then
@@ -267,13 +267,13 @@ Partial Friend Class Form_EyeShot3D
                     If Not IsNothing(b_pile(i)) Then
                         For k As Integer = 0 To b_pile(i).Entities.Count - 1
                             b_pile(i).Entities(k).ColorMethod = colorMethodType.byEntity
-                            ConvertColorToRGB(column_color, R, G, a)
+                            ConvertColorToRGB(column_color, R, G, B)
 
                             If b_pile(i).levelIndex >= Combo2.SelectedIndex And _
                               b_pile(i).levelIndex <= Combo3.SelectedIndex Then
-                                b_pile(i).Entities(k).Color = Color.FromArgb(column_transparent, R, G, a)
+                                b_pile(i).Entities(k).Color = Color.FromArgb(column_transparent, R, G, B)
                             Else
-                                b_pile(i).Entities(k).Color = Color.FromArgb(building_transparent, R, G, a)
+                                b_pile(i).Entities(k).Color = Color.FromArgb(building_transparent, R, G, B)
                             End If
 
                             If i = General.iFindEyeShotNumber And General.iFindEyeshot = True And General.iFindtypeEyeshot = 5 Then
@@ -293,13 +293,13 @@ Partial Friend Class Form_EyeShot3D
                         For k As Integer = 0 To b_br(i).Entities.Count - 1
                             b_br(i).Entities(k).ColorMethod = colorMethodType.byEntity
                             ' Bracings reuse wall_transparent as their in-range alpha.
-                            ConvertColorToRGB(bracing_color, R, G, a)
+                            ConvertColorToRGB(bracing_color, R, G, B)
 
                             If b_br(i).levelIndex >= Combo2.SelectedIndex And _
                               b_br(i).levelIndex <= Combo3.SelectedIndex Then
-                                b_br(i).Entities(k).Color = Color.FromArgb(wall_transparent, R, G, a)
+                                b_br(i).Entities(k).Color = Color.FromArgb(wall_transparent, R, G, B)
                             Else
-                                b_br(i).Entities(k).Color = Color.FromArgb(building_transparent, R, G, a)
+                                b_br(i).Entities(k).Color = Color.FromArgb(building_transparent, R, G, B)
                             End If
 
                             If i = General.iFindEyeShotNumber And General.iFindEyeshot = True And General.iFindtypeEyeshot = 6 Then
@@ -318,10 +318,10 @@ Partial Friend Class Form_EyeShot3D
                     If Not IsNothing(b_spring(i)) Then
                         For k As Integer = 0 To b_spring(i).Entities.Count - 1
                             b_spring(i).Entities(k).ColorMethod = colorMethodType.byEntity
-                            ConvertColorToRGB(spring_color, R, G, a)
+                            ConvertColorToRGB(spring_color, R, G, B)
 
                             ' Springs ignore the floor range and always use the column alpha.
-                            b_spring(i).Entities(k).Color = Color.FromArgb(column_transparent, R, G, a)
+                            b_spring(i).Entities(k).Color = Color.FromArgb(column_transparent, R, G, B)
 
                             If i = General.iFindEyeShotNumber And General.iFindEyeshot = True And General.iFindtypeEyeshot = 7 Then
                                 b_spring(i).Entities(k).Color = find_color
@@ -339,10 +339,10 @@ Partial Friend Class Form_EyeShot3D
                     If Not IsNothing(b_tendon(i)) Then
                         For k As Integer = 0 To b_tendon(i).Entities.Count - 1
                             b_tendon(i).Entities(k).ColorMethod = colorMethodType.byEntity
-                            ConvertColorToRGB(tendon_color, R, G, a)
+                            ConvertColorToRGB(tendon_color, R, G, B)
 
                             ' Tendons are always opaque, whatever the floor range.
-                            b_tendon(i).Entities(k).Color = Color.FromArgb(255, R, G, a)
+                            b_tendon(i).Entities(k).Color = Color.FromArgb(255, R, G, B)
 
                             If i = General.iFindEyeShotNumber And General.iFindEyeshot = True And General.iFindtypeEyeshot = 8 Then
                                 ' Tendon hits use findtendon_color, not find_color.
@@ -361,10 +361,10 @@ Partial Friend Class Form_EyeShot3D
                     If Not IsNothing(b_supportline(i)) Then
                         For k As Integer = 0 To b_supportline(i).Entities.Count - 1
                             b_supportline(i).Entities(k).ColorMethod = colorMethodType.byEntity
-                            ConvertColorToRGB(supportline_color, R, G, a)
+                            ConvertColorToRGB(supportline_color, R, G, B)
 
                             ' Support lines are always opaque and ignore the floor range.
-                            b_supportline(i).Entities(k).Color = Color.FromArgb(255, R, G, a)
+                            b_supportline(i).Entities(k).Color = Color.FromArgb(255, R, G, B)
 
                             If i = General.iFindEyeShotNumber And General.iFindEyeshot = True And General.iFindtypeEyeshot = 9 Then
                                 b_supportline(i).Entities(k).Color = find_color
@@ -382,11 +382,11 @@ Partial Friend Class Form_EyeShot3D
                     If Not IsNothing(b_PL(i)) Then
                         For k As Integer = 0 To b_PL(i).Entities.Count - 1
                             b_PL(i).Entities(k).ColorMethod = colorMethodType.byEntity
-                            ConvertColorToRGB(PL_color, R, G, a)
+                            ConvertColorToRGB(PL_color, R, G, B)
 
                             ' Point and line loads are opaque and ignore the floor range. Their
                             ' search hits use find_load_color.
-                            b_PL(i).Entities(k).Color = Color.FromArgb(255, R, G, a)
+                            b_PL(i).Entities(k).Color = Color.FromArgb(255, R, G, B)
 
                             If i = General.iFindEyeShotNumber And General.iFindEyeshot = True And General.iFindtypeEyeshot = 10 Then
                                 b_PL(i).Entities(k).Color = find_load_color
@@ -404,9 +404,9 @@ Partial Friend Class Form_EyeShot3D
                     If Not IsNothing(b_LL(i)) Then
                         For k As Integer = 0 To b_LL(i).Entities.Count - 1
                             b_LL(i).Entities(k).ColorMethod = colorMethodType.byEntity
-                            ConvertColorToRGB(LL_color, R, G, a)
+                            ConvertColorToRGB(LL_color, R, G, B)
 
-                            b_LL(i).Entities(k).Color = Color.FromArgb(255, R, G, a)
+                            b_LL(i).Entities(k).Color = Color.FromArgb(255, R, G, B)
 
                             If i = General.iFindEyeShotNumber And General.iFindEyeshot = True And General.iFindtypeEyeshot = 11 Then
                                 b_LL(i).Entities(k).Color = find_load_color
@@ -425,9 +425,9 @@ Partial Friend Class Form_EyeShot3D
                     If Not IsNothing(b_HL(i)) Then
                         For k As Integer = 0 To b_HL(i).Entities.Count - 1
                             b_HL(i).Entities(k).ColorMethod = colorMethodType.byEntity
-                            ConvertColorToRGB(HL_color, R, G, a)
+                            ConvertColorToRGB(HL_color, R, G, B)
 
-                            b_HL(i).Entities(k).Color = Color.FromArgb(255, R, G, a)
+                            b_HL(i).Entities(k).Color = Color.FromArgb(255, R, G, B)
                         Next 'k
                     End If
                 Next  'vsetky 
@@ -441,11 +441,11 @@ Partial Friend Class Form_EyeShot3D
                     If Not IsNothing(b_PP(i)) Then
                         For k As Integer = 0 To b_PP(i).Entities.Count - 1
                             b_PP(i).Entities(k).ColorMethod = colorMethodType.byEntity
-                            ConvertColorToRGB(PP_color, R, G, a)
+                            ConvertColorToRGB(PP_color, R, G, B)
 
                             ' Pressure loads use a fixed alpha of 150 of 255, so they are partly
                             ' see-through at every floor.
-                            b_PP(i).Entities(k).Color = Color.FromArgb(150, R, G, a)
+                            b_PP(i).Entities(k).Color = Color.FromArgb(150, R, G, B)
                         Next 'k
                     End If
                 Next  'vsetky 
@@ -458,9 +458,9 @@ Partial Friend Class Form_EyeShot3D
                     If Not IsNothing(b_AL(i)) Then
                         For k As Integer = 0 To b_AL(i).Entities.Count - 1
                             b_AL(i).Entities(k).ColorMethod = colorMethodType.byEntity
-                            ConvertColorToRGB(PP_color, R, G, a)
+                            ConvertColorToRGB(PP_color, R, G, B)
 
-                            b_AL(i).Entities(k).Color = Color.FromArgb(150, R, G, a)
+                            b_AL(i).Entities(k).Color = Color.FromArgb(150, R, G, B)
                         Next 'k
                     End If
                 Next  'vsetky 
@@ -474,11 +474,11 @@ Partial Friend Class Form_EyeShot3D
                     If Not IsNothing(b_soil(i)) Then
                         For k As Integer = 0 To b_soil(i).Entities.Count - 1
                             b_soil(i).Entities(k).ColorMethod = colorMethodType.byEntity
-                            ConvertColorToRGB(soil_color, R, G, a)
+                            ConvertColorToRGB(soil_color, R, G, B)
 
                             ' The soil keeps its own alpha and does not depend on the floor
                             ' range.
-                            b_soil(i).Entities(k).Color = Color.FromArgb(soil_transparent, R, G, a)
+                            b_soil(i).Entities(k).Color = Color.FromArgb(soil_transparent, R, G, B)
                         Next 'k
                     End If
                 Next  'vsetky 
@@ -494,8 +494,8 @@ Partial Friend Class Form_EyeShot3D
                     If Not IsNothing(b_level_lines(i)) Then
                         For k As Integer = 0 To b_level_lines(i).Entities.Count - 1
                             b_level_lines(i).Entities(k).ColorMethod = colorMethodType.byEntity
-                            ConvertColorToRGB(Color.Black, R, G, a)
-                            b_level_lines(i).Entities(k).Color = Color.FromArgb(255, R, G, a)
+                            ConvertColorToRGB(Color.Black, R, G, B)
+                            b_level_lines(i).Entities(k).Color = Color.FromArgb(255, R, G, B)
                         Next
                     End If
                 Next  'vsetky
@@ -527,9 +527,9 @@ Partial Friend Class Form_EyeShot3D
                     If Not IsNothing(b_slab_deformed_hor(i)) Then
                         For k As Integer = 0 To b_slab_deformed_hor(i).Entities.Count - 1
                             b_slab_deformed_hor(i).Entities(k).ColorMethod = colorMethodType.byEntity
-                            ConvertColorToRGB(slab_color, R, G, a)
+                            ConvertColorToRGB(slab_color, R, G, B)
 
-                            b_slab_deformed_hor(i).Entities(k).Color = Color.FromArgb(255, R, G, a)
+                            b_slab_deformed_hor(i).Entities(k).Color = Color.FromArgb(255, R, G, B)
 
                         Next
                     End If
@@ -539,9 +539,9 @@ Partial Friend Class Form_EyeShot3D
                     If Not IsNothing(b_slab_deformed_triangle(i)) Then
                         For k As Integer = 0 To b_slab_deformed_triangle(i).Entities.Count - 1
                             b_slab_deformed_triangle(i).Entities(k).ColorMethod = colorMethodType.byEntity
-                            ConvertColorToRGB(slab_color, R, G, a)
+                            ConvertColorToRGB(slab_color, R, G, B)
 
-                            b_slab_deformed_triangle(i).Entities(k).Color = Color.FromArgb(255, R, G, a)
+                            b_slab_deformed_triangle(i).Entities(k).Color = Color.FromArgb(255, R, G, B)
 
                         Next
                     End If
@@ -554,9 +554,9 @@ Partial Friend Class Form_EyeShot3D
                     If Not IsNothing(b_wall_deformed(i)) Then
                         For k As Integer = 0 To b_wall_deformed(i).Entities.Count - 1
                             b_wall_deformed(i).Entities(k).ColorMethod = colorMethodType.byEntity
-                            ConvertColorToRGB(wall_color, R, G, a)
+                            ConvertColorToRGB(wall_color, R, G, B)
 
-                            b_wall_deformed(i).Entities(k).Color = Color.FromArgb(255, R, G, a)
+                            b_wall_deformed(i).Entities(k).Color = Color.FromArgb(255, R, G, B)
 
                         Next
                     End If
@@ -569,9 +569,9 @@ Partial Friend Class Form_EyeShot3D
                     If Not IsNothing(b_col_deformed(i)) Then
                         For k As Integer = 0 To b_col_deformed(i).Entities.Count - 1
                             b_col_deformed(i).Entities(k).ColorMethod = colorMethodType.byEntity
-                            ConvertColorToRGB(column_color, R, G, a)
+                            ConvertColorToRGB(column_color, R, G, B)
 
-                            b_col_deformed(i).Entities(k).Color = Color.FromArgb(255, R, G, a)
+                            b_col_deformed(i).Entities(k).Color = Color.FromArgb(255, R, G, B)
 
                         Next
                     End If
@@ -584,9 +584,9 @@ Partial Friend Class Form_EyeShot3D
                     If Not IsNothing(b_col_inc_deformed(i)) Then
                         For k As Integer = 0 To b_col_inc_deformed(i).Entities.Count - 1
                             b_col_inc_deformed(i).Entities(k).ColorMethod = colorMethodType.byEntity
-                            ConvertColorToRGB(column_color, R, G, a)
+                            ConvertColorToRGB(column_color, R, G, B)
 
-                            b_col_inc_deformed(i).Entities(k).Color = Color.FromArgb(255, R, G, a)
+                            b_col_inc_deformed(i).Entities(k).Color = Color.FromArgb(255, R, G, B)
 
                         Next
                     End If
@@ -601,9 +601,9 @@ Partial Friend Class Form_EyeShot3D
                     If Not IsNothing(b_slab_undeformed_wire(i)) Then
                         For k As Integer = 0 To b_slab_undeformed_wire(i).Entities.Count - 1
                             b_slab_undeformed_wire(i).Entities(k).ColorMethod = colorMethodType.byEntity
-                            ConvertColorToRGB(Color.Blue, R, G, a)
+                            ConvertColorToRGB(Color.Blue, R, G, B)
 
-                            b_slab_undeformed_wire(i).Entities(k).Color = Color.FromArgb(255, R, G, a)
+                            b_slab_undeformed_wire(i).Entities(k).Color = Color.FromArgb(255, R, G, B)
 
                         Next
                     End If
@@ -616,9 +616,9 @@ Partial Friend Class Form_EyeShot3D
                     If Not IsNothing(b_wall_undeformed_wire(i)) Then
                         For k As Integer = 0 To b_wall_undeformed_wire(i).Entities.Count - 1
                             b_wall_undeformed_wire(i).Entities(k).ColorMethod = colorMethodType.byEntity
-                            ConvertColorToRGB(Color.Blue, R, G, a)
+                            ConvertColorToRGB(Color.Blue, R, G, B)
 
-                            b_wall_undeformed_wire(i).Entities(k).Color = Color.FromArgb(255, R, G, a)
+                            b_wall_undeformed_wire(i).Entities(k).Color = Color.FromArgb(255, R, G, B)
 
                         Next
                     End If
@@ -631,9 +631,9 @@ Partial Friend Class Form_EyeShot3D
                     If Not IsNothing(b_col_undeformed_wire(i)) Then
                         For k As Integer = 0 To b_col_undeformed_wire(i).Entities.Count - 1
                             b_col_undeformed_wire(i).Entities(k).ColorMethod = colorMethodType.byEntity
-                            ConvertColorToRGB(Color.Blue, R, G, a)
+                            ConvertColorToRGB(Color.Blue, R, G, B)
 
-                            b_col_undeformed_wire(i).Entities(k).Color = Color.FromArgb(255, R, G, a)
+                            b_col_undeformed_wire(i).Entities(k).Color = Color.FromArgb(255, R, G, B)
 
                         Next
                     End If
@@ -653,9 +653,9 @@ Partial Friend Class Form_EyeShot3D
                     If Not IsNothing(b_slab_modeshape(i)) Then
                         For k As Integer = 0 To b_slab_modeshape(i).Entities.Count - 1
                             b_slab_modeshape(i).Entities(k).ColorMethod = colorMethodType.byEntity
-                            ConvertColorToRGB(slab_color, R, G, a)
+                            ConvertColorToRGB(slab_color, R, G, B)
 
-                            b_slab_modeshape(i).Entities(k).Color = Color.FromArgb(255, R, G, a)
+                            b_slab_modeshape(i).Entities(k).Color = Color.FromArgb(255, R, G, B)
 
                         Next
                     End If
@@ -668,9 +668,9 @@ Partial Friend Class Form_EyeShot3D
                     If Not IsNothing(b_wall_modeshape(i)) Then
                         For k As Integer = 0 To b_wall_modeshape(i).Entities.Count - 1
                             b_wall_modeshape(i).Entities(k).ColorMethod = colorMethodType.byEntity
-                            ConvertColorToRGB(wall_color, R, G, a)
+                            ConvertColorToRGB(wall_color, R, G, B)
 
-                            b_wall_modeshape(i).Entities(k).Color = Color.FromArgb(255, R, G, a)
+                            b_wall_modeshape(i).Entities(k).Color = Color.FromArgb(255, R, G, B)
 
                         Next
                     End If
@@ -685,9 +685,9 @@ Partial Friend Class Form_EyeShot3D
                             b_col_modeshape(i).Entities(k).ColorMethod = colorMethodType.byEntity
                             ' Mode-shape columns are black, unlike deformed columns, which use
                             ' column_color.
-                            ConvertColorToRGB(Color.Black, R, G, a)
+                            ConvertColorToRGB(Color.Black, R, G, B)
 
-                            b_col_modeshape(i).Entities(k).Color = Color.FromArgb(255, R, G, a)
+                            b_col_modeshape(i).Entities(k).Color = Color.FromArgb(255, R, G, B)
 
                         Next
                     End If
@@ -702,9 +702,9 @@ Partial Friend Class Form_EyeShot3D
                     ' checked for Nothing.
                     For k As Integer = 0 To b_jointbox_modeshape.Entities.Count - 1
                         b_jointbox_modeshape.Entities(k).ColorMethod = colorMethodType.byEntity
-                        ConvertColorToRGB(Color.White, R, G, a)
+                        ConvertColorToRGB(Color.White, R, G, B)
 
-                        b_jointbox_modeshape.Entities(k).Color = Color.FromArgb(255, R, G, a)
+                        b_jointbox_modeshape.Entities(k).Color = Color.FromArgb(255, R, G, B)
 
                     Next
 

@@ -16,16 +16,16 @@ Partial Class Form_EyeShot3D
         Dim displ_level_values(,) As Single
         Dim reader_mr As System.IO.StreamReader
         Dim i As Integer
-        Dim i_lev As Integer
+        Dim icase As Integer
         Dim j As Integer
         Dim k As Integer
         Dim n As Integer
         Dim elev As Single
         Dim ic As Integer
-        Dim inonpin As Integer
+        Dim ierr As Integer
         Dim distance As Single
         Dim iNode_interval As Integer
-        Dim n_level As Integer
+        Dim node_row As Integer
 
         Dim nnode_check As Integer
 
@@ -54,10 +54,10 @@ Partial Class Form_EyeShot3D
             Next i
 
             '  read node displacements
-            i_lev = iLC_LCOMBINATION_DETAIL_index + 1
+            icase = iLC_LCOMBINATION_DETAIL_index + 1
 
             '  skip to start level
-            For i = 1 To i_lev - 1
+            For i = 1 To icase - 1
                 ' Each load-case block is two header lines followed by one line per node of every
                 ' level, so block 3 starts after 2 × (2 + nnode_check) lines.
                 line_from_displ_string = reader_mr.ReadLine
@@ -91,9 +91,9 @@ Partial Class Form_EyeShot3D
         For imod = 0 To ilevelComboindexCount - 1
             ' NODE_XY holds the mesh just read for this level, so the matching below depends on
             ' this call coming first.
-            FileIO.MeshRead(imod, inonpin)
+            FileIO.MeshRead(imod, ierr)
 
-            If inonpin <> 0 Then
+            If ierr <> 0 Then
                 imessage_error = "Inclined column deflections - Reading Mesh Level: " & imod.ToString
                 ' Leaves earlier levels' results filled in and the rest zero.
                 Exit Sub
@@ -111,14 +111,14 @@ Partial Class Form_EyeShot3D
                             ' Mesh node numbers are local to the level, so the level's first node
                             ' number is added to get the row, e.g. start 101 and node 5 give row
                             ' 105.
-                            n_level = LEVELS(NLEVEL() - COLUMNS_INCLINED(ic).GeneralProperty.LevelINDEX).StartingNodalPointNo + iNode_interval - 1
+                            node_row = LEVELS(NLEVEL() - COLUMNS_INCLINED(ic).GeneralProperty.LevelINDEX).StartingNodalPointNo + iNode_interval - 1
 
                             distance = get_distance_two_points(COLUMNS_INCLINED(ic).x1, COLUMNS_INCLINED(ic).y1, NODE_XY(iNode_interval).X, NODE_XY(iNode_interval).Y)
                             ' The first node within the ZERO tolerance wins.
                             If distance < ZERO Then
-                                inc_col_def_x1(ic) = displ_level_values(n_level, 1)
-                                inc_col_def_y1(ic) = displ_level_values(n_level, 2)
-                                inc_col_def_z1(ic) = displ_level_values(n_level, 3)
+                                inc_col_def_x1(ic) = displ_level_values(node_row, 1)
+                                inc_col_def_y1(ic) = displ_level_values(node_row, 2)
+                                inc_col_def_z1(ic) = displ_level_values(node_row, 3)
                                 Exit For
                             End If
                         Next iNode_interval
@@ -128,13 +128,13 @@ Partial Class Form_EyeShot3D
                     If LEVELS(NLEVEL() - (COLUMNS_INCLINED(ic).GeneralProperty.LevelINDEX - 1)).Elevation = elev Then
 
                         For iNode_interval = 1 To NNODE
-                            n_level = LEVELS(NLEVEL() - (COLUMNS_INCLINED(ic).GeneralProperty.LevelINDEX - 1)).StartingNodalPointNo + iNode_interval - 1
+                            node_row = LEVELS(NLEVEL() - (COLUMNS_INCLINED(ic).GeneralProperty.LevelINDEX - 1)).StartingNodalPointNo + iNode_interval - 1
 
                             distance = get_distance_two_points(COLUMNS_INCLINED(ic).x2, COLUMNS_INCLINED(ic).y2, NODE_XY(iNode_interval).X, NODE_XY(iNode_interval).Y)
                             If distance < ZERO Then
-                                inc_col_def_x2(ic) = displ_level_values(n_level, 1)
-                                inc_col_def_y2(ic) = displ_level_values(n_level, 2)
-                                inc_col_def_z2(ic) = displ_level_values(n_level, 3)
+                                inc_col_def_x2(ic) = displ_level_values(node_row, 1)
+                                inc_col_def_y2(ic) = displ_level_values(node_row, 2)
+                                inc_col_def_z2(ic) = displ_level_values(node_row, 3)
                                 Exit For
                             End If
                         Next iNode_interval

@@ -24,7 +24,7 @@ Partial Friend Class Form_EyeShot3D
         Dim IS_spectral As Boolean = Module1.isSpectral_lcase_lcomb(Me.LCLCombinationCombo.SelectedIndex, Me.LoadCaseDetailCombo.SelectedIndex + 1, False)
         If IS_spectral = True Then
             If (Me.SigmaYYRadioButton.Checked = False) Then
-                Dim response As DialogResult = MessageBox.Show("Only Spectral SigmaY Stresses are available.", "Wall Stresses", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                MessageBox.Show("Only Spectral SigmaY Stresses are available.", "Wall Stresses", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Exit Sub
             End If
         End If
@@ -32,11 +32,9 @@ Partial Friend Class Form_EyeShot3D
         ' When not plotting all walls, the chosen walls are selected and made translucent (alpha
         ' 100 of 255) so the stress meshes can be seen against them.
         If Me.InputCheckBox9.Checked = False Then
-            Dim i_wall_local As Integer
             ' iwalls_to_plot holds 1-based wall indices, the same numbering as IW below.
             For i = 1 To iwalls_to_plot.Count
-                i_wall_local = iwalls_to_plot(i - 1)
-                Dim wall_name = "Wall" + i_wall_local.ToString
+                Dim wall_name = "Wall" + iwalls_to_plot(i - 1).ToString
 
                 If Not Viewport1.Blocks(wall_name) Is Nothing Then
                     Viewport1.Blocks(wall_name).Entities(0).Selected = True
@@ -67,7 +65,7 @@ Partial Friend Class Form_EyeShot3D
         Me.InputTextBox1.Text = ResultShow.MinV
         Me.InputTextBox2.Text = ResultShow.MaxV
 
-        Dim vales_text As New List(Of Single)
+        Dim values_text As New List(Of Single)
         Dim icounter = 0
 
         Me.ProgressBar1.Value = 0
@@ -124,16 +122,13 @@ Partial Friend Class Form_EyeShot3D
                 Dim meshVertices As List(Of PointRGB) = New List(Of PointRGB)(nvertices)
 
                 Dim idxx_node, idxy_node As Integer
-                Dim nx, ny As Integer
                 idxx_node = 0
                 idxy_node = 0
                 ' The grid size is rebuilt from the wall geometry and must match the order and
-                ' count of the stored vertices. For example, length 3.0 and dx_FE_size 0.5 give nx
-                ' = 6 + 2 = 8.
-                nx = Math.Round(General.WALLS(IW).length / General.WALLS(IW).dx_FE_size) + 2
-                ny = Math.Round(General.WALLS(IW).Height(0) / General.WALLS(IW).dy_FE_size) + 2
-                idxx_node = nx
-                idxy_node = ny
+                ' count of the stored vertices. For example, length 3.0 and dx_FE_size 0.5 give
+                ' idxx_node = 6 + 2 = 8.
+                idxx_node = Math.Round(General.WALLS(IW).length / General.WALLS(IW).dx_FE_size) + 2
+                idxy_node = Math.Round(General.WALLS(IW).Height(0) / General.WALLS(IW).dy_FE_size) + 2
                 For i = 1 To nvertices
                     Dim x = General.WALLS(IW).Vertices(i).X
                     Dim y = General.WALLS(IW).Vertices(i).Y
@@ -168,14 +163,14 @@ Partial Friend Class Form_EyeShot3D
                     If userinputMaxMinV = True Then
                         If qq > ResultShow.MaxV Or qq < ResultShow.MinV Then
                             qq = 0
-                            vales_text.Add(qq)
+                            values_text.Add(qq)
                             Dim valuecolor0 = Color.Black
                             meshVertices.Add(New PointRGB(x, y, z, valuecolor0.R, valuecolor0.G, valuecolor0.B))
                             GoTo 888
                         End If
                     End If
 
-                    vales_text.Add(qq)
+                    values_text.Add(qq)
                     ' CTRange(1, 1) is the top bound and CTRange(NCTRange, 1) the bottom bound.
                     ' Values beyond either bound take the end colour, so the colour lookup is only
                     ' asked for values inside the range.
@@ -253,17 +248,17 @@ Partial Friend Class Form_EyeShot3D
                                                   ByVal p_btm As Point3D, ByVal p_top As Point3D, _
                                                  ByVal color1 As Color, ByVal angle As Single, ByVal valuebtm As Single, ByVal valuetop As Single, ByVal unitstring As String)
 
-        Dim column_line As Entities.Line = New Entities.Line(v_btm, v_top)
-        Dim plastichinge_line As Entities.Line = New Entities.Line(p_btm, p_top)
+        Dim value_line As Entities.Line = New Entities.Line(v_btm, v_top)
+        Dim axis_line As Entities.Line = New Entities.Line(p_btm, p_top)
         Dim interPoint As Point3D
         Dim myplane As New Plane(v_btm, v_top, p_btm)
         Dim value_text As LeaderAndText
         interPoint = New Point3D()
-        Dim IS_intersected As Boolean = Entities.CompositeCurve.IntersectionLineLine(column_line, plastichinge_line, myplane, interPoint)
+        Dim IS_intersected As Boolean = Entities.CompositeCurve.IntersectionLineLine(value_line, axis_line, myplane, interPoint)
         If IS_intersected = True Then
             ' A crossing farther from either end than the segment length lies outside the segment
             ' and is treated as no crossing.
-            If (plastichinge_line.Length < Point3D.Distance(p_btm, interPoint) OrElse plastichinge_line.Length < Point3D.Distance(p_top, interPoint)) Then
+            If (axis_line.Length < Point3D.Distance(p_btm, interPoint) OrElse axis_line.Length < Point3D.Distance(p_top, interPoint)) Then
                 IS_intersected = False
             End If
         End If

@@ -233,8 +233,7 @@ Partial Class Form_EyeShot3D
             ' exception falls through, so the progress bar is hidden and the form is enabled
             ' again.
             If Not error_message = "" Then
-                Dim myInt As DialogResult
-                myInt = CType(MsgBox("Error: " & error_message, , "3DView"), DialogResult)
+                MsgBox("Error: " & error_message, , "3DView")
                 Me.Dispose()
                 Me.Close()
 

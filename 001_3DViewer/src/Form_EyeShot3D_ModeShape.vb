@@ -34,7 +34,7 @@ Partial Class Form_EyeShot3D
                     ' The header must match exactly, including the leading space.
                     If line = " SLAB PANEL NODES" Then Exit Do
                     If nOutput.EndOfStream = True Then
-                        Dim Output As DialogResult = MsgBox("No Frequency Analysis Results.", vbCritical + vbOKOnly, "ERROR")
+                        MsgBox("No Frequency Analysis Results.", vbCritical + vbOKOnly, "ERROR")
                         nOutput.Close()
                         Exit Sub
                     End If
@@ -63,7 +63,7 @@ Partial Class Form_EyeShot3D
                     line = nOutput.ReadLine
                     If line = " GEOMETRY LINE GROUPS" Then Exit Do
                     If nOutput.EndOfStream = True Then
-                        Dim Output As DialogResult = MsgBox("No Frequency Analysis Results.", vbCritical + vbOKOnly, "ERROR")
+                        MsgBox("No Frequency Analysis Results.", vbCritical + vbOKOnly, "ERROR")
                         nOutput.Close()
                         Exit Sub
                     End If
@@ -369,7 +369,7 @@ go_next:
                 ' so trailing text on that line is allowed.
                 If Strings.Left(line, 13) = " COLUMN NODES" Then Exit Do
                 If nOutput.EndOfStream = True Then
-                    Dim Output As DialogResult = MsgBox("No Frequency Analysis Results.", vbCritical + vbOKOnly, "ERROR")
+                    MsgBox("No Frequency Analysis Results.", vbCritical + vbOKOnly, "ERROR")
                     nOutput.Close()
                     Exit Sub
                 End If
