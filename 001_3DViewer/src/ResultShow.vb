@@ -433,9 +433,9 @@ Module ResultShow
     ''' </summary>
     Public Sub GetResultData(iType As Int32, lc_Or_lcombine As Int32, index As Int32, ByRef ierr As Int32, Optional LevelNumber As Int32 = 0)
         Dim fname As String = ""
-        Dim lcSTART As Int32 = 0
+        Dim levelNo As Int32 = 0
         ' With LevelNumber left at 0, LEVELS(0) sets both the array size and the starting node.
-        If LevelNumber > 0 Then lcSTART = LevelNumber
+        If LevelNumber > 0 Then levelNo = LevelNumber
         Dim totalNodes = 0
         Dim i As Int32
         For i = 1 To NLEVEL()
@@ -444,7 +444,7 @@ Module ResultShow
         If Not ResultData Is Nothing Then
             Array.Clear(ResultData, 0, ResultData.Length)
         End If
-        ReDim ResultData(LEVELS(lcSTART).NNode)
+        ReDim ResultData(LEVELS(levelNo).NNode)
         ierr = 0
         ' The long-term file holds a single block: one header line, then rows for all nodes. index
         ' and lc_Or_lcombine do not apply to it.
@@ -459,10 +459,10 @@ Module ResultShow
             End If
             Using sr As StreamReader = New StreamReader(fname)
                 Dim line = sr.ReadLine()
-                For j = 1 To LEVELS(lcSTART).StartingNodalPointNo - 1
+                For j = 1 To LEVELS(levelNo).StartingNodalPointNo - 1
                     line = sr.ReadLine()
                 Next
-                For j = 1 To LEVELS(lcSTART).NNode
+                For j = 1 To LEVELS(levelNo).NNode
                     line = LTrim(sr.ReadLine())
                     Dim delimiters() As Char = {","}
                     Dim words() As String = line.Split(delimiters)
@@ -513,10 +513,10 @@ Module ResultShow
                 ' A block lists all nodes of every level in one run, so StartingNodalPointNo - 1
                 ' rows are skipped to reach this level's first node. A level starting at node 151
                 ' skips 150 rows.
-                For j = 1 To LEVELS(lcSTART).StartingNodalPointNo - 1
+                For j = 1 To LEVELS(levelNo).StartingNodalPointNo - 1
                     sr.ReadLine()
                 Next
-                For j = 1 To LEVELS(lcSTART).NNode
+                For j = 1 To LEVELS(levelNo).NNode
                     Dim line = LTrim(sr.ReadLine())
                     Dim delimiters() As Char = {","}
                     Dim words() As String = line.Split(delimiters)
@@ -560,10 +560,10 @@ Module ResultShow
                 Next
                 line = LTrim(sr.ReadLine())
                 line = LTrim(sr.ReadLine())
-                For j = 1 To LEVELS(lcSTART).StartingNodalPointNo - 1
+                For j = 1 To LEVELS(levelNo).StartingNodalPointNo - 1
                     sr.ReadLine()
                 Next
-                For j = 1 To LEVELS(lcSTART).NNode
+                For j = 1 To LEVELS(levelNo).NNode
                     line = LTrim(sr.ReadLine())
                     Dim delimiters() As Char = {","}
                     Dim words() As String = line.Split(delimiters)
@@ -603,10 +603,10 @@ Module ResultShow
                 Next
                 line = LTrim(sr.ReadLine())
                 line = LTrim(sr.ReadLine())
-                For j = 1 To LEVELS(lcSTART).StartingNodalPointNo - 1
+                For j = 1 To LEVELS(levelNo).StartingNodalPointNo - 1
                     sr.ReadLine()
                 Next
-                For j = 1 To LEVELS(lcSTART).NNode
+                For j = 1 To LEVELS(levelNo).NNode
                     line = LTrim(sr.ReadLine())
                     Dim delimiters() As Char = {","}
                     Dim words() As String = line.Split(delimiters)
@@ -651,10 +651,10 @@ Module ResultShow
                 Next
                 line = LTrim(sr.ReadLine())
                 line = LTrim(sr.ReadLine())
-                For j = 1 To LEVELS(lcSTART).StartingNodalPointNo - 1
+                For j = 1 To LEVELS(levelNo).StartingNodalPointNo - 1
                     sr.ReadLine()
                 Next
-                For j = 1 To LEVELS(lcSTART).NNode
+                For j = 1 To LEVELS(levelNo).NNode
                     line = LTrim(sr.ReadLine())
                     Dim delimiters() As Char = {","}
                     Dim words() As String = line.Split(delimiters)
@@ -693,10 +693,10 @@ Module ResultShow
                 line = LTrim(sr.ReadLine()) 'wy
                 line = LTrim(sr.ReadLine()) 'wx
                 line = LTrim(sr.ReadLine()) 'Th
-                For i = 1 To LEVELS(lcSTART).StartingNodalPointNo - 1
+                For i = 1 To LEVELS(levelNo).StartingNodalPointNo - 1
                     sr.ReadLine()
                 Next
-                For i = 1 To LEVELS(lcSTART).NNode
+                For i = 1 To LEVELS(levelNo).NNode
                     line = LTrim(sr.ReadLine())
                     Dim delimiters() As Char = {","}
                     Dim words() As String = line.Split(delimiters)
@@ -790,10 +790,10 @@ Module ResultShow
             Using sr As StreamReader = New StreamReader(fname)
                 ' The level combo lists the top level first, so index 0 is level NLEVEL(). Rows
                 ' before that level's first node are skipped; this file has no header line.
-                Dim lc As Int32 = NLEVEL() - LevelComboINDEX.SelectedIndex
-                Dim startNodeNo As Int32 = LEVELS(lc).StartingNodalPointNo
+                Dim levelNo As Int32 = NLEVEL() - LevelComboINDEX.SelectedIndex
+                Dim startNodeNo As Int32 = LEVELS(levelNo).StartingNodalPointNo
                 For i = 1 To startNodeNo - 1
-                    Dim line = (LTrim(sr.ReadLine()))
+                    sr.ReadLine()
                 Next
                 For n = 1 To NNODE
                     Dim line = (LTrim(sr.ReadLine()))
@@ -930,13 +930,13 @@ Module ResultShow
             Dim ierr As Int32 = 0
             ReadResultData_AllCases(iResult, ierr)
         End If
-        ' SetMem = 0 selects the maximum fields in ReadResultData_Envelope.
-        Dim SetMem As Int32 = 0
+        ' topbtm = 0 selects the maximum fields in ReadResultData_Envelope.
+        Dim topbtm As Int32 = 0
         If iResult = ResultType.EnvelopeMx OrElse iResult = ResultType.EnvelopeMy OrElse iResult = ResultType.Reoxx OrElse iResult = ResultType.Reoyy Then
             Dim ierr As Int32 = 0
             For i = 1 To NLEVEL()
                 ' Each call reads all levels from the start of the file.
-                ReadResultData_Envelope(iResult, ierr, SetMem)
+                ReadResultData_Envelope(iResult, ierr, topbtm)
                 If ierr <> 0 Then
                 End If
             Next
@@ -1166,7 +1166,6 @@ Module ResultShow
     ''' </summary>
     Public Sub getColorRange(ByVal lowValue As Single, ByVal highValue As Single)
         SetColorBound(highValue, lowValue)
-        Dim lowestValue As Single = lowValue
         ' With highValue = 10, lowValue = -9 and 20 bands the step is 1, giving 10, 9 … -8 and
         ' then -9. Equal bounds give a step of 0, so every bound has the same value.
         Dim interval As Single = (highValue - lowValue) / (NCTRange - 1)
@@ -1206,21 +1205,20 @@ Module ResultShow
             Using sr As StreamReader = New StreamReader(strPath)
                 Dim aline As String = ""
                 For storey = 1 To NLEVEL()
-                    Dim itopbottom As Int32 = 0
+                    Dim meshError As Int32 = 0
                     ' oxst reads the mesh for level NLEVEL() - storey. ox_3d and fb_3d read one
                     ' index lower and stop when storey reaches NLEVEL(), so that storey gets no
                     ' mesh for them.
-                    If programType = myProgramType.oxst Then FileIO.MeshRead(NLEVEL() - storey, itopbottom)
+                    If programType = myProgramType.oxst Then FileIO.MeshRead(NLEVEL() - storey, meshError)
                     If programType = myProgramType.ox_3d Or programType = myProgramType.fb_3d Then
                         If storey = NLEVEL() Then Exit For
-                        FileIO.MeshRead(NLEVEL() - storey - 1, itopbottom)
+                        FileIO.MeshRead(NLEVEL() - storey - 1, meshError)
                     End If
-                    Dim NNODE As Int32 = LEVELS(storey).NNode
                     Dim mesh1 As New Mesh
                     mesh1.NormalAveragingMode = Mesh.normalAveragingType.Averaged
                     mesh1.LayerIndex = SurfaceLayer
                     mesh1.EntityData = LEVELS(storey).Elevation
-                    Dim myPointRGBList1 As New List(Of PointRGB)(NNODE)
+                    Dim myPointRGBList1 As New List(Of PointRGB)(LEVELS(storey).NNode)
                     aline = ""
                     ' Advances to the "Level n: ..." header for this storey. The header is split
                     ' at ':' and then on whitespace, so "Level 3: Roof" yields 3. Reaching the end
@@ -1441,8 +1439,8 @@ Module ResultShow
                     If i = BuildingModelSettings.LoadCaseSelfWeight Then autoNamao = " (Auto Self Weight)"
                     Dim lc_2, lc_3 As Int32
                     Dim LoadCode_For_SpectralAnalysis As Int32
-                    Dim Value As Single = 0.0#
-                    SpectralLoadCase_for_Results(lc_2, lc_3, LoadCode_For_SpectralAnalysis, Value)
+                    Dim cqcDamping As Single = 0.0#
+                    SpectralLoadCase_for_Results(lc_2, lc_3, LoadCode_For_SpectralAnalysis, cqcDamping)
                     ' lc_2 and lc_3 are 0-based, hence the + 1. Code 0 adds the SQSS suffix, 1
                     ' adds the CQC suffix, and any other code adds none.
                     If (i = (lc_2 + 1) Or i = (lc_3 + 1)) And SPECTRAL_INCLUDED = 1 Then
@@ -1479,8 +1477,8 @@ Module ResultShow
                     If i = BuildingModelSettings.LoadCaseSelfWeight Then autoNamao = " (Auto Self Weight)"
                     Dim lc_2, lc_3 As Int32
                     Dim LoadCode_For_SpectralAnalysis As Int32
-                    Dim Value As Single = 0.0#
-                    SpectralLoadCase_for_Results(lc_2, lc_3, LoadCode_For_SpectralAnalysis, Value)
+                    Dim cqcDamping As Single = 0.0#
+                    SpectralLoadCase_for_Results(lc_2, lc_3, LoadCode_For_SpectralAnalysis, cqcDamping)
                     If (i = (lc_2 + 1) Or i = (lc_3 + 1)) And SPECTRAL_INCLUDED = 1 Then
                         If LoadCode_For_SpectralAnalysis = 0 Then
                             SpectralAnalysisOptionCQC = " (Spectral - SQSS)"
@@ -1495,8 +1493,7 @@ Module ResultShow
                 Next
             Else
                 For i = 1 To LCASE_MAX
-                    Dim rrrr As String = LTrim(Str(i)) & ": " & LTrim(BuildingModelSettings.LoadCombLabels(i))
-                    Form_EyeShot3D.LoadCaseDetailCombo.Items.Add(New C1.Win.C1InputPanel.InputOption(rrrr))
+                    Form_EyeShot3D.LoadCaseDetailCombo.Items.Add(New C1.Win.C1InputPanel.InputOption(LTrim(Str(i)) & ": " & LTrim(BuildingModelSettings.LoadCombLabels(i))))
                 Next
             End If
             ' FormLoading is True only around this assignment, so a selection-change handler that
