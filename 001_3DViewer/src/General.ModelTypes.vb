@@ -724,8 +724,8 @@ Partial Module General
 
             'check whether either end of the parallel line is out side the slab
             slabAtEnd1 = 0
-            ' slabAtEnd1 and slabAtEnd2 are reset before each call. The result is True only when both ends of
-            ' the offset line leave their flag at 0.
+            ' slabAtEnd1 and slabAtEnd2 are reset before each call. The result is True only when
+            ' both ends of the offset line leave their flag at 0.
             Call PointInsideSlabOneLevel(ilevel, newx1, newy1, slabAtEnd1)
             slabAtEnd2 = 0
             Call PointInsideSlabOneLevel(ilevel, newx2, newy2, slabAtEnd2)

@@ -465,9 +465,9 @@ Partial Module Module1
     End Sub
 
     ''' <summary>
-    ''' Rebuilds the legend grid with a header for legendType and an empty swatch column. legendType must
-    ''' hit one of the listed cases (0 to 15, 18 to 20), because the code after the Select reads
-    ''' Columns(1).
+    ''' Rebuilds the legend grid with a header for legendType and an empty swatch column.
+    ''' legendType must hit one of the listed cases (0 to 15, 18 to 20), because the code after the
+    ''' Select reads Columns(1).
     ''' </summary>
     Sub DataGridViewSetup_ColoringTitle(ByVal legendType As Integer)
 

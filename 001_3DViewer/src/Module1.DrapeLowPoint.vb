@@ -245,8 +245,7 @@ Partial Module Module1
                 ' curvature*x^2 is a parabola whose radius at its vertex is RMIN.
                 curvature = 1 / (2 * RMIN)
 
-                ' rdropHeight is the parabola's value at lim = rdrop,
-                ' on the ×1000 scale.
+                ' rdropHeight is the parabola's value at lim = rdrop, on the ×1000 scale.
                 rdropHeight = cffc * rdrop ^ 2 + yy * 1000
                 ' (dist - rdrop) divides cffd next. A zero value here, or a zero cffb, returns
                 ' ierr 1.

@@ -139,8 +139,8 @@ Partial Module Module1
                         edge = D0(Ncp - 1, 4)
                         edge1 = D0(Ncp, 4)
                         z1 = 0
-                        ' The half-drape is the half of a symmetric drape drapeLength (twice the segment)
-                        ' long, so its low point falls on the last control point.
+                        ' The half-drape is the half of a symmetric drape of drapeLength (twice the
+                        ' segment long), so its low point falls on the last control point.
                         drapeLength = (D0(Ncp, 1) - D0(Ncp - 1, 1)) * 2
                         nDrapePoints = i - 1 + 2
                         ReDim Xb(nDrapePoints, 3)
