@@ -1,5 +1,5 @@
 // Stand-in for the Teigha (ODA) drawing types and the devDept serialization surrogates that
-// 002_part/src/Settings.cs names; written for this project, not the vendors' code.
+// 002_part/src/SurrogateExtensions.cs names; written for this project, not the vendors' code.
 namespace Teigha.Core
 {
     /// <summary>A drawing object's handle: a 64-bit number.</summary>
